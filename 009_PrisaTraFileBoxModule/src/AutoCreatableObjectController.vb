@@ -1,0 +1,19 @@
+Imports DevExpress.ExpressApp
+
+Public Class AutoCreatableObjectController
+    Inherits ViewController(Of DetailView)
+
+    Protected Overrides Sub OnViewChanging(ByVal view As View)
+        MyBase.OnViewChanging(view)
+        ' Reset before each view change so the previous view's state never carries over.
+        Active.SetItemValue("AutoCreatableObject", False)
+        If view IsNot Nothing AndAlso TypeOf view Is ObjectView Then
+            ' True also searches base types. Only the attribute's presence is checked, not its
+            ' AutoCreatable value.
+            Dim autoCreatableObjectAttribute As AutoCreatableObjectAttribute = DirectCast(view, ObjectView).ObjectTypeInfo.FindAttribute(Of AutoCreatableObjectAttribute)(True)
+            If autoCreatableObjectAttribute IsNot Nothing Then
+                Active.SetItemValue("AutoCreatableObject", True)
+            End If
+        End If
+    End Sub
+End Class
