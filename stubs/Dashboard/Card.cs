@@ -90,12 +90,6 @@ namespace DevExpress.DashboardCommon {
 		protected abstract string ClassName { get; }
 		public abstract CardLayout GetLayout();
 		protected internal abstract CardLayoutTemplate CreateInstance();
-		// A fresh template of the same kind that takes this one's settings through its XML.
-		public CardLayoutTemplate Clone() {
-			CardLayoutTemplate clone = CreateInstance();
-			clone.LoadFromXml(SaveToXml());
-			return clone;
-		}
 		public XElement SaveToXml() {
 			var element = new XElement(ClassName);
 			SaveToXml(element);

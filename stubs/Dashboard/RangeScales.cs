@@ -1,5 +1,6 @@
 // Stand-in for the dashboard viewer's range scales: the data a range filter client is built from and the
-// twelve scales that map argument values to the range control's 0..1 positions and back.
+// twelve scales that map argument values to the range control's 0..1 positions and back (the scale data
+// only tells the client which scale to take).
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -47,7 +48,6 @@ namespace DevExpress.DashboardCommon.Viewer {
 		double min, max;
 		bool initialized;
 		List<object> ruler = new List<object>();
-		protected RangeClientScale(RangeClientScaleData scaleData) { }
 		public virtual bool IsDiscrete { get { return false; } }
 		protected abstract Type ValueType { get; }
 		protected abstract double ToNumber(object value);
@@ -104,7 +104,7 @@ namespace DevExpress.DashboardCommon.Viewer {
 	}
 	public abstract class NumericRangeClientScale : RangeClientScale {
 		readonly Type type;
-		protected NumericRangeClientScale(RangeClientScaleData scaleData, Type type) : base(scaleData) { this.type = type; }
+		protected NumericRangeClientScale(Type type) { this.type = type; }
 		protected override Type ValueType { get { return type; } }
 		protected override double ToNumber(object value) { return Convert.ToDouble(value, CultureInfo.InvariantCulture); }
 		protected override object FromNumber(double number) {
@@ -112,56 +112,53 @@ namespace DevExpress.DashboardCommon.Viewer {
 			return Convert.ChangeType(integral ? Math.Round(number) : number, type, CultureInfo.InvariantCulture);
 		}
 	}
-	public class IntRangeClientScale : NumericRangeClientScale { public IntRangeClientScale(RangeClientScaleData d) : base(d, typeof(int)) { } }
-	public class ShortRangeClientScale : NumericRangeClientScale { public ShortRangeClientScale(RangeClientScaleData d) : base(d, typeof(short)) { } }
-	public class LongRangeClientScale : NumericRangeClientScale { public LongRangeClientScale(RangeClientScaleData d) : base(d, typeof(long)) { } }
-	public class DecimalRangeClientScale : NumericRangeClientScale { public DecimalRangeClientScale(RangeClientScaleData d) : base(d, typeof(decimal)) { } }
-	public class DoubleRangeClientScale : NumericRangeClientScale { public DoubleRangeClientScale(RangeClientScaleData d) : base(d, typeof(double)) { } }
-	public class FloatRangeClientScale : NumericRangeClientScale { public FloatRangeClientScale(RangeClientScaleData d) : base(d, typeof(float)) { } }
+	public class IntRangeClientScale : NumericRangeClientScale { public IntRangeClientScale(RangeClientScaleData d) : base(typeof(int)) { } }
+	public class ShortRangeClientScale : NumericRangeClientScale { public ShortRangeClientScale(RangeClientScaleData d) : base(typeof(short)) { } }
+	public class LongRangeClientScale : NumericRangeClientScale { public LongRangeClientScale(RangeClientScaleData d) : base(typeof(long)) { } }
+	public class DecimalRangeClientScale : NumericRangeClientScale { public DecimalRangeClientScale(RangeClientScaleData d) : base(typeof(decimal)) { } }
+	public class DoubleRangeClientScale : NumericRangeClientScale { public DoubleRangeClientScale(RangeClientScaleData d) : base(typeof(double)) { } }
+	public class FloatRangeClientScale : NumericRangeClientScale { public FloatRangeClientScale(RangeClientScaleData d) : base(typeof(float)) { } }
 	public class TimeSpanRangeClientScale : RangeClientScale {
-		public TimeSpanRangeClientScale(RangeClientScaleData d) : base(d) { }
+		public TimeSpanRangeClientScale(RangeClientScaleData d) { }
 		protected override Type ValueType { get { return typeof(TimeSpan); } }
 		protected override double ToNumber(object value) { return ((TimeSpan)value).Ticks; }
 		protected override object FromNumber(double number) { return TimeSpan.FromTicks((long)number); }
 	}
 	public class ExactDateRangeClientScale : RangeClientScale {
-		public ExactDateRangeClientScale(RangeClientScaleData d) : base(d) { }
+		public ExactDateRangeClientScale(RangeClientScaleData d) { }
 		protected override Type ValueType { get { return typeof(DateTime); } }
 		protected override double ToNumber(object value) { return ((DateTime)value).Ticks; }
 		protected override object FromNumber(double number) { return new DateTime((long)number); }
 	}
 	// Dates grouped into years, quarters, months or days: one discrete cell per group.
 	public abstract class DateGroupRangeClientScale : RangeClientScale {
-		protected DateGroupRangeClientScale(RangeClientScaleData d) : base(d) { }
+		readonly Func<DateTime, int> toIndex;
+		readonly Func<int, DateTime> fromIndex;
+		readonly Func<DateTime, string> format;
+		protected DateGroupRangeClientScale(Func<DateTime, int> toIndex, Func<int, DateTime> fromIndex, Func<DateTime, string> format) {
+			this.toIndex = toIndex;
+			this.fromIndex = fromIndex;
+			this.format = format;
+		}
 		public override bool IsDiscrete { get { return true; } }
 		protected override Type ValueType { get { return typeof(DateTime); } }
-		protected override double ToNumber(object value) { return ToIndex((DateTime)value); }
-		protected override object FromNumber(double number) { return FromIndex((int)number); }
-		protected abstract int ToIndex(DateTime date);
-		protected abstract DateTime FromIndex(int index);
+		protected override double ToNumber(object value) { return toIndex((DateTime)value); }
+		protected override object FromNumber(double number) { return fromIndex((int)number); }
+		protected override string Format(object value) { return format((DateTime)value); }
 	}
 	public class YearRangeClientScale : DateGroupRangeClientScale {
-		public YearRangeClientScale(RangeClientScaleData d) : base(d) { }
-		protected override int ToIndex(DateTime date) { return date.Year; }
-		protected override DateTime FromIndex(int index) { return new DateTime(index, 1, 1); }
-		protected override string Format(object value) { return ((DateTime)value).ToString("yyyy", CultureInfo.CurrentCulture); }
+		public YearRangeClientScale(RangeClientScaleData d) : base(date => date.Year, index => new DateTime(index, 1, 1), date => date.ToString("yyyy")) { }
 	}
 	public class QuarterYearRangeClientScale : DateGroupRangeClientScale {
-		public QuarterYearRangeClientScale(RangeClientScaleData d) : base(d) { }
-		protected override int ToIndex(DateTime date) { return date.Year * 4 + (date.Month - 1) / 3; }
-		protected override DateTime FromIndex(int index) { return new DateTime(index / 4, index % 4 * 3 + 1, 1); }
-		protected override string Format(object value) { var date = (DateTime)value; return "Q" + ((date.Month - 1) / 3 + 1) + " " + date.Year; }
+		public QuarterYearRangeClientScale(RangeClientScaleData d) : base(date => date.Year * 4 + (date.Month - 1) / 3,
+			index => new DateTime(index / 4, index % 4 * 3 + 1, 1), date => "Q" + ((date.Month - 1) / 3 + 1) + " " + date.Year) { }
 	}
 	public class MonthYearRangeClientScale : DateGroupRangeClientScale {
-		public MonthYearRangeClientScale(RangeClientScaleData d) : base(d) { }
-		protected override int ToIndex(DateTime date) { return date.Year * 12 + date.Month - 1; }
-		protected override DateTime FromIndex(int index) { return new DateTime(index / 12, index % 12 + 1, 1); }
-		protected override string Format(object value) { return ((DateTime)value).ToString("MMMM yyyy", CultureInfo.CurrentCulture); }
+		public MonthYearRangeClientScale(RangeClientScaleData d) : base(date => date.Year * 12 + date.Month - 1,
+			index => new DateTime(index / 12, index % 12 + 1, 1), date => date.ToString("MMMM yyyy")) { }
 	}
 	public class DayMonthYearRangeClientScale : DateGroupRangeClientScale {
-		public DayMonthYearRangeClientScale(RangeClientScaleData d) : base(d) { }
-		protected override int ToIndex(DateTime date) { return (int)(date.Date.Ticks / TimeSpan.TicksPerDay); }
-		protected override DateTime FromIndex(int index) { return new DateTime(index * TimeSpan.TicksPerDay); }
-		protected override string Format(object value) { return ((DateTime)value).ToString("d", CultureInfo.CurrentCulture); }
+		public DayMonthYearRangeClientScale(RangeClientScaleData d) : base(date => (int)(date.Ticks / TimeSpan.TicksPerDay),
+			index => new DateTime(index * TimeSpan.TicksPerDay), date => date.ToString("d")) { }
 	}
 }

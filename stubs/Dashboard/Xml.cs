@@ -27,10 +27,6 @@ namespace DevExpress.DashboardCommon.Native {
 				return Enum.Parse(type, text);
 			if(type == typeof(DateTime))
 				return DateTime.Parse(text, CultureInfo.InvariantCulture, DateTimeStyles.RoundtripKind);
-			if(type == typeof(Guid))
-				return new Guid(text);
-			if(type == typeof(TimeSpan))
-				return TimeSpan.Parse(text, CultureInfo.InvariantCulture);
 			return Convert.ChangeType(text, type, CultureInfo.InvariantCulture);
 		}
 		// A value with its type, so it reads back as the same type: <name Type="System.Int32" Value="5"/>.
@@ -120,18 +116,12 @@ namespace DevExpress.DashboardCommon.Native {
 			names[typeof(TItem)] = xmlName;
 		}
 		public XElement SaveToXml(T item) {
-			string name;
-			if(!names.TryGetValue(item.GetType(), out name))
-				throw new InvalidOperationException("No XML name is registered for " + item.GetType().Name);
-			var element = new XElement(name);
+			var element = new XElement(names[item.GetType()]);
 			item.SaveToXml(element);
 			return element;
 		}
 		public T LoadFromXml(XElement element) {
-			Func<T> create;
-			if(!creators.TryGetValue(element.Name.LocalName, out create))
-				throw new InvalidOperationException("Unknown element " + element.Name.LocalName);
-			T item = create();
+			T item = creators[element.Name.LocalName]();
 			item.LoadFromXml(element);
 			return item;
 		}
