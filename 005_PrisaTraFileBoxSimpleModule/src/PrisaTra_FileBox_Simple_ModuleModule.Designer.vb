@@ -31,6 +31,7 @@ Partial Public Class PrisaTra_FileBox_Simple_ModuleModule
         Me.RequiredModuleTypes.Add(GetType(DevExpress.ExpressApp.Validation.ValidationModule))
         Me.RequiredModuleTypes.Add(GetType(DevExpress.ExpressApp.ViewVariantsModule.ViewVariantsModule))
         Me.RequiredModuleTypes.Add(GetType(PrisaTra.BaseDC.BaseDCModule))
+        Me.RequiredModuleTypes.Add(GetType(PrisaTra.FileBox.[Module].PrisaTra_FileBox_ModuleModule))
 
     End Sub
 

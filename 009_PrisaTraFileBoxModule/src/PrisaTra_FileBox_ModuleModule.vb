@@ -1,0 +1,8 @@
+Imports DevExpress.ExpressApp
+
+''' <summary>
+''' Module entry point of the database updater and the auto-creatable object controller; 005's module requires it.
+''' </summary>
+Public NotInheritable Class PrisaTra_FileBox_ModuleModule
+    Inherits ModuleBase
+End Class
