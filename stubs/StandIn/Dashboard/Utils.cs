@@ -1,5 +1,5 @@
 // Stand-in for outside DevExpress types the dashboard part uses: Utils (DefaultBoolean, DXColor, the options
-// text), Data (IParameter, CriteriaOperator), DataAccess (ParameterList, the wait form activator).
+// text), Data (IParameter), DataAccess (ParameterList, the wait form activator).
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -12,9 +12,6 @@ namespace DevExpress.Utils {
 		public static readonly Color Black = Color.Black;
 		public static bool IsEmpty(Color color) { return color.IsEmpty; }
 	}
-}
-namespace DevExpress.Utils.Design {
-	public class CollectionTypeConverter : ArrayConverter { }
 }
 namespace DevExpress.Utils.Controls {
 	public static class OptionsHelper {
@@ -33,9 +30,6 @@ namespace DevExpress.Data {
 		Type Type { get; }
 		object Value { get; }
 	}
-}
-namespace DevExpress.Data.Filtering {
-	public abstract class CriteriaOperator { }
 }
 namespace DevExpress.DataAccess.ObjectBinding {
 	public class ParameterList : System.Collections.Generic.List<DevExpress.Data.IParameter> { }
