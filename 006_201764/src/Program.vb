@@ -57,7 +57,8 @@ Partial Public Class Program
             Exit Sub
         End If
 
-        If IsFirstRun() Then
+        _IsFirstRun = IsFirstRun()
+        If _IsFirstRun Then
             Dim wfmSelectLanguage As New SelectLanguage
             wfmSelectLanguage.ShowDialog()
         End If
@@ -114,7 +115,7 @@ Partial Public Class Program
     End Sub
 
     Public Shared Sub CheckFirstRun()
-        If IsFirstRun() Then
+        If _IsFirstRun Then
             Dim Info As New ProcessStartInfo()
             Info.FileName = Path.Combine(Application.StartupPath, "注册打开方式.exe")
             Info.Arguments = ""
@@ -167,7 +168,7 @@ Partial Public Class Program
                     Dim LanguageValue As Object = Language.GetValue("")
                     If LanguageValue Is Nothing Then Language.SetValue("", MyLanguage)
                 Else
-                    If Language.GetValue("") IsNot Nothing Then
+                    If Language.GetValue("") Is Nothing Then
                         If MyLanguage IsNot Nothing AndAlso MyLanguage IsNot Language.GetValue("") Then
                             Language.SetValue("", MyLanguage)
                         End If

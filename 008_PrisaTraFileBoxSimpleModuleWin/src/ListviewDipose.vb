@@ -46,7 +46,7 @@ Public Class ListviewDipose
         MyBase.OnViewControlsCreated()
 
         ' Exact type match: subclasses of iImageMaster keep their configured mode.
-        If Me.TargetObjectType = GetType(FileBox.[Module].iImageMaster) Then
+        If Me.View.ObjectTypeInfo.Type = GetType(Simple.[Module].iImageMaster) Then
             ' Client mode loads the whole collection into memory at once.
             Me.View.Model.DataAccessMode = CollectionSourceDataAccessMode.Client
         End If

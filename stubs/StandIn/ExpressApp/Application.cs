@@ -74,6 +74,7 @@ namespace DevExpress.ExpressApp {
 			XafTypesInfo.Instance.GenerateEntities();
 			ObjectSpaceProvider = new XPObjectSpaceProvider(ConnectionString);
 			isSetup = true;
+			OnSetupCompleteCore();
 			OnSetupComplete();
 			SetupComplete?.Invoke(this, EventArgs.Empty);
 		}

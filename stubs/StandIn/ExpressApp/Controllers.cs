@@ -168,24 +168,6 @@ namespace DevExpress.ExpressApp {
 	}
 }
 
-namespace DevExpress.ExpressApp {
-	public partial class DetailView : ObjectView {
-		public DetailView(IObjectSpace objectSpace, IModelDetailView model, ITypeInfo objectTypeInfo, object currentObject) : base(objectSpace, model, objectTypeInfo) { CurrentObject = currentObject; }
-		public object CurrentObject { get; set; }
-		public Editors.ViewEditMode ViewEditMode { get; set; }
-		protected override object CreateControlsCore() { return CreateDetailControls(); }
-		partial void CreateDetailControlsCore(ref object control);
-		object CreateDetailControls() { object control = null; CreateDetailControlsCore(ref control); return control; }
-	}
-	public partial class ListView : ObjectView {
-		public ListView(IObjectSpace objectSpace, IModelListView model, ITypeInfo objectTypeInfo) : base(objectSpace, model, objectTypeInfo) { }
-		public new IModelListView Model { get { return (IModelListView)base.Model; } }
-		protected override object CreateControlsCore() { return CreateListControls(); }
-		partial void CreateListControlsCore(ref object control);
-		object CreateListControls() { object control = null; CreateListControlsCore(ref control); return control; }
-	}
-}
-
 namespace DevExpress.ExpressApp.Editors {
 	public enum ViewEditMode { View, Edit }
 	/// <summary>Registers a property editor for a member type, or for an EditorAlias; isDefault makes it the editor of that type.</summary>

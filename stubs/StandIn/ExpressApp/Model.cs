@@ -1,7 +1,10 @@
-// Stand-in for the application model of DevExpress.ExpressApp.Model: plain nodes for views, members, options and
-// navigation, built from the types info.
+// Stand-in for the application model of DevExpress.ExpressApp.Model: plain nodes for the options, the views and
+// their items, and the navigation, built from the types info.
 using System;
 using System.Collections.Generic;
+using System.Linq;
+using DevExpress.ExpressApp.DC;
+using DevExpress.Persistent.Base;
 
 namespace DevExpress.ExpressApp {
 	public enum CollectionSourceDataAccessMode { Client, Server, DataView, ServerView, InstantFeedback }
@@ -16,6 +19,7 @@ namespace DevExpress.ExpressApp.Model {
 		public string PropertyName { get; }
 		public string PropertyValue { get; }
 	}
+	public interface IModelOptions { }
 	public interface IModelView {
 		string Id { get; }
 		string Caption { get; set; }
@@ -27,12 +31,86 @@ namespace DevExpress.ExpressApp.Model {
 		CollectionSourceDataAccessMode DataAccessMode { get; set; }
 	}
 	public interface IModelDetailView : IModelObjectView { }
+	public interface IModelMemberViewItem {
+		string Id { get; }
+		string PropertyName { get; }
+		string Caption { get; set; }
+		/// <summary>The RowCount the member's ModelDefault gives; 1 without one.</summary>
+		int RowCount { get; }
+	}
+	public interface IModelNavigationItem {
+		string Id { get; }
+		string Caption { get; }
+		/// <summary>Application/NavigationItems/Items/Group/Items/Item.</summary>
+		string Path { get; }
+		Type ObjectType { get; }
+		IList<IModelNavigationItem> Items { get; }
+	}
+	public interface IModelApplication {
+		string Title { get; set; }
+		IModelOptions Options { get; }
+		/// <summary>The navigation groups, each holding its items.</summary>
+		IList<IModelNavigationItem> NavigationItems { get; }
+		IModelListView GetListView(Type objectType);
+		IModelDetailView GetDetailView(Type objectType);
+	}
 
 	public class ModelView : IModelListView, IModelDetailView {
 		public ModelView(string id, Type objectType, string caption) { Id = id; ObjectType = objectType; Caption = caption; }
 		public string Id { get; }
 		public string Caption { get; set; }
 		public Type ObjectType { get; }
-		public CollectionSourceDataAccessMode DataAccessMode { get; set; }
+		public CollectionSourceDataAccessMode DataAccessMode { get; set; } = CollectionSourceDataAccessMode.Server;
+	}
+	public class ModelMemberViewItem : IModelMemberViewItem {
+		public ModelMemberViewItem(IMemberInfo member) {
+			PropertyName = member.Name; Caption = member.DisplayName;
+			var rows = member.FindAttributes<ModelDefaultAttribute>().FirstOrDefault(a => a.PropertyName == "RowCount");
+			RowCount = rows != null ? int.Parse(rows.PropertyValue) : 1;
+		}
+		public string Id { get { return PropertyName; } }
+		public string PropertyName { get; }
+		public string Caption { get; set; }
+		public int RowCount { get; }
+	}
+	public class ModelNavigationItem : IModelNavigationItem {
+		public ModelNavigationItem(string id, string caption, string path, Type objectType) { Id = id; Caption = caption; Path = path; ObjectType = objectType; }
+		public string Id { get; }
+		public string Caption { get; }
+		public string Path { get; }
+		public Type ObjectType { get; }
+		public IList<IModelNavigationItem> Items { get; } = new List<IModelNavigationItem>();
+	}
+
+	/// <summary>The model of an application: its options, a list and a detail view per persistent type, and a
+	/// navigation item per type that declares NavigationItem, in the group it names ("Default" without one).</summary>
+	public class ModelApplication : IModelApplication {
+		readonly Dictionary<string, ModelView> views = new Dictionary<string, ModelView>();
+		public ModelApplication(IModelOptions options, IEnumerable<ITypeInfo> types) {
+			Options = options;
+			var groups = new List<IModelNavigationItem>();
+			foreach(var type in types.OrderBy(Caption, StringComparer.Ordinal)) {
+				var attribute = type.FindAttribute<NavigationItemAttribute>();
+				if(attribute == null || !attribute.IsNavigationItem) continue;
+				string groupName = attribute.GroupName ?? "Default";
+				var group = groups.FirstOrDefault(g => g.Id == groupName);
+				if(group == null) groups.Add(group = new ModelNavigationItem(groupName, groupName, "Application/NavigationItems/Items/" + groupName, null));
+				string id = type.Name + "_ListView";
+				group.Items.Add(new ModelNavigationItem(id, Caption(type), group.Path + "/Items/" + id, type.Type));
+			}
+			NavigationItems = groups;
+		}
+		public static string Caption(ITypeInfo type) { return type.FindAttribute<XafDisplayNameAttribute>()?.DisplayName ?? type.Name; }
+		public string Title { get; set; }
+		public IModelOptions Options { get; }
+		public IList<IModelNavigationItem> NavigationItems { get; }
+		public IModelListView GetListView(Type objectType) { return GetView(objectType, "_ListView"); }
+		public IModelDetailView GetDetailView(Type objectType) { return GetView(objectType, "_DetailView"); }
+		ModelView GetView(Type objectType, string suffix) {
+			string id = objectType.Name + suffix;
+			if(!views.TryGetValue(id, out var view))
+				views[id] = view = new ModelView(id, objectType, Caption(XafTypesInfo.Instance.FindTypeInfo(objectType)));
+			return view;
+		}
 	}
 }

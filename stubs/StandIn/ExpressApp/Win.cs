@@ -1,0 +1,341 @@
+// Stand-in for the Windows host of DevExpress.ExpressApp.Win: WinApplication (setup, database update, logon, main
+// window, message loop), the show-view strategies, the window templates (navigation, actions by category, the
+// current view), the Win system module and its controllers, the splash screen, and the small helpers the program
+// calls (Tracing, ModelCacheManager, EditModelPermission, DisposeContainer).
+using System;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using DevExpress.ExpressApp.Actions;
+using DevExpress.ExpressApp.DC;
+using DevExpress.ExpressApp.Editors;
+using DevExpress.ExpressApp.Model;
+using DevExpress.ExpressApp.Win.SystemModule;
+using DevExpress.ExpressApp.Win.Templates;
+
+namespace DevExpress.ExpressApp {
+	public class CustomizeLanguageEventArgs : EventArgs {
+		public CustomizeLanguageEventArgs(string languageName) { LanguageName = languageName; }
+		public string LanguageName { get; set; }
+	}
+	public class WindowCreatedEventArgs : EventArgs {
+		public WindowCreatedEventArgs(Window window) { Window = window; }
+		public Window Window { get; }
+	}
+	public interface ISplashScreen {
+		void Start();
+		void Stop();
+	}
+	public static class ModelCacheManager {
+		public static bool UseMultithreadedLoading { get; set; }
+		public static bool SkipEmptyNodes { get; set; }
+	}
+
+	public abstract partial class XafApplication {
+		List<Type> controllerTypes = new List<Type>();
+		public IModelApplication Model { get; protected set; }
+		public string Title { get; set; }
+		public bool EnableModelCache { get; set; }
+		public bool DelayedViewItemsInitialization { get; set; }
+		public string CurrentLanguage { get; private set; }
+		public Window MainWindow { get; internal set; }
+		public ShowViewStrategyBase ShowViewStrategy { get; set; }
+		public event EventHandler<CustomizeLanguageEventArgs> CustomizeLanguage;
+		/// <summary>Raised when a window and its form exist.</summary>
+		public event EventHandler<WindowCreatedEventArgs> WindowCreated;
+		public IEnumerable<Type> ControllerTypes { get { return controllerTypes; } }
+
+		/// <summary>After the modules are set up: their controllers and editors, the language and the model.</summary>
+		void OnSetupCompleteCore() {
+			controllerTypes = Modules.SelectMany(m => m.GetControllerTypes()).Distinct().ToList();
+			foreach(var editor in Modules.SelectMany(m => m.GetEditorTypes())) Win.Editors.PropertyEditorFactory.Register(editor);
+			var args = new CustomizeLanguageEventArgs(System.Globalization.CultureInfo.CurrentUICulture.Name);
+			CustomizeLanguage?.Invoke(this, args);
+			SetLanguage(args.LanguageName);
+			Model = new ModelApplication(CreateModelOptions(), TypesInfo.PersistentTypes) { Title = Title ?? ApplicationName };
+		}
+		protected virtual IModelOptions CreateModelOptions() { return new ModelOptionsWin(); }
+		public void SetLanguage(string languageName) { CurrentLanguage = languageName; }
+		public IList<Controller> CreateControllers() { return controllerTypes.Select(t => (Controller)Activator.CreateInstance(t)).ToList(); }
+		public Window CreateWindow(bool isMain) { return new Window(this, isMain, CreateControllers()); }
+		internal void OnWindowCreated(Window window) { WindowCreated?.Invoke(this, new WindowCreatedEventArgs(window)); }
+
+		/// <summary>The type a view of this object shows: the domain component of a generated class, else its class.</summary>
+		public ITypeInfo GetObjectTypeInfo(object obj) {
+			var info = (TypeInfo)TypesInfo.FindTypeInfo(obj.GetType());
+			return info.DomainComponent ?? info;
+		}
+		public ListView CreateListView(IObjectSpace objectSpace, Type objectType) {
+			return new ListView(objectSpace, Model.GetListView(objectType), TypesInfo.FindTypeInfo(objectType)) { Application = this };
+		}
+		public DetailView CreateDetailView(IObjectSpace objectSpace, object obj) {
+			var info = GetObjectTypeInfo(obj);
+			return new DetailView(objectSpace, Model.GetDetailView(info.Type), info, obj);
+		}
+
+		/// <summary>Whether the logged-on user may do the operation on the type, object or member; all is granted without security.</summary>
+		public virtual bool IsGranted(Type type, object obj, string memberName, string operation) { return true; }
+		/// <summary>Whether the logged-on user may see the navigation item.</summary>
+		public virtual bool IsNavigationGranted(string itemPath) { return true; }
+	}
+}
+
+namespace DevExpress.ExpressApp {
+	/// <summary>Opens windows: the main window with the navigation, and a window per detail view.</summary>
+	public abstract class ShowViewStrategyBase {
+		readonly List<Window> windows = new List<Window>();
+		bool closingAll;
+		protected ShowViewStrategyBase(XafApplication application) { Application = application; }
+		public XafApplication Application { get; }
+		public IList<Window> Windows { get { return windows; } }
+		public Window MainWindow { get { return windows.FirstOrDefault(w => w.IsMain); } }
+		/// <summary>Opens the main window showing the first navigation item.</summary>
+		public void ShowStartupWindow() {
+			var window = OpenWindow(true);
+			Application.MainWindow = window;
+			var first = Application.Model.NavigationItems.SelectMany(g => g.Items).FirstOrDefault(i => Application.IsNavigationGranted(i.Path));
+			if(first != null) ((WindowTemplate)window.Template).ShowNavigationItem(first);
+		}
+		Window OpenWindow(bool isMain) {
+			var window = Application.CreateWindow(isMain);
+			var template = new WindowTemplate(window);
+			window.Template = template;
+			window.ViewChanged += (s, e) => { if(window.View is ListView list) list.ProcessSelectedItem += (o, a) => ShowObject(a.Object, list.ObjectSpace); };
+			template.FormClosed += (s, e) => {
+				windows.Remove(window);
+				window.Dispose();
+				if(isMain && !closingAll) (Application as Win.WinApplication)?.ExitMessageLoop();
+			};
+			windows.Add(window);
+			template.Show();
+			Application.OnWindowCreated(window);
+			return window;
+		}
+		/// <summary>Opens an object of a list in a detail view of its own object space and window.</summary>
+		public Window ShowObject(object obj, IObjectSpace from) {
+			var objectSpace = Application.CreateObjectSpace();
+			return ShowView(Application.CreateDetailView(objectSpace, objectSpace.GetObject(obj)));
+		}
+		/// <summary>Shows a view in a new window; when its object space commits, the other windows' lists reload.</summary>
+		public Window ShowView(View view) {
+			var window = OpenWindow(false);
+			view.ObjectSpace.Committed += (s, e) => { foreach(var other in windows.Where(w => w != window)) if(other.View is ListView) other.View.Refresh(); };
+			window.SetView(view);
+			return window;
+		}
+		public void CloseAllWindows() {
+			closingAll = true;
+			try { foreach(var window in windows.ToList()) window.Close(); } finally { closingAll = false; }
+		}
+	}
+}
+
+namespace DevExpress.ExpressApp.Security {
+	public static class EditModelPermission {
+		/// <summary>When true, the model editor is offered whatever the user's permissions.</summary>
+		public static bool AlwaysGranted { get; set; } = true;
+	}
+}
+
+namespace DevExpress.Persistent.Base {
+	/// <summary>Writes the application's log (eXpressAppFramework.log) under LocalUserAppDataPath.</summary>
+	public static class Tracing {
+		public static string LocalUserAppDataPath { get; set; }
+		public static string LogFileName { get; private set; }
+		public static void Initialize() {
+			string folder = LocalUserAppDataPath ?? Path.GetTempPath();
+			Directory.CreateDirectory(folder);
+			LogFileName = Path.Combine(folder, "eXpressAppFramework.log");
+			LogText("Started " + DateTime.Now.ToString("s"));
+		}
+		public static void LogText(string text) { if(LogFileName != null) File.AppendAllText(LogFileName, text + Environment.NewLine); }
+	}
+}
+
+namespace DevExpress.ExpressApp.Utils {
+	/// <summary>Disposes the objects added to it when it is disposed.</summary>
+	public class DisposeContainer : IDisposable {
+		readonly List<IDisposable> items = new List<IDisposable>();
+		public void Add(params IDisposable[] objects) { items.AddRange(objects.Where(o => o != null)); }
+		public void Dispose() {
+			foreach(var item in items) item.Dispose();
+			items.Clear();
+		}
+	}
+}
+
+namespace DevExpress.XtraSplashForm {
+	/// <summary>A borderless window shown while the application starts.</summary>
+	public class SplashScreen : Form {
+		public SplashScreen() { FormBorderStyle = FormBorderStyle.None; StartPosition = FormStartPosition.CenterScreen; ShowInTaskbar = false; }
+	}
+}
+
+namespace DevExpress.ExpressApp.Win.Utils {
+	/// <summary>Shows a window of the given type from Start until Stop.</summary>
+	public class DXSplashScreen : ISplashScreen {
+		readonly Type formType;
+		Form form;
+		public DXSplashScreen(Type splashFormType) { formType = splashFormType; }
+		public void Start() {
+			form = (Form)Activator.CreateInstance(formType);
+			form.Show();
+			System.Windows.Forms.Application.DoEvents();
+		}
+		public void Stop() { form?.Close(); form = null; }
+	}
+}
+
+namespace DevExpress.ExpressApp.Win.Templates {
+	public enum MdiMode { Standard, Tabbed }
+
+	/// <summary>The form of a window: a menu of the available actions by category, the navigation (main window
+	/// only) and the current view.</summary>
+	public class WindowTemplate : Form {
+		readonly Window window;
+		readonly MenuStrip menu = new MenuStrip();
+		readonly Panel content = new Panel { Dock = DockStyle.Fill };
+		static readonly string[] categoryOrder = { "ObjectsCreation", "Save", "Edit", "RecordEdit", "View", "Tools" };
+		public WindowTemplate(Window window) {
+			this.window = window;
+			Text = window.Application.Model.Title;
+			Size = window.IsMain ? new Size(900, 600) : new Size(700, 520);
+			StartPosition = FormStartPosition.CenterScreen;
+			Controls.Add(content);
+			if(window.IsMain) {
+				Navigation = new TreeView { Dock = DockStyle.Left, Width = 200, HideSelection = false };
+				foreach(var group in window.Application.Model.NavigationItems) {
+					var items = group.Items.Where(i => window.Application.IsNavigationGranted(i.Path)).ToList();
+					if(items.Count == 0) continue;
+					var node = Navigation.Nodes.Add(group.Id, group.Caption);
+					foreach(var item in items) node.Nodes.Add(item.Id, item.Caption).Tag = item;
+				}
+				Navigation.ExpandAll();
+				Navigation.AfterSelect += (s, e) => { if(e.Node.Tag is IModelNavigationItem item) ShowNavigationItem(item); };
+				Controls.Add(new Splitter { Dock = DockStyle.Left });
+				Controls.Add(Navigation);
+			}
+			Controls.Add(menu);
+			MainMenuStrip = menu;
+			window.ViewChanged += (s, e) => ShowView();
+			foreach(var controller in window.Controllers) {
+				controller.Active.Changed += (s, e) => UpdateActions();
+				foreach(var action in controller.Actions) { action.Active.Changed += (s, e) => UpdateActions(); action.Enabled.Changed += (s, e) => UpdateActions(); }
+			}
+			UpdateActions();
+		}
+		public TreeView Navigation { get; }
+		public MenuStrip ActionsMenu { get { return menu; } }
+		public void ShowNavigationItem(IModelNavigationItem item) {
+			var node = Navigation?.Nodes.Find(item.Id, true).FirstOrDefault();
+			if(node != null && Navigation.SelectedNode != node) { Navigation.SelectedNode = node; return; }
+			var objectSpace = window.Application.CreateObjectSpace();
+			window.SetView(window.Application.CreateListView(objectSpace, item.ObjectType));
+		}
+		void ShowView() {
+			content.Controls.Clear();
+			if(window.View?.Control is Control control) { control.Dock = DockStyle.Fill; content.Controls.Add(control); }
+			if(!window.IsMain && window.View != null) Text = window.View.Caption + " - " + window.Application.Model.Title;
+			UpdateActions();
+		}
+		/// <summary>The available actions, grouped by category.</summary>
+		public IEnumerable<ActionBase> AvailableActions { get { return window.Controllers.Where(c => c.Active).SelectMany(c => c.Actions).Where(a => a.Available); } }
+		void UpdateActions() {
+			if(IsDisposed) return;
+			menu.Items.Clear();
+			foreach(var category in AvailableActions.GroupBy(a => a.Category ?? "Default").OrderBy(g => Array.IndexOf(categoryOrder, g.Key) < 0 ? 99 : Array.IndexOf(categoryOrder, g.Key))) {
+				var top = new ToolStripMenuItem(category.Key);
+				foreach(var action in category) {
+					var item = new ToolStripMenuItem(action.Caption ?? action.Id) { Enabled = action.Enabled, Tag = action };
+					item.Click += (s, e) => Execute((ActionBase)((ToolStripItem)s).Tag);
+					top.DropDownItems.Add(item);
+				}
+				menu.Items.Add(top);
+			}
+		}
+		/// <summary>Runs an action as its menu item does: asks its confirmation first, when it has one.</summary>
+		public static void Execute(ActionBase action) {
+			if(!string.IsNullOrEmpty(action.ConfirmationMessage)
+				&& MessageBox.Show(action.ConfirmationMessage, action.Caption, MessageBoxButtons.YesNo, MessageBoxIcon.Question) != DialogResult.Yes) return;
+			try { (action as SimpleAction)?.DoExecute(); } catch(Exception e) { MessageBox.Show(e.Message, action.Caption, MessageBoxButtons.OK, MessageBoxIcon.Warning); }
+		}
+	}
+}
+
+namespace DevExpress.ExpressApp.Win.SystemModule {
+	public interface IModelOptionsWin : IModelOptions {
+		UIType UIType { get; set; }
+	}
+	public class ModelOptionsWin : IModelOptionsWin {
+		public UIType UIType { get; set; } = UIType.TabbedMDI;
+	}
+	public sealed class SystemWindowsFormsModule : ModuleBase {
+		public SystemWindowsFormsModule() { RequiredModuleTypes.Add(typeof(ExpressApp.SystemModule.SystemModule)); }
+	}
+	/// <summary>Offers the model editor, while model editing is granted.</summary>
+	public class EditModelController : WindowController {
+		public EditModelController() {
+			EditModelAction = new SimpleAction(this, "EditModel", "Tools") { Caption = "Edit Model" };
+			EditModelAction.Execute += (s, e) => MessageBox.Show("The model editor is not part of this build.", EditModelAction.Caption);
+		}
+		public SimpleAction EditModelAction { get; }
+		protected override void OnActivated() {
+			base.OnActivated();
+			EditModelAction.Active.SetItemValue("EditModelPermission", Security.EditModelPermission.AlwaysGranted || Application.IsGranted(null, null, null, "EditModel"));
+		}
+	}
+	/// <summary>Offers the choice of a skin; the stand-in has the one plain look.</summary>
+	public class ChooseSkinController : WindowController {
+		public ChooseSkinController() {
+			TargetWindowType = WindowType.Main;
+			ChooseSkinAction = new SimpleAction(this, "ChooseSkin", "Tools") { Caption = "Choose Skin" };
+		}
+		public SimpleAction ChooseSkinAction { get; }
+	}
+}
+
+namespace DevExpress.ExpressApp.Win {
+	public class WinApplication : XafApplication {
+		System.Windows.Forms.ApplicationContext context;
+		public ISplashScreen SplashScreen { get; set; }
+		/// <summary>Sets up, updates the database, logs on, opens the startup window and runs the message loop until
+		/// the main window is closed.</summary>
+		public void Start() {
+			SplashScreen?.Start();
+			try {
+				Setup();
+				CheckCompatibility();
+			} finally { SplashScreen?.Stop(); }
+			if(!Logon()) return;
+			if(ShowViewStrategy == null) ShowViewStrategy = CreateDefaultShowViewStrategy();
+			context = new System.Windows.Forms.ApplicationContext();
+			ShowViewStrategy.ShowStartupWindow();
+			System.Windows.Forms.Application.Run(context);
+		}
+		/// <summary>Asks the security to log the user on; true without security.</summary>
+		protected virtual bool Logon() { return true; }
+		internal void ExitMessageLoop() { context?.ExitThread(); }
+		public ShowViewStrategyBase CreateDefaultShowViewStrategy() {
+			switch((Model?.Options as IModelOptionsWin)?.UIType) {
+				case UIType.TabbedMDI: return new MdiShowViewStrategy(this, MdiMode.Tabbed);
+				case UIType.StandardMDI: return new MdiShowViewStrategy(this, MdiMode.Standard);
+				case UIType.SingleWindowSDI: return new ShowInSingleWindowStrategy(this);
+				default: return new ShowInMultipleWindowsStrategy(this);
+			}
+		}
+		public void HandleException(Exception e) {
+			Persistent.Base.Tracing.LogText(e.ToString());
+			MessageBox.Show(e.Message, Title ?? ApplicationName, MessageBoxButtons.OK, MessageBoxIcon.Error);
+		}
+	}
+
+	public class ShowInMultipleWindowsStrategy : ShowViewStrategyBase { public ShowInMultipleWindowsStrategy(XafApplication application) : base(application) { } }
+	public class ShowInSingleWindowStrategy : ShowViewStrategyBase { public ShowInSingleWindowStrategy(XafApplication application) : base(application) { } }
+	public class MdiShowViewStrategy : ShowViewStrategyBase {
+		public MdiShowViewStrategy(XafApplication application, MdiMode mdiMode) : base(application) { MdiMode = mdiMode; }
+		public MdiMode MdiMode { get; }
+	}
+}

@@ -1,0 +1,135 @@
+Imports System.IO
+Imports DevExpress.ExpressApp
+Imports DevExpress.ExpressApp.Actions
+Imports DevExpress.ExpressApp.Editors
+Imports DevExpress.ExpressApp.Win
+Imports DevExpress.ExpressApp.Win.SystemModule
+Imports DevExpress.ExpressApp.Win.Templates
+Imports PrisaTra.BaseDC
+Imports PrisaTra.FileBox.Module
+Imports PrisaTra.FileBox.Simple.Module
+Imports PrisaTra.FileBox.Simple.Module.Win
+
+Public Class MainWindowTests
+    Private Shared Function Template(window As Window) As WindowTemplate
+        Return CType(window.Template, WindowTemplate)
+    End Function
+
+    <Fact>
+    Public Sub TheMainWindowNavigatesTheFileBoxAndHidesModelEditorAndSkins()
+        Dim app = StartApp()
+        Dim navigation = Template(app.MainWindow).Navigation
+        Assert.Equal({"文件管理"}, navigation.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+        Assert.Equal({"Excel 文件", "PPT 文件", "Pdf 文件", "Word 文件", "图片文件", "文件分类", "通用文件"},
+                     navigation.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+        Assert.IsType(Of ListView)(app.MainWindow.View)
+        Dim window = NewRecord(app)
+        For Each frame As Frame In {app.MainWindow, window}
+            Assert.False(frame.GetController(Of EditModelController)().EditModelAction.Available)
+            Assert.False(frame.GetController(Of ChooseSkinController)().ChooseSkinAction.Available)
+        Next
+        Assert.Contains("切换语言", Template(app.MainWindow).AvailableActions.Select(Function(a) a.Caption))
+        app.ShowViewStrategy.CloseAllWindows()
+    End Sub
+
+    <Fact>
+    Public Sub ChangeLanguageReopensTheStartupWindowInTheChosenLanguage()
+        Dim app = StartApp()
+        Dim oldMain = app.MainWindow
+        RunAnswering(Sub() CType(FindAction(oldMain, "ChangeLanguage"), SimpleAction).DoExecute(),
+                     Sub(form)
+                         Dim box = form.Controls.OfType(Of ComboBox)().Single()
+                         box.SelectedItem = box.Items.Cast(Of KeyValuePair(Of String, String)).Single(Function(i) i.Key = "cnt")
+                         CType(form.AcceptButton, Button).PerformClick()
+                     End Sub)
+        Assert.Equal("cnt", app.CurrentLanguage)
+        Assert.True(oldMain.Template.IsDisposed)
+        Assert.NotSame(oldMain, app.ShowViewStrategy.MainWindow)
+        Assert.Equal(MdiMode.Tabbed, CType(app.ShowViewStrategy, MdiShowViewStrategy).MdiMode)
+        app.ShowViewStrategy.CloseAllWindows()
+    End Sub
+
+    <Fact>
+    Public Sub RegFileFormatStartsTheRegistrationProgram()
+        Dim marker = FakeProgram("注册打开方式.exe")
+        Dim app = StartApp()
+        Assert.True(CType(FindAction(app.MainWindow, "RegFileFormat"), SimpleAction).DoExecute())
+        Assert.Equal("run " & vbLf, WaitForFile(marker))
+        app.ShowViewStrategy.CloseAllWindows()
+    End Sub
+
+    Private Shared Function Editor(window As Window, name As String) As PropertyEditor
+        Return CType(window.View, DetailView).FindItem(name)
+    End Function
+    Private Shared Sub Type(window As Window, name As String, text As String)
+        CType(Editor(window, name).Control, Control).Text = text
+    End Sub
+    Private Shared Function Lookup(window As Window, name As String) As ComboBox
+        Return CType(Editor(window, name).Control, ComboBox)
+    End Function
+    Private Shared Sub Navigate(app As XafApplication, caption As String)
+        Dim navigation = Template(app.MainWindow).Navigation
+        navigation.SelectedNode = navigation.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = caption)
+    End Sub
+    Private Shared Function NewRecord(app As XafApplication) As Window
+        CType(FindAction(app.MainWindow, "New"), SimpleAction).DoExecute()
+        Return app.ShowViewStrategy.Windows.Last()
+    End Function
+    Private Shared Function Save(window As Window) As List(Of String)
+        Return RunAnswering(Sub() CType(FindAction(window, "Save"), SimpleAction).DoExecute(), Sub(form) form.Close())
+    End Function
+
+    <Fact>
+    Public Sub RecordsAreCreatedSavedWithTheirRulesListedAndDeleted()
+        Dim app = StartApp()
+        Navigate(app, "文件分类")
+        Dim window = NewRecord(app)
+        Type(window, "CategoryName", "Finance")
+        Assert.Equal("/Finance", CType(Editor(window, "NodePath").Control, Control).Text)
+        Assert.Empty(Save(window))
+        window.Close()
+        Dim categories = CType(app.MainWindow.View, ListView)
+        Assert.Equal({"/Finance"}, categories.Objects.Select(Function(o) CType(o, iFileCategory).NodePath).ToArray())
+
+        Navigate(app, "Excel 文件")
+        window = NewRecord(app)
+        Type(window, "Subject", "Budget")
+        Assert.Contains("""文件分类"" must not be empty.", Save(window).Single())
+        Dim category = Lookup(window, "Category")
+        category.DroppedDown = True
+        category.DroppedDown = False
+        category.SelectedIndex = 1
+        Assert.Empty(Save(window))
+        window.Close()
+        Dim records = CType(app.MainWindow.View, ListView)
+        Assert.Equal(1, records.Objects.Count)
+
+        app.ShowViewStrategy.ShowObject(records.Objects(0), records.ObjectSpace)
+        Dim opened = app.ShowViewStrategy.Windows.Last()
+        Assert.Equal("Budget", CType(Editor(opened, "Subject").Control, Control).Text)
+        opened.Close()
+
+        CType(records.Control, DataGridView).Rows(0).Selected = True
+        CType(FindAction(app.MainWindow, "Delete"), SimpleAction).DoExecute()
+        Assert.Empty(records.Objects)
+        app.ShowViewStrategy.CloseAllWindows()
+    End Sub
+
+    <Fact>
+    Public Sub ImageListsUseClientModeAndDetailViewControllersDisposeOnClose()
+        Dim app = StartApp()
+        Navigate(app, "图片文件")
+        Assert.Equal(CollectionSourceDataAccessMode.Client, CType(app.MainWindow.View, ListView).Model.DataAccessMode)
+        Navigate(app, "Word 文件")
+        Assert.Equal(CollectionSourceDataAccessMode.Server, CType(app.MainWindow.View, ListView).Model.DataAccessMode)
+
+        Dim window = NewRecord(app)
+        Dim controller = window.GetController(Of DetailViewDispose)()
+        Dim disposed = False
+        AddHandler controller.Disposed, Sub() disposed = True
+        Assert.False(window.GetController(Of AutoCreatableObjectController)().Active)
+        window.Close()
+        Assert.True(disposed)
+        app.ShowViewStrategy.CloseAllWindows()
+    End Sub
+End Class
