@@ -51,7 +51,7 @@ namespace DevExpress.XtraDiagram {
 			if((keys & System.Windows.Forms.Keys.Shift) != 0) result |= System.Windows.Input.ModifierKeys.Shift;
 			// Either Windows key counts. Both map to the single Windows flag, since ModifierKeys
 			// has no left/right distinction.
-			if((keys & System.Windows.Forms.Keys.LWin) != 0 || (keys & System.Windows.Forms.Keys.RWin) != 0) result |= System.Windows.Input.ModifierKeys.Windows;
+			if((keys & System.Windows.Forms.Keys.KeyCode) == System.Windows.Forms.Keys.LWin || (keys & System.Windows.Forms.Keys.KeyCode) == System.Windows.Forms.Keys.RWin) result |= System.Windows.Input.ModifierKeys.Windows;
 			return result;
 		}
 		public static System.Windows.Point ToCorePoint(System.Drawing.PointF point) {

@@ -57,11 +57,11 @@ namespace DevExpress.XtraDiagram.Bars {
                 },
                 new DiagramCommandTreeLayoutForSubordinates_LeftToRightBarButtonItem()
                 {
-                    Name = "bReLayoutPartsTreeRightToLeft",
+                    Name = "bReLayoutPartsTreeLeftToRight",
                 },
                 new DiagramCommandTreeLayoutForSubordinates_RightToLeftBarButtonItem()
                 {
-                    Name = "bReLayoutPartsTreeLeftToRight",
+                    Name = "bReLayoutPartsTreeRightToLeft",
                 },
                 new DiagramReLayoutPartsTipOverTreeHeaderBarHeaderItem()
                 {

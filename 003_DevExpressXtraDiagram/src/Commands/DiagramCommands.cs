@@ -219,8 +219,8 @@ namespace DevExpress.XtraDiagram.Commands {
 			if (uiValueBased != null) {
 				// The zoom factor is not linear, so it is mapped through the zoom helper into the
 				// integer scale the editor uses. The caption still shows the real factor as a
-				// rounded percent. For example, a factor of 1.255 shows as 126 (125.5 rounded to
-				// even gives 126; 1.245 would give 124).
+				// rounded percent. For example, 1.255 and 1.245 both show as 125: in binary they
+				// fall just below 125.5 and just above 124.5 once multiplied by 100.
 				int newValue = Diagram.Controller.ZoomHelper.LinearizeZoomFactor(Diagram.Controller.Diagram.ZoomFactor);
 				uiValueBased.Value = newValue;
 				var zoomUIState = state as DiagramCommandStatusBarZoomEditorBarEditItem.DiagramZoomCommandUIState;

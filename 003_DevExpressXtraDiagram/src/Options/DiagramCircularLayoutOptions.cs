@@ -16,7 +16,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsCircularLayoutNodesSpacing"),
 		DefaultValue(20.0f),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual float NodesSpacing { 
 			get { return nodesSpacingCore; }
@@ -45,7 +45,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsCircularLayoutOrder"),
 		DefaultValue(CircularLayoutOrder.Clockwise),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual CircularLayoutOrder Order { 
 			get { return orderCore; }
@@ -74,7 +74,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsCircularLayoutStartAngle"),
 		DefaultValue(0f),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual float StartAngle { 
 			get { return startAngleCore; }

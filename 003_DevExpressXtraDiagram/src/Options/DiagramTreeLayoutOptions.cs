@@ -16,7 +16,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsTreeLayoutHorizontalSpacing"),
 		DefaultValue(40.0f),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual float HorizontalSpacing { 
 			get { return horizontalSpacingCore; }
@@ -48,7 +48,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsTreeLayoutVerticalSpacing"),
 		DefaultValue(40.0f),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual float VerticalSpacing { 
 			get { return verticalSpacingCore; }
@@ -73,7 +73,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsTreeLayoutDirection"),
 		DefaultValue(LayoutDirection.TopToBottom),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual LayoutDirection Direction { 
 			get { return directionCore; }
@@ -102,7 +102,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsTreeLayoutAlignment"),
 		DefaultValue(Alignment.Center),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual Alignment Alignment { 
 			get { return alignmentCore; }
@@ -130,7 +130,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsTreeLayoutIsCompact"),
 		DefaultValue(true),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual bool IsCompact { 
 			get { return isCompactCore; }
@@ -158,7 +158,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsTreeLayoutSplitMode"),
 		DefaultValue(SplitToConnectedComponentsMode.Vertical),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual SplitToConnectedComponentsMode SplitMode { 
 			get { return splitModeCore; }
@@ -183,7 +183,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsTreeLayoutConnectorsRouting"),
 		DefaultValue(TreeConnectorsRouting.RightAngle),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual TreeConnectorsRouting ConnectorsRouting { 
 			get { return connectorsRoutingCore; }
@@ -208,7 +208,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsTreeLayoutBreadthAlignment"),
 		DefaultValue(Alignment.Center),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual Alignment BreadthAlignment { 
 			get { return breadthAlignmentCore; }
@@ -233,7 +233,7 @@ namespace DevExpress.XtraDiagram.Options {
 		[
 		DevExpressXtraDiagramLocalizedDescription("DiagramOptionsTreeLayoutDepthAlignment"),
 		DefaultValue(Alignment.Near),
-		Diagram.Core.DiagramCategory(Diagram.Core.DiagramCategory.Behavior),
+		Diagram.Core.DiagramCategory(DevExpress.Diagram.Core.DiagramCategory.Behavior),
 		]
 		public virtual Alignment DepthAlignment { 
 			get { return depthAlignmentCore; }
