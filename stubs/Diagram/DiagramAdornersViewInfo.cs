@@ -76,6 +76,7 @@ namespace DevExpress.XtraDiagram.Adorners {
 			get { return logicalBounds; }
 			set { var old = logicalBounds; logicalBounds = value; OnLogicalBoundsChanged(ConvertHelper.ToCoreRect(old)); OnChanged(); }
 		}
+		internal void InitLogicalBounds(RectangleF bounds) { logicalBounds = bounds; }
 		public RectangleF DisplayBounds { get { return CalcAdornerDisplayBounds(); } }
 		public bool IsTopmost { get; set; }
 		public bool IsDestroyed { get; private set; }
@@ -98,7 +99,7 @@ namespace DevExpress.XtraDiagram.Adorners {
 	public abstract class DiagramBackgroundAdornerBase : DiagramAdornerBase { protected DiagramBackgroundAdornerBase(IAdornerController controller) : base(controller) { } }
 	// An adorner over one item: its logical bounds are the item's bounds.
 	public abstract class DiagramItemAdornerBase : DiagramAreaAdornerBase {
-		protected DiagramItemAdornerBase(IDiagramItem item, IAdornerController controller) : base(controller) { Item = (DiagramItem)item; LogicalBounds = Item.Bounds; }
+		protected DiagramItemAdornerBase(IDiagramItem item, IAdornerController controller) : base(controller) { Item = (DiagramItem)item; InitLogicalBounds(Item.Bounds); }
 		public DiagramItem Item { get; private set; }
 	}
 	public class DiagramSelectionAdorner : DiagramItemAdornerBase, IDiagramSelectionSupports {
@@ -211,7 +212,7 @@ namespace DevExpress.XtraDiagram.Native {
 	}
 	// The in-place text editor: a text box with the members the editor adorner uses.
 	public class DiagramMaskBox : TextBox {
-		public DiagramMaskBox() { BorderStyle = BorderStyle.None; Multiline = true; }
+		public DiagramMaskBox() { BorderStyle = BorderStyle.None; Multiline = true; AutoSize = false; }
 		public event EventHandler EditTextChanged;
 		protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); if(EditTextChanged != null) EditTextChanged(this, e); }
 		public object EditValue { get { return Text; } set { Text = value as string ?? string.Empty; } }

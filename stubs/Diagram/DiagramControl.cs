@@ -129,13 +129,14 @@ namespace DevExpress.XtraDiagram {
 		}
 
 		// Drag and drop: a dragged diagram tool is taken over by the control; other data goes to the public events.
-		static bool HasTool(DragEventArgs e) { return e.Data != null && e.Data.GetDataPresent(typeof(DiagramTool)); }
-		internal override bool OnDragEnterInternal(DragEventArgs e) { if(!HasTool(e)) return false; e.Effect = DragDropEffects.Copy; return true; }
+		static DiagramTool GetTool(DragEventArgs e) { return e.Data == null ? null : e.Data.GetFormats().Select(f => e.Data.GetData(f) as DiagramTool).FirstOrDefault(x => x != null); }
+		internal override bool OnDragEnterInternal(DragEventArgs e) { if(GetTool(e) == null) return false; e.Effect = DragDropEffects.Copy; return true; }
 		internal override bool OnDragOverInternal(DragEventArgs e) { return OnDragEnterInternal(e); }
 		internal override bool OnDragLeaveInternal(EventArgs e) { return false; }
 		internal override bool OnDragDropInternal(DragEventArgs e) {
-			if(!HasTool(e)) return false;
-			OptionsBehavior.ActiveTool = (DiagramTool)e.Data.GetData(typeof(DiagramTool));
+			var tool = GetTool(e);
+			if(tool == null) return false;
+			OptionsBehavior.ActiveTool = tool;
 			return true;
 		}
 

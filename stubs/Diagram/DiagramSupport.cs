@@ -106,11 +106,11 @@ namespace DevExpress.XtraDiagram.Utils {
 	}
 	public static class FontUtils { public static Font CreateFont(DiagramAppearanceObject appearance, float zoomFactor) { return new Font(appearance.Font.FontFamily, appearance.Font.Size * zoomFactor, appearance.Font.Style); } }
 	public static class DiagramTextUtils {
-		public static SizeF CalcTextBoxBestSize(string text, Font font, SizeF availableSize, Graphics graphics) { return graphics.MeasureString(string.IsNullOrEmpty(text) ? " " : text, font, (int)availableSize.Width); }
+		public static SizeF CalcTextBoxBestSize(string text, Font font, SizeF availableSize, Graphics graphics) { return string.IsNullOrEmpty(text) ? SizeF.Empty : graphics.MeasureString(text, font, (int)availableSize.Width); }
 	}
 	public static class DiagramInplaceEditorHelper {
 		public static SizeF GetAvailableSize(DiagramItem item) { return item.ActualSize; }
-		public static Padding GetPadding(DiagramItem item) { return new Padding(2); }
+		public static Padding GetPadding(DiagramItem item) { return Padding.Empty; }
 		// The editor keeps the item's bounds, grown to the text where the text is larger, around the same centre.
 		public static RectangleF CalcActualDisplayBounds(DiagramItem item, RectangleF displayBounds, SizeF size) {
 			float w = Math.Max(displayBounds.Width, size.Width), h = Math.Max(displayBounds.Height, size.Height);
