@@ -303,7 +303,7 @@ namespace DevExpress.Diagram.Core.Localization {
 			{ DiagramControlStringId.Empty, "" }, { DiagramControlStringId.ShowGrid, "Grid" }, { DiagramControlStringId.ShowRulers, "Ruler" },
 			{ DiagramControlStringId.ShowPageBreaks, "Page Breaks" }, { DiagramControlStringId.DiagramCommand_FitToPage, "Fit to Page" },
 			{ DiagramControlStringId.DiagramCommand_Undo, "Undo" }, { DiagramControlStringId.DiagramCommand_SelectTool_PointerTool, "Pointer Tool" },
-			{ DiagramControlStringId.ShowGridDescription, "Show the grid." }, { DiagramControlStringId.ShowRulersDescription, "Show the rulers." },
+			{ DiagramControlStringId.ShowGridDescription, "Show the grid." }, { DiagramControlStringId.DiagramCommand_FitToPageDescription, "Zoom so the whole page fits." }, { DiagramControlStringId.ShowRulersDescription, "Show the rulers." },
 		};
 		public static string GetString(DiagramControlStringId id) { string s; return strings.TryGetValue(id, out s) ? s : id.ToString(); }
 	}

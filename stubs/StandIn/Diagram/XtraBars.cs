@@ -79,10 +79,14 @@ namespace DevExpress.XtraBars {
 		public int Maximum { get; set; }
 		// Shown as a track bar between Minimum and Maximum with the caption beside it.
 		public override ToolStripItem CreateToolStripItem() {
-			var bar = new TrackBar { Minimum = Minimum, Maximum = Maximum, TickStyle = TickStyle.None, AutoSize = false, Height = 24, Width = 160 };
-			var host = new ToolStripControlHost(bar);
+			var bar = new TrackBar { Minimum = Minimum, Maximum = Maximum, TickStyle = TickStyle.None, AutoSize = false, Height = 24, Width = 160, Dock = DockStyle.Left };
+			var label = new Label { Dock = DockStyle.Fill, TextAlign = ContentAlignment.MiddleLeft };
+			var panel = new Panel { Width = 210, Height = 24 };
+			panel.Controls.Add(label);
+			panel.Controls.Add(bar);
+			var host = new ToolStripControlHost(panel);
 			bool syncing = false;
-			Action sync = () => { syncing = true; bar.Value = Math.Max(Minimum, Math.Min(Maximum, EditValue is int ? (int)EditValue : 0)); host.Text = Caption; syncing = false; };
+			Action sync = () => { syncing = true; bar.Value = Math.Max(Minimum, Math.Min(Maximum, EditValue is int ? (int)EditValue : 0)); label.Text = Caption; syncing = false; };
 			sync();
 			Changed += (s, e) => sync();
 			bar.ValueChanged += (s, e) => { if(!syncing) EditValue = bar.Value; };
