@@ -9,7 +9,6 @@ namespace DevExpress.Utils {
 	public static class Guard {
 		public static void ArgumentNotNull(object value, string name) { if(value == null) throw new ArgumentNullException(name); }
 	}
-	public class AppearanceObject { public static Font DefaultFont => Control.DefaultFont; }
 	public enum DXLicenseType { Trial, Full }
 	public class DXLicense : License {
 		public DXLicenseType LicType => DXLicenseType.Trial;
