@@ -16,7 +16,7 @@ Public Class CustomLoadDocumentCommand
             stream.Seek(0, System.IO.SeekOrigin.Begin)
             ' Stored as OpenXml whatever format was opened.
             Me.Container.RichEditControl.SaveDocument(stream, DevExpress.XtraRichEdit.DocumentFormat.OpenXml)
-            Container.RtfValue = stream.GetBuffer
+            Container.RtfValue = stream.ToArray
             ' Writes the content into the record's field without a separate save.
             WinPropertyEditor.PropertyValue = Container.RtfValue
             stream.Close()

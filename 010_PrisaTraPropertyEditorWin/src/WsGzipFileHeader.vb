@@ -135,7 +135,7 @@ Public Class WsGzipFileHeader
             If True Then
                 Dim fileInfoDateLen1 As Byte() = New Byte(3) {}
                 fsr.Read(fileInfoDateLen1, 0, 4)
-                Dim fileInfoDateLen As Integer = (CInt(fileInfoDateLen1(0)) + (fileInfoDateLen1(1) << 0) + (fileInfoDateLen1(2) << 0) + (fileInfoDateLen1(3) << 0))
+                Dim fileInfoDateLen As Integer = (CInt(fileInfoDateLen1(0)) + (CInt(fileInfoDateLen1(1)) << 8) + (CInt(fileInfoDateLen1(2)) << 16) + (CInt(fileInfoDateLen1(3)) << 24))
                 Dim mybys As Byte() = New Byte(fileInfoDateLen - 1) {}
                 Dim len As Integer = fsr.Read(mybys, 0, mybys.Length)
                 If len <> fileInfoDateLen Then

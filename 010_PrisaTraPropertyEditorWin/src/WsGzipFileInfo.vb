@@ -113,6 +113,7 @@ Public NotInheritable Class WsGzipFileInfo
 
                    Dim GpArgs As New DeZipGetPassArgs()
                    myGetPassHandle.Invoke(GpArgs)
+                   If GpArgs.Cancel Then Return
                    CMyps = GpArgs.Password
 
                    Dim Md5 As New System.Security.Cryptography.MD5CryptoServiceProvider()

@@ -25,7 +25,7 @@ Public Class 备份数据
     End Sub
 
     Private Sub txt备份文件_目标_TextChanged(sender As Object, e As EventArgs) Handles txt备份文件_目标.TextChanged
-        If txtPassword1.Text Is Nothing OrElse txtPassword2.Text Is Nothing Then
+        If txtPassword1.Text = "" OrElse txtPassword2.Text = "" Then
             btn开始备份.Enabled = False
         Else
             btn开始备份.Enabled = True
@@ -38,10 +38,10 @@ Public Class 备份数据
             Dim zipFile As String = txt备份文件_目标.Text
             Dim password As String = txtPassword1.Text
 
-            If backupFile Is Nothing Then
+            If backupFile = "" Then
                 MessageBox.Show("请先选择备份源文件")
                 Return
-            ElseIf zipFile Is Nothing Then
+            ElseIf zipFile = "" Then
                 MessageBox.Show("请先选择备份文件名")
                 Return
             ElseIf password IsNot Nothing AndAlso Not String.Equals(txtPassword2.Text, password, StringComparison.Ordinal) Then
@@ -101,10 +101,10 @@ Public Class 备份数据
                 btn开始还原.Enabled = False
 
                 Dim h As DeZipGetPassHandle = AddressOf 解压需要密码
+                已取消 = False
                 WsGzipFileInfo.DeZipToFile(src, targ, h)
+                If Not 已取消 Then MessageBox.Show("已解压完成")
             End If
-
-            MessageBox.Show("已解压完成")
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         Finally
@@ -114,7 +114,7 @@ Public Class 备份数据
     End Sub
 
     Private Sub txtPassword1_TextChanged(sender As Object, e As EventArgs) Handles txtPassword1.TextChanged
-        If txtPassword1.Text IsNot Nothing Then
+        If txtPassword1.Text <> "" Then
             If Not txtPassword2.Visible Then
                 txtPassword2.Visible = True
                 lblPassword2.Visible = True
@@ -128,12 +128,15 @@ Public Class 备份数据
         End If
     End Sub
 
+    Private 已取消 As Boolean
+
     Private Sub 解压需要密码(e As DeZipGetPassArgs)
         Dim n As String = FrmPassword.GetPassword()
 
         If n Is Nothing Then
             ' A Nothing result from the prompt is treated as the user cancelling.
             e.Cancel = True
+            已取消 = True
         Else
             e.Password = n
         End If
