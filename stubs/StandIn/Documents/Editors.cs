@@ -1,5 +1,5 @@
-// Stand-in for DevExpress.XtraEditors (XtraUserControl, editor buttons, repository items) and
-// DevExpress.LookAndFeel, as far as the document user controls and their designer code use them.
+// Stand-in for DevExpress.XtraEditors (XtraUserControl, editor buttons, repository items), as far as
+// the document user controls and their designer code use them.
 // Repository items only keep their settings; they render nothing.
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -38,13 +38,4 @@ namespace DevExpress.XtraEditors.Repository
     }
 
     public class RepositoryItemFontEdit : RepositoryItemButtonEdit { }
-}
-
-namespace DevExpress.LookAndFeel
-{
-    public class UserLookAndFeel
-    {
-        public string SkinName { get; set; }
-        public bool UseDefaultLookAndFeel { get; set; } = true;
-    }
 }
