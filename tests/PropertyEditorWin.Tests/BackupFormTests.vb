@@ -1,7 +1,8 @@
 Imports System.Reflection
 
 ' Drives the form 备份数据 as a user does. MessageBox.Show and the password prompt are modal: a timer on
-' the UI thread answers the prompt (Nothing cancels it) and records and closes each message box.
+' the UI thread answers the prompt (Nothing cancels it) and records and closes each message box (Mono's
+' message box form keeps its text in msgbox_text).
 Public Class BackupFormTests
     Implements IDisposable
 
