@@ -9,6 +9,8 @@ namespace DevExpress.LookAndFeel {
 		public LookAndFeelStyle Style { get => style; set { style = value; StyleChanged?.Invoke(this, EventArgs.Empty); } }
 		public string ActiveSkinName { get; private set; } = "DevExpress Style";
 		public void SetSkinStyle(string skinName) { ActiveSkinName = skinName; Style = LookAndFeelStyle.Skin; }
+		public string SkinName { get => ActiveSkinName; set => SetSkinStyle(value); }
+		public bool UseDefaultLookAndFeel { get; set; } = true;
 		public event EventHandler StyleChanged;
 		public void Dispose() => StyleChanged = null;
 	}
