@@ -1,5 +1,7 @@
 Imports DevExpress.ExpressApp
 Imports DevExpress.ExpressApp.Win
+Imports System.Linq
+Imports System.Collections.Generic
 
 ''' <summary>
 ''' The file box application: the system modules, the file box data module (which requires the rest) and its
@@ -16,6 +18,7 @@ Public Class SimpleWindowsFormsApplication
         Modules.Add(New DevExpress.ExpressApp.Win.SystemModule.SystemWindowsFormsModule())
         Modules.Add(New PrisaTra.FileBox.Simple.Module.PrisaTra_FileBox_Simple_ModuleModule())
         Modules.Add(New PrisaTra.FileBox.Simple.Module.Win.PrisaTra_FileBox_Simple_Module_WinModule())
+        Modules.Add(New PrisaTra.PropertyEditor.Win.PrisaTra_PropertyEditor_WinModule())
         AddHandler WindowCreated, AddressOf OnWindowCreated
     End Sub
 
@@ -31,11 +34,37 @@ Public Class SimpleWindowsFormsApplication
         If e.Window.IsMain AndAlso _pendingFile IsNot Nothing Then OpenPendingFile()
     End Sub
 
+    ''' <summary>
+    ''' Shows the kept file in a window of the built-in viewer that LoadFileMode chooses.
+    ''' </summary>
     Private Sub OpenPendingFile()
         Dim path As String = _pendingFile
         _pendingFile = Nothing
-        LoadFileMode(path)
+        Dim viewer As Control
+        Select Case LoadFileMode(path)
+            Case Global.慧丰文件箱2017单机版64位.LoadFileMode.Excel
+                viewer = New PrisaTra.PropertyEditor.Win.FullScreenSpreadSheet()
+                viewer.Controls.OfType(Of DevExpress.XtraSpreadsheet.SpreadsheetControl)().Single().LoadDocument(path)
+            Case Global.慧丰文件箱2017单机版64位.LoadFileMode.PDF
+                viewer = New PrisaTra.PropertyEditor.Win.PDFUserControl()
+                viewer.Controls.OfType(Of DevExpress.XtraPdfViewer.PdfViewer)().Single().LoadDocument(path)
+            Case Else
+                Dim richEdit As New PrisaTra.PropertyEditor.Win.RichEditUserControl()
+                richEdit.RichEditControl.LoadDocument(path)
+                viewer = richEdit
+        End Select
+        viewer.Dock = DockStyle.Fill
+        Dim form As New Form With {.Text = IO.Path.GetFileName(path), .Size = New Size(800, 600), .StartPosition = FormStartPosition.CenterScreen}
+        form.Controls.Add(viewer)
+        form.Show()
+        Viewers.Add(form)
+        AddHandler form.FormClosed, Sub() Viewers.Remove(form)
     End Sub
+
+    ''' <summary>
+    ''' The viewer windows that are open.
+    ''' </summary>
+    Public ReadOnly Property Viewers As New List(Of Form)
 
     ''' <summary>
     ''' The built-in viewer for a file: Excel for spreadsheets, PDF for .pdf, Rtf for the rest.

@@ -58,6 +58,21 @@ Public Class MainWindowTests
         app.ShowViewStrategy.CloseAllWindows()
     End Sub
 
+    <Fact>
+    Public Sub BackupAsksThenStartsTheBackupProgramAndClosesTheProgram()
+        Dim marker = FakeProgram("备份与还原工具.exe")
+        Dim app = StartApp()
+        Dim backup = FindAction(app.MainWindow, "BackupData001")
+        Dim main = app.MainWindow.Template
+        Dim seen = RunAnswering(Sub() WindowTemplate.Execute(backup), Sub(form) form.DialogResult = DialogResult.No)
+        Assert.Contains("确认继续吗", seen.Single())
+        Assert.False(File.Exists(marker))
+        RunAnswering(Sub() WindowTemplate.Execute(backup), Sub(form) form.DialogResult = DialogResult.Yes)
+        Assert.Equal("run sub" & vbLf, WaitForFile(marker))
+        Assert.True(main.IsDisposed)
+        Application.DoEvents()
+    End Sub
+
     Private Shared Function Editor(window As Window, name As String) As PropertyEditor
         Return CType(window.View, DetailView).FindItem(name)
     End Function
