@@ -129,6 +129,10 @@ namespace DevExpress.Data.Filtering {
 		}
 	}
 
+	public class NotOperator : UnaryOperator {
+		public NotOperator(CriteriaOperator operand) : base(UnaryOperatorType.Not, operand) { }
+	}
+
 	public class GroupOperator : CriteriaOperator {
 		public GroupOperator() { Operands = new List<CriteriaOperator>(); }
 		public GroupOperator(params CriteriaOperator[] operands) : this(GroupOperatorType.And, operands) { }

@@ -56,6 +56,7 @@ namespace DevExpress.ExpressApp {
 	public interface IObjectSpaceProvider {
 		string ConnectionString { get; }
 		IObjectSpace CreateObjectSpace();
+		Xpo.EntityStore EntityStore { get; }
 		IObjectSpace CreateUpdatingObjectSpace(bool allowUpdateSchema);
 		void UpdateSchema();
 	}
@@ -63,11 +64,18 @@ namespace DevExpress.ExpressApp {
 
 namespace DevExpress.ExpressApp.Xpo {
 	public class XPObjectSpace : IObjectSpace {
+		static readonly System.Runtime.CompilerServices.ConditionalWeakTable<Session, XPObjectSpace> spaces = new System.Runtime.CompilerServices.ConditionalWeakTable<Session, XPObjectSpace>();
+		public XPObjectSpace(ITypesInfo typesInfo, XpoTypeInfoSource typeInfoSource, Func<UnitOfWork> createUnitOfWork) : this(createUnitOfWork()) { }
 		public XPObjectSpace(UnitOfWork session) {
 			Session = session;
+			spaces.Remove(session); spaces.Add(session, this);
 			session.ObjectChanged += (s, e) => ObjectChanged?.Invoke(this, new ObjectChangedEventArgs(e.Object, e.PropertyName, e.OldValue, e.NewValue));
 		}
 		public UnitOfWork Session { get; }
+		/// <summary>The object space whose session holds the object.</summary>
+		public static IObjectSpace FindObjectSpaceByObject(object obj) {
+			return obj is PersistentBase p && p.Session != null && spaces.TryGetValue(p.Session, out var space) ? space : null;
+		}
 		public ITypesInfo TypesInfo { get { return XafTypesInfo.Instance; } }
 		public T CreateObject<T>() { return (T)CreateObject(typeof(T)); }
 		public object CreateObject(Type type) { return Session.CreateObject(type); }
@@ -135,6 +143,7 @@ namespace DevExpress.ExpressApp.Xpo {
 		public XPObjectSpaceProvider(string connectionString, System.Data.IDbConnection connection) { ConnectionString = connectionString; }
 		public XPObjectSpaceProvider(string connectionString) : this(connectionString, null) { }
 		public string ConnectionString { get; }
+		public EntityStore EntityStore { get; } = new EntityStore();
 		public IObjectSpace CreateObjectSpace() { return new XPObjectSpace(new UnitOfWork(ConnectionString)); }
 		public IObjectSpace CreateUpdatingObjectSpace(bool allowUpdateSchema) {
 			if(allowUpdateSchema) UpdateSchema();

@@ -65,6 +65,7 @@ namespace DevExpress.ExpressApp.DC {
 		string FullName { get; }
 		bool IsInterface { get; }
 		bool IsAbstract { get; }
+		bool IsNullable { get; }
 		bool IsDomainComponent { get; }
 		bool IsPersistent { get; }
 		ITypeInfo Base { get; }
@@ -96,6 +97,7 @@ namespace DevExpress.ExpressApp.DC {
 		ITypeInfo MemberTypeInfo { get; }
 		ITypeInfo Owner { get; }
 		bool IsPublic { get; }
+		bool IsProperty { get; }
 		bool IsReadOnly { get; }
 		bool IsVisible { get; }
 		bool IsPersistent { get; }
@@ -268,6 +270,7 @@ namespace DevExpress.ExpressApp.DC {
 		public string FullName { get { return Type.FullName; } }
 		public bool IsInterface { get { return Type.IsInterface; } }
 		public bool IsAbstract { get { return Type.IsAbstract && !Type.IsInterface; } }
+		public bool IsNullable { get { return Nullable.GetUnderlyingType(Type) != null; } }
 		public string EntityName { get; set; }
 		/// <summary>Set on a generated class: the domain component it implements.</summary>
 		public TypeInfo DomainComponent { get; set; }
@@ -349,6 +352,7 @@ namespace DevExpress.ExpressApp.DC {
 		}
 		public ITypeInfo Owner { get { return owner; } }
 		public bool IsPublic { get { return true; } }
+		public bool IsProperty { get { return true; } }
 		public bool IsReadOnly { get { return !Property.CanWrite || Property.GetSetMethod() == null; } }
 		public bool IsVisible { get { var b = FindAttribute<BrowsableAttribute>(); return b == null || b.Browsable; } }
 		public bool IsKey { get { return FindAttribute<KeyAttribute>() != null; } }
@@ -421,6 +425,7 @@ namespace DevExpress.ExpressApp.DC {
 		public ITypeInfo MemberTypeInfo { get { return last.MemberTypeInfo; } }
 		public ITypeInfo Owner { get { return owner; } }
 		public bool IsPublic { get { return true; } }
+		public bool IsProperty { get { return true; } }
 		public bool IsReadOnly { get { return last.IsReadOnly; } }
 		public bool IsVisible { get { return last.IsVisible; } }
 		public bool IsPersistent { get { return false; } }

@@ -104,6 +104,7 @@ namespace DevExpress.Persistent.Base {
 		IEnumerable<IPermissionPolicyRole> Roles { get; }
 	}
 	public interface IPermissionPolicyTypePermissionObject {
+		IPermissionPolicyRole Role { get; }
 		Type TargetType { get; set; }
 		SecurityPermissionState? ReadState { get; set; }
 		SecurityPermissionState? WriteState { get; set; }
@@ -116,6 +117,7 @@ namespace DevExpress.Persistent.Base {
 		IPermissionPolicyMemberPermissionsObject CreateMemberPermission();
 	}
 	public interface IPermissionPolicyObjectPermissionsObject {
+		IPermissionPolicyTypePermissionObject TypePermissionObject { get; }
 		string Criteria { get; set; }
 		SecurityPermissionState? ReadState { get; set; }
 		SecurityPermissionState? WriteState { get; set; }
@@ -123,12 +125,14 @@ namespace DevExpress.Persistent.Base {
 		SecurityPermissionState? NavigateState { get; set; }
 	}
 	public interface IPermissionPolicyMemberPermissionsObject {
+		IPermissionPolicyTypePermissionObject TypePermissionObject { get; }
 		string Members { get; set; }
 		string Criteria { get; set; }
 		SecurityPermissionState? ReadState { get; set; }
 		SecurityPermissionState? WriteState { get; set; }
 	}
 	public interface IPermissionPolicyNavigationPermissionObject {
+		IPermissionPolicyRole Role { get; }
 		string ItemPath { get; set; }
 		SecurityPermissionState? NavigateState { get; set; }
 	}

@@ -108,7 +108,7 @@ namespace DevExpress.Persistent.BaseImpl.PermissionPolicy {
 		}
 	}
 
-	public class PermissionPolicyRole : BaseObject, IPermissionPolicyRole, INavigationPermissions {
+	public class PermissionPolicyRole : BaseObject, IPermissionPolicyRole, INavigationPermissions, DevExpress.ExpressApp.Security.ISecurityRole {
 		public PermissionPolicyRole(Session session) : base(session) { }
 		public string Name { get { return GetPropertyValue<string>("Name"); } set { SetPropertyValue("Name", value); } }
 		public bool IsAdministrative { get { return GetPropertyValue<bool>("IsAdministrative"); } set { SetPropertyValue("IsAdministrative", value); } }
@@ -138,6 +138,7 @@ namespace DevExpress.Persistent.BaseImpl.PermissionPolicy {
 		public PermissionPolicyTypePermissionObject(Session session) : base(session) { }
 		[Association("PermissionPolicyRole-TypePermissions")]
 		public PermissionPolicyRole Role { get { return GetPropertyValue<PermissionPolicyRole>("Role"); } set { SetPropertyValue("Role", value); } }
+		IPermissionPolicyRole IPermissionPolicyTypePermissionObject.Role { get { return Role; } }
 		public Type TargetType { get { return GetPropertyValue<Type>("TargetType"); } set { SetPropertyValue("TargetType", value); } }
 		public SecurityPermissionState? ReadState { get { return GetPropertyValue<SecurityPermissionState?>("ReadState"); } set { SetPropertyValue("ReadState", value); } }
 		public SecurityPermissionState? WriteState { get { return GetPropertyValue<SecurityPermissionState?>("WriteState"); } set { SetPropertyValue("WriteState", value); } }
@@ -166,6 +167,7 @@ namespace DevExpress.Persistent.BaseImpl.PermissionPolicy {
 		public PermissionPolicyObjectPermissionsObject(Session session) : base(session) { }
 		[Association("TypePermission-ObjectPermissions")]
 		public PermissionPolicyTypePermissionObject TypePermissionObject { get { return GetPropertyValue<PermissionPolicyTypePermissionObject>("TypePermissionObject"); } set { SetPropertyValue("TypePermissionObject", value); } }
+		IPermissionPolicyTypePermissionObject IPermissionPolicyObjectPermissionsObject.TypePermissionObject { get { return TypePermissionObject; } }
 		public string Criteria { get { return GetPropertyValue<string>("Criteria"); } set { SetPropertyValue("Criteria", value); } }
 		public SecurityPermissionState? ReadState { get { return GetPropertyValue<SecurityPermissionState?>("ReadState"); } set { SetPropertyValue("ReadState", value); } }
 		public SecurityPermissionState? WriteState { get { return GetPropertyValue<SecurityPermissionState?>("WriteState"); } set { SetPropertyValue("WriteState", value); } }
@@ -177,6 +179,7 @@ namespace DevExpress.Persistent.BaseImpl.PermissionPolicy {
 		public PermissionPolicyMemberPermissionsObject(Session session) : base(session) { }
 		[Association("TypePermission-MemberPermissions")]
 		public PermissionPolicyTypePermissionObject TypePermissionObject { get { return GetPropertyValue<PermissionPolicyTypePermissionObject>("TypePermissionObject"); } set { SetPropertyValue("TypePermissionObject", value); } }
+		IPermissionPolicyTypePermissionObject IPermissionPolicyMemberPermissionsObject.TypePermissionObject { get { return TypePermissionObject; } }
 		public string Members { get { return GetPropertyValue<string>("Members"); } set { SetPropertyValue("Members", value); } }
 		public string Criteria { get { return GetPropertyValue<string>("Criteria"); } set { SetPropertyValue("Criteria", value); } }
 		public SecurityPermissionState? ReadState { get { return GetPropertyValue<SecurityPermissionState?>("ReadState"); } set { SetPropertyValue("ReadState", value); } }
@@ -187,6 +190,7 @@ namespace DevExpress.Persistent.BaseImpl.PermissionPolicy {
 		public PermissionPolicyNavigationPermissionObject(Session session) : base(session) { }
 		[Association("PermissionPolicyRole-NavigationPermissions")]
 		public PermissionPolicyRole Role { get { return GetPropertyValue<PermissionPolicyRole>("Role"); } set { SetPropertyValue("Role", value); } }
+		IPermissionPolicyRole IPermissionPolicyNavigationPermissionObject.Role { get { return Role; } }
 		public string ItemPath { get { return GetPropertyValue<string>("ItemPath"); } set { SetPropertyValue("ItemPath", value); } }
 		public SecurityPermissionState? NavigateState { get { return GetPropertyValue<SecurityPermissionState?>("NavigateState"); } set { SetPropertyValue("NavigateState", value); } }
 	}
