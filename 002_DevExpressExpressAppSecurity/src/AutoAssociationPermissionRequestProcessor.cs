@@ -99,7 +99,7 @@ namespace DevExpress.ExpressApp.Security {
                 foreach (var member in typeInfo.Members.Where(p => p.IsAssociation)) {
                     // OR widens the filter, so each association can only add rows that its own
                     // member criteria allow.
-                    resultCriteria = resultCriteria | GetMemberCriteria(permissions, member.MemberType, member.Name);
+                    resultCriteria = resultCriteria | GetMemberCriteria(permissions, type, member.Name);
                 }
             }
             return resultCriteria;

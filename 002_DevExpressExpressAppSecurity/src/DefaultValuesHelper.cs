@@ -20,8 +20,8 @@ namespace DevExpress.ExpressApp.Security
             if(typeInfo.Type == typeof(Byte)) return (Byte)0;
             if(typeInfo.Type == typeof(Char)) return (Char)'\0';
             if(typeInfo.Type == typeof(Decimal)) return (Decimal)0;
-            if(typeInfo.Type == typeof(Double)) return (Decimal)0;
-            if(typeInfo.Type == typeof(Single)) return (Decimal)0;
+            if(typeInfo.Type == typeof(Double)) return (Double)0;
+            if(typeInfo.Type == typeof(Single)) return (Single)0;
             if(typeInfo.Type == typeof(Int32)) return (Int32)0;
             if(typeInfo.Type == typeof(Int64)) return (Int64)0;
             if(typeInfo.Type == typeof(SByte)) return (SByte)0;

@@ -87,7 +87,7 @@ namespace DevExpress.ExpressApp.Security {
 				// OrderBy is stable, so the last element is the longest-path grant, or the
 				// longest-path deny when no matching rule grants; only that path's rules are then
 				// weighed against each other.
-				NavigationOperationStatePermission navigationPermission = permissions.OrderBy(p => !p.IsGranted).LastOrDefault();
+				NavigationOperationStatePermission navigationPermission = permissions.OrderBy(p => p.IsGranted).LastOrDefault();
 				if (navigationPermission != null) {
 					IEnumerable<NavigationOperationStatePermission> samePathPermissions = permissionDictionary.GetPermissions<NavigationOperationStatePermission>().Where(p => p.ItemPath == navigationPermission.ItemPath);
 					result = ProcessConflict(samePathPermissions);

@@ -63,8 +63,8 @@ namespace DevExpress.ExpressApp.Security {
         private static IEnumerable<T> GetPermissionsIsAssignableFrom<T>(Type targetType, string operation, IEnumerable<T> permissions) where T : ITypeOperationPermission {
             IEnumerable<T> result;
             Guard.ArgumentNotNull(targetType, "targetType");
-            // Permissions without a target type never match.
-            result = permissions.Where(p => p.TargetType != null && p.TargetType.IsAssignableFrom(targetType));
+            // Permissions of another operation, or without a target type, never match.
+            result = permissions.Where(p => p.TargetType != null && p.Operation == operation && p.TargetType.IsAssignableFrom(targetType));
             // When nothing matches the exact type, the search walks up the base types, but only
             // while each base type is secured. It stops at the first level that has matches, so
             // permissions on a closer type hide those on its ancestors.
@@ -606,7 +606,7 @@ namespace DevExpress.ExpressApp.Security {
                 // applies, the policy fills the gap, and the flag records that the decision came
                 // from the policy.
                 isTypeGranted = IsOperationAllowByPolicy(permissions.OfType<PermissionPolicy>().FirstOrDefault(), operation);
-                result.IsTypeGrantedByPolicy = isTypeGranted.Value;
+                result.IsTypeGrantedByPolicy = true;
             }
             result.IsTypeGranted = isTypeGranted.Value;           
             result.ObjectPermissions = GetPermissionsIsAssignableFrom(targetType, operation, permissions.OfType<IObjectStatePermission>());

@@ -108,7 +108,7 @@ namespace DevExpress.ExpressApp.Security {
 			Dictionary<string, Dictionary<string, bool>> roleMemberDictionary = new Dictionary<string, Dictionary<string, bool>>();
 			foreach(MemberOperationStatePermission memberPermission in memberPermissions) {
 				Dictionary<string, bool> currentMemberDictionary;
-				if(!roleMemberDictionary.TryGetValue(memberPermission.RoleName, out currentMemberDictionary)) {
+				if(!roleMemberDictionary.TryGetValue(memberPermission.RoleName.Trim(), out currentMemberDictionary)) {
 					currentMemberDictionary = new Dictionary<string, bool>();
 					roleMemberDictionary.Add(memberPermission.RoleName.Trim(), currentMemberDictionary);
 				}
@@ -150,7 +150,7 @@ namespace DevExpress.ExpressApp.Security {
 			Dictionary<string, Dictionary<string, bool>> roleMemberCriteriaDictionary = new Dictionary<string, Dictionary<string, bool>>();
 			foreach(MemberCriteriaOperationStatePermission memberPermission in memberPermissions) {
 				Dictionary<string, bool> currentMemberCriteriaDictionary;
-				if(!roleMemberCriteriaDictionary.TryGetValue(memberPermission.RoleName, out currentMemberCriteriaDictionary)) {
+				if(!roleMemberCriteriaDictionary.TryGetValue(memberPermission.RoleName.Trim(), out currentMemberCriteriaDictionary)) {
 					currentMemberCriteriaDictionary = new Dictionary<string, bool>();
 					roleMemberCriteriaDictionary.Add(memberPermission.RoleName.Trim(), currentMemberCriteriaDictionary);
 				}
@@ -978,7 +978,7 @@ namespace DevExpress.ExpressApp.Security {
 				// An allowed Delete still needs Write on the back-reference of every non-null
 				// reference association.
 				if(result == SecurityPermissionStateResult.Allow && operation == SecurityOperations.Delete) {
-					result = GetIsDeleteGranted(targetObject, targetType, expressionEvaluator);
+					result = GetIsDeleteGranted(targetObject, targetType, expressionEvaluator, permissionDictionary);
 				}
 			}
 			if(AssociationPermissionsMode != AssociationPermissionsMode.None) {
