@@ -347,9 +347,8 @@ namespace DevExpress.ExpressApp.DC {
 			get { return FindAttribute<XafDisplayNameAttribute>()?.DisplayName ?? FindAttribute<System.ComponentModel.DisplayNameAttribute>()?.DisplayName ?? Name; }
 		}
 		public Type MemberType { get { return Property.PropertyType; } }
-		public ITypeInfo MemberTypeInfo {
-			get { return MemberType.IsPrimitive || MemberType == typeof(string) || MemberType.IsValueType || MemberType == typeof(byte[]) ? null : owner.TypesInfo.FindTypeInfo(MemberType); }
-		}
+		/// <summary>The type info of the member's type, for simple types too (a string's is not persistent).</summary>
+		public ITypeInfo MemberTypeInfo { get { return owner.TypesInfo.FindTypeInfo(MemberType); } }
 		public ITypeInfo Owner { get { return owner; } }
 		public bool IsPublic { get { return true; } }
 		public bool IsProperty { get { return true; } }
