@@ -220,11 +220,14 @@ public class MatrixAndModelTests {
 		frame.SetView(List(os, typeof(Box)));
 		Assert.True(link.Active);
 
+		var strategy = new DevExpress.ExpressApp.Win.ShowInMultipleWindowsStrategy(app);
+		app.ShowViewStrategy = strategy;
 		var process = new ListViewProcessCurrentObjectController();
 		var matrix = new Frame(app, new Controller[] { process, new ListViewProcessMatrixTypePermissionObjectController() });
 		matrix.SetView(List(os, typeof(TypePermissionMatrixItem)));
 		process.ProcessSelectedItem(new TypePermissionMatrixItem(typeof(Box), null));
-		var shown = (DetailView)app.ShowViewStrategy.LastWindow.View;
+		var shown = (DetailView)strategy.Windows.Last().View;
+		strategy.CloseAllWindows();
 		Assert.Equal(typeof(Box), ((SecuritySystemTypePermissionObject)shown.CurrentObject).TargetType);
 		Assert.Equal(ViewEditMode.View, shown.ViewEditMode);
 		Assert.IsType<SecuritySystemTypePermissionObject>(app.CreateDetailView(os, new TypePermissionMatrixItem(typeof(Item), null), true).CurrentObject);
@@ -234,12 +237,11 @@ public class MatrixAndModelTests {
 
 	[Fact]
 	public void ComplexSecurityAddsRolesAndUsersToTheDefaultNavigationGroupOnce() {
-		var root = new ModelNode();
-		root.Views.Add(new ModelView("Role_ListView", typeof(PermissionPolicyRole), "Roles"));
-		root.Views.Add(new ModelView("User_ListView", typeof(PermissionPolicyUser), "Users"));
-		root.NavigationItems.AddNode<IModelNavigationItem>("Default");
-		var items = ((ModelNode)root.NavigationItems)["Items"];
-		var defaultGroup = (IModelNavigationItem)items["Default"];
+		var items = new ModelNode("Items");
+		items.Views.Add(new ModelView("Role_ListView", typeof(PermissionPolicyRole), "Roles"));
+		items.Views.Add(new ModelView("User_ListView", typeof(PermissionPolicyUser), "Users"));
+		var defaultGroup = new ModelNavigationItem("Default", "Default", "Application/NavigationItems/Items/Default", null);
+		items.Add(defaultGroup);
 		SecuritySystem.SetInstance(null);
 		new NavigationItemComplexSecurityUpdater().UpdateNode(items);
 		Assert.Empty(defaultGroup.Items);
@@ -247,7 +249,7 @@ public class MatrixAndModelTests {
 		new NavigationItemComplexSecurityUpdater().UpdateNode(items);
 		new NavigationItemComplexSecurityUpdater().UpdateNode(items);
 		Assert.Equal(new[] { "Role_ListView:Roles", "User_ListView:Users" }, defaultGroup.Items.Select(i => i.Id + ":" + i.Caption));
-		Assert.Equal("Application/NavigationItems/Items/Default/Items/User_ListView", defaultGroup.Items["User_ListView"].ItemPath);
+		Assert.Equal("Application/NavigationItems/Items/Default/Items/User_ListView", defaultGroup.Items["User_ListView"].Path);
 		Assert.All(defaultGroup.Items, i => Assert.Equal(-1, i.Index));
 	}
 }

@@ -40,11 +40,18 @@ namespace DevExpress.ExpressApp.Model {
 	}
 	public interface IModelNavigationItem {
 		string Id { get; }
-		string Caption { get; }
+		string Caption { get; set; }
 		/// <summary>Application/NavigationItems/Items/Group/Items/Item.</summary>
 		string Path { get; }
 		Type ObjectType { get; }
-		IList<IModelNavigationItem> Items { get; }
+		ModelNavigationItems Items { get; }
+		/// <summary>The view the item opens, when it was given one (its Id and ObjectType then follow the view).</summary>
+		IModelView View { get; set; }
+		string ImageName { get; set; }
+		int? Index { get; set; }
+	}
+	public class ModelNavigationItems : List<IModelNavigationItem> {
+		public IModelNavigationItem this[string id] { get { return this.FirstOrDefault(i => i.Id == id); } }
 	}
 	public interface IModelApplication {
 		string Title { get; set; }
@@ -74,12 +81,20 @@ namespace DevExpress.ExpressApp.Model {
 		public int RowCount { get; }
 	}
 	public class ModelNavigationItem : IModelNavigationItem {
-		public ModelNavigationItem(string id, string caption, string path, Type objectType) { Id = id; Caption = caption; Path = path; ObjectType = objectType; }
-		public string Id { get; }
-		public string Caption { get; }
-		public string Path { get; }
-		public Type ObjectType { get; }
-		public IList<IModelNavigationItem> Items { get; } = new List<IModelNavigationItem>();
+		readonly string id, path;
+		readonly Type objectType;
+		readonly IModelNavigationItem parent;
+		public ModelNavigationItem(string id, string caption, string path, Type objectType) { this.id = id; Caption = caption; this.path = path; this.objectType = objectType; }
+		/// <summary>An item added to the parent's Items.</summary>
+		public ModelNavigationItem(IModelNavigationItem parent) { this.parent = parent; }
+		public string Id { get { return id ?? View?.Id; } }
+		public string Caption { get; set; }
+		public string Path { get { return path ?? parent.Path + "/Items/" + Id; } }
+		public Type ObjectType { get { return objectType ?? (View as IModelObjectView)?.ObjectType; } }
+		public ModelNavigationItems Items { get; } = new ModelNavigationItems();
+		public IModelView View { get; set; }
+		public string ImageName { get; set; }
+		public int? Index { get; set; }
 	}
 
 	/// <summary>The model of an application: its options, a list and a detail view per persistent type, and a

@@ -142,7 +142,7 @@ namespace DevExpress.ExpressApp.Security {
 
 namespace DevExpress.Persistent.Base {
 	/// <summary>Writes the application's log (eXpressAppFramework.log) under LocalUserAppDataPath.</summary>
-	public static class Tracing {
+	public partial class Tracing {
 		public static string LocalUserAppDataPath { get; set; }
 		public static string LogFileName { get; private set; }
 		public static void Initialize() {

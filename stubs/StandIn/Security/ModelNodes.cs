@@ -1,6 +1,7 @@
-// Stand-in for the node tree of the application model (DevExpress.ExpressApp.Model, .Model.Core,
-// .Model.NodeGenerators) as the security part uses it: navigation items, localization groups, node updaters;
-// and EnumDescriptor's default captions (DevExpress.ExpressApp.Utils).
+// Stand-in for the node tree of the application model (DevExpress.ExpressApp.Model.Core, .NodeGenerators) as the
+// security part's node updaters use it: a node with child nodes found by id (model nodes or navigation items),
+// localization groups and items, the views by id; adding a navigation item to a navigation item; and
+// EnumDescriptor's default captions (DevExpress.ExpressApp.Utils).
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -8,38 +9,22 @@ using System.Text.RegularExpressions;
 using DevExpress.ExpressApp.Model.Core;
 
 namespace DevExpress.ExpressApp.Model {
-	public interface IModelNode {
-		string Id { get; }
-		IModelApplication Application { get; }
-		T AddNode<T>(string id = null) where T : class, IModelNode;
+	public interface IModelLocalizationGroup {
+		T AddNode<T>(string id) where T : class;
 	}
-	/// <summary>The root: views by id and the navigation tree (Application/NavigationItems/Items/...).</summary>
-	public interface IModelApplication : IModelNode {
-		ModelViews Views { get; }
-		IModelNavigationItem NavigationItems { get; }
-	}
-	/// <summary>A navigation item; its child items are under Items.</summary>
-	public interface IModelNavigationItem : IModelNode {
-		ModelNodes<IModelNavigationItem> Items { get; }
-		IModelView View { get; set; }
-		string Caption { get; set; }
-		string ImageName { get; set; }
-		int? Index { get; set; }
-		string ItemPath { get; }
-	}
-	public interface IModelLocalizationGroup : IModelNode { }
-	public interface IModelLocalizationItem : IModelNode {
+	public interface IModelLocalizationItem {
 		string Value { get; set; }
 	}
 	public class ModelViews : List<IModelView> {
 		public IModelView this[string id] { get { return this.FirstOrDefault(v => v.Id == id); } }
 	}
-	public class ModelNodes<T> : IEnumerable<T> where T : class {
-		readonly ModelNode owner;
-		internal ModelNodes(ModelNode owner) { this.owner = owner; }
-		public T this[string id] { get { return owner[id] as T; } }
-		public IEnumerator<T> GetEnumerator() { return owner.Nodes.OfType<T>().GetEnumerator(); }
-		System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator() { return GetEnumerator(); }
+	public static class ModelNavigationItemExtensions {
+		/// <summary>Adds a navigation item to the item's Items; give it a View (or it has no id).</summary>
+		public static T AddNode<T>(this IModelNavigationItem item) where T : class, IModelNavigationItem {
+			var node = new ModelNavigationItem(item);
+			item.Items.Add(node);
+			return node as T;
+		}
 	}
 }
 
@@ -47,41 +32,27 @@ namespace DevExpress.ExpressApp.Model.Core {
 	public interface IModelNavigationItemPath {
 		string ItemPath { get; }
 	}
-	/// <summary>One node of the model tree; it plays whichever node interface it was added as.</summary>
-	public class ModelNode : IModelApplication, IModelNavigationItem, IModelNavigationItemPath, IModelLocalizationGroup, IModelLocalizationItem {
-		readonly List<ModelNode> nodes = new List<ModelNode>();
-		string id;
-		ModelNode items;
-		public ModelNode(string id = "Application") { this.id = id; }
+	/// <summary>A node of the model tree: child nodes by id (model nodes, or navigation items added with Add), the
+	/// root's views (Application.Views).</summary>
+	public class ModelNode : IModelLocalizationGroup, IModelLocalizationItem, IModelNavigationItemPath {
+		readonly List<object> nodes = new List<object>();
+		public ModelNode(string id) { Id = id; }
+		public string Id { get; }
 		public ModelNode Parent { get; private set; }
-		public string Id { get { return id ?? View?.Id; } }
-		public IEnumerable<ModelNode> Nodes { get { return nodes; } }
-		public ModelNode this[string id] { get { return nodes.FirstOrDefault(n => n.Id == id); } }
-		/// <summary>The ids from the root down, e.g. Application/NavigationItems/Items/Default/Items/MyDetails.</summary>
+		public ModelNode Application { get { return Parent == null ? this : Parent.Application; } }
+		public ModelViews Views { get; } = new ModelViews();
+		public IEnumerable<object> Nodes { get { return nodes; } }
+		public object this[string id] { get { return nodes.FirstOrDefault(n => (n as ModelNode)?.Id == id || (n as IModelNavigationItem)?.Id == id); } }
+		/// <summary>The ids from the root down.</summary>
 		public string Path { get { return Parent == null ? Id : Parent.Path + "/" + Id; } }
-		public IModelApplication Application { get { return Parent == null ? this : Parent.Application; } }
-		/// <summary>Adds a child node; a navigation item added to a navigation item goes into its Items.</summary>
-		public T AddNode<T>(string id = null) where T : class, IModelNode {
-			var target = typeof(T) == typeof(IModelNavigationItem) && Parent != null && Parent.Id == "Items" || typeof(T) == typeof(IModelNavigationItem) && Id == "NavigationItems" ? ItemsNode : this;
-			var node = new ModelNode(id) { Parent = target };
-			target.nodes.Add(node);
+		public string ItemPath { get { return Path; } }
+		public string Value { get; set; }
+		public T AddNode<T>(string id) where T : class {
+			var node = new ModelNode(id) { Parent = this };
+			nodes.Add(node);
 			return node as T;
 		}
-		ModelNode ItemsNode {
-			get {
-				if(items == null) { items = this["Items"] ?? new ModelNode("Items") { Parent = this }; if(!nodes.Contains(items)) nodes.Add(items); }
-				return items;
-			}
-		}
-		public ModelViews Views { get; } = new ModelViews();
-		public IModelNavigationItem NavigationItems { get { return this["NavigationItems"] ?? AddNode<IModelLocalizationGroup>("NavigationItems") as ModelNode; } }
-		public ModelNodes<IModelNavigationItem> Items { get { return new ModelNodes<IModelNavigationItem>(ItemsNode); } }
-		public IModelView View { get; set; }
-		public string Caption { get; set; }
-		public string ImageName { get; set; }
-		public int? Index { get; set; }
-		public string Value { get; set; }
-		public string ItemPath { get { return Path; } }
+		public void Add(object node) { nodes.Add(node); }
 		public override string ToString() { return Path; }
 	}
 	/// <summary>Changes the nodes a generator of type T made.</summary>

@@ -1,9 +1,7 @@
 // Stand-in for the security contracts of the application framework core (DevExpress.ExpressApp, .Security) that
 // the host and the security part (002) share: the strategy a host logs on through, permission requests, the
-// current-user access point, data-view records; and DevExpress.Persistent.Base.Tracing.
+// current-user access point, data-view records; and the instance side of DevExpress.Persistent.Base.Tracing.
 using System;
-using System.Diagnostics;
-using System.IO;
 
 namespace DevExpress.ExpressApp.Security {
 	public interface ISecurityRole {
@@ -76,19 +74,11 @@ namespace DevExpress.ExpressApp {
 }
 
 namespace DevExpress.Persistent.Base {
-	/// <summary>The framework's log: written through System.Diagnostics.Trace, to a file once Initialize has run.</summary>
-	public class Tracing {
-		public static string LocalUserAppDataPath { get; set; }
+	/// <summary>The log's instance side that the security part writes warnings and verbose text through.</summary>
+	public partial class Tracing {
 		public static Tracing Tracer { get; } = new Tracing();
-		public static void Initialize() {
-			if(string.IsNullOrEmpty(LocalUserAppDataPath)) return;
-			Directory.CreateDirectory(LocalUserAppDataPath);
-			Trace.Listeners.Add(new TextWriterTraceListener(Path.Combine(LocalUserAppDataPath, "eXpressAppFramework.log")));
-			Trace.AutoFlush = true;
-		}
-		public void LogText(string text) { Trace.WriteLine(text); }
-		public void LogVerboseText(string text) { Trace.WriteLine(text); }
-		public void LogWarning(string format, params object[] args) { Trace.TraceWarning(format, args); }
+		public void LogVerboseText(string text) { LogText(text); }
+		public void LogWarning(string format, params object[] args) { LogText(string.Format(format, args)); }
 		public static string FormatExceptionReportDefault(Exception exception) { return exception.ToString(); }
 	}
 }

@@ -4,7 +4,6 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
-using DevExpress.ExpressApp.Model;
 
 namespace DevExpress.ExpressApp {
 	public class DetailViewCreatingEventArgs : EventArgs {
@@ -35,27 +34,17 @@ namespace DevExpress.ExpressApp {
 		public Frame SourceFrame { get; }
 		public Actions.ActionBase SourceAction { get; }
 	}
-	/// <summary>Shows a view in a new window frame with the given controllers; a host overrides it to show it on screen.</summary>
-	public class ShowViewStrategyBase {
-		public ShowViewStrategyBase(XafApplication application) { Application = application; }
-		public XafApplication Application { get; }
-		public Window LastWindow { get; private set; }
-		public virtual void ShowView(ShowViewParameters parameters, ShowViewSource source) {
-			LastWindow = new Window(Application, false, parameters.Controllers);
-			LastWindow.SetView(parameters.CreatedView);
-		}
+	public static class ShowViewStrategyExtensions {
+		/// <summary>Shows the created view in a window of its own.</summary>
+		public static Window ShowView(this ShowViewStrategyBase strategy, ShowViewParameters parameters, ShowViewSource source) { return strategy.ShowView(parameters.CreatedView); }
 	}
 	public abstract partial class XafApplication {
-		ShowViewStrategyBase showViewStrategy;
-		public ShowViewStrategyBase ShowViewStrategy { get { return showViewStrategy ?? (showViewStrategy = new ShowViewStrategyBase(this)); } set { showViewStrategy = value; } }
 		public event EventHandler<DetailViewCreatingEventArgs> DetailViewCreating;
-		/// <summary>A detail view of the object; a DetailViewCreating handler may supply another one.</summary>
+		/// <summary>A detail view of the object, as CreateDetailView(objectSpace, obj) makes it unless a DetailViewCreating handler supplies another.</summary>
 		public DetailView CreateDetailView(IObjectSpace objectSpace, object obj, bool isRoot) {
 			var args = new DetailViewCreatingEventArgs(objectSpace, obj, isRoot);
 			DetailViewCreating?.Invoke(this, args);
-			if(args.View != null) return args.View;
-			var info = TypesInfo.FindTypeInfo(obj.GetType());
-			return new DetailView(objectSpace, new ModelView(info.Name + "_DetailView", info.Type, info.Name), info, obj);
+			return args.View ?? CreateDetailView(objectSpace, obj);
 		}
 		public T CreateController<T>() where T : Controller, new() { return new T(); }
 	}
@@ -76,8 +65,7 @@ namespace DevExpress.ExpressApp.SystemModule {
 		public void ProcessSelectedItem(object currentObject) {
 			var args = new CustomProcessListViewSelectedItemEventArgs(new ProcessSelectedItemArgs(currentObject));
 			CustomProcessSelectedItem?.Invoke(this, args);
-			if(!args.Handled)
-				Application.ShowViewStrategy.ShowView(new ShowViewParameters(Application.CreateDetailView(View.ObjectSpace, currentObject, true)), new ShowViewSource(Frame, null));
+			if(!args.Handled) Application.ShowViewStrategy.ShowObject(currentObject, View.ObjectSpace);
 		}
 	}
 	/// <summary>Offers to link and unlink objects of a nested list view.</summary>
