@@ -107,6 +107,11 @@ namespace DevExpress.ExpressApp.Security {
 				default: return ((IPermissionRequestProcessor)processor).IsGranted(permissionRequest);
 			}
 		}
+		/// <summary>For a host's XafApplication.IsGranted(type, obj, memberName, operation): the operation "EditModel" asks
+		/// the model permission, the others the type, object or member permission.</summary>
+		public bool IsGranted(Type type, object obj, string memberName, string operation) {
+			return IsGranted(operation == "EditModel" ? (IPermissionRequest)new ModelOperationPermissionRequest() : new PermissionRequest(null, type, operation, obj, memberName));
+		}
 		/// <summary>Criteria texts that the objects of the type the user may read fit (all of them); none for an administrator.</summary>
 		public IList<string> GetObjectCriteria(Type type) { return IsAdministrator || processor == null ? new string[0] : processor.GetObjectCriteria(type); }
 		public IList<string> GetMemberCriteria(Type type, string memberName) { return IsAdministrator || processor == null ? new string[0] : processor.GetMemberCriteria(type, memberName); }
