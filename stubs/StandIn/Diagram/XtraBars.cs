@@ -23,6 +23,7 @@ namespace DevExpress.XtraBars {
 	public delegate void ItemClickEventHandler(object sender, ItemClickEventArgs e);
 	public class BarItem : Component {
 		public BarItem() { ImageOptions = new BarItemImageOptions(); Enabled = true; Visible = true; }
+		public int Id { get; set; }
 		public string Name { get; set; }
 		public string Caption { get; set; }
 		public string Hint { get; set; }
@@ -70,11 +71,14 @@ namespace DevExpress.XtraBars {
 		public List<BarItem> ItemLinks { get { return links; } }
 		readonly List<BarItem> links = new List<BarItem>();
 		public void AddItems(BarItem[] items) { links.Clear(); links.AddRange(items); }
+		public List<LinkPersistInfo> LinksPersistInfo { get; } = new List<LinkPersistInfo>();
 	}
 	public class BarEditItem : BarItem {
 		object editValue;
 		public object EditValue { get { return editValue; } set { if(Equals(editValue, value)) return; editValue = value; OnEditValueChanged(); RaiseChanged(); } }
 		protected virtual void OnEditValueChanged() { }
+		public XtraEditors.Repository.RepositoryItem Edit { get; set; }
+		public int EditWidth { get; set; }
 		public int Minimum { get; set; }
 		public int Maximum { get; set; }
 		// Shown as a track bar between Minimum and Maximum with the caption beside it.
@@ -93,8 +97,12 @@ namespace DevExpress.XtraBars {
 			return host;
 		}
 	}
-	// A row of bar items shown as a tool strip.
+	// A row of bar items shown as a tool strip; a bar manager's bar lists its items' links.
 	public class Bar : ToolStrip {
+		public int DockCol { get; set; }
+		public int DockRow { get; set; }
+		public BarDockStyle DockStyle { get; set; }
+		public List<LinkPersistInfo> LinksPersistInfo { get; } = new List<LinkPersistInfo>();
 		public void AddItem(BarItem item) {
 			var sub = item as BarSubItem;
 			if(sub == null) { Items.Add(item.CreateToolStripItem()); return; }
