@@ -1,11 +1,14 @@
 Imports DevExpress.ExpressApp
+Imports DevExpress.ExpressApp.Security
 Imports DevExpress.ExpressApp.Win
+Imports DevExpress.Persistent.BaseImpl.PermissionPolicy
 Imports System.Linq
 Imports System.Collections.Generic
 
 ''' <summary>
-''' The file box application: the system modules, the file box data module (which requires the rest) and its
-''' Windows module. A file handed to LoadFile opens once the main window is up.
+''' The file box application: the system and security modules, the file box data module (which requires the rest),
+''' its Windows module and the document editors. Users log on with user name and password. A file handed to
+''' LoadFile opens once the main window is up.
 ''' </summary>
 Public Class SimpleWindowsFormsApplication
     Inherits WinApplication
@@ -16,9 +19,12 @@ Public Class SimpleWindowsFormsApplication
         ApplicationName = "慧丰文件箱2017单机版"
         Modules.Add(New DevExpress.ExpressApp.SystemModule.SystemModule())
         Modules.Add(New DevExpress.ExpressApp.Win.SystemModule.SystemWindowsFormsModule())
+        Modules.Add(New SecurityModule())
         Modules.Add(New PrisaTra.FileBox.Simple.Module.PrisaTra_FileBox_Simple_ModuleModule())
         Modules.Add(New PrisaTra.FileBox.Simple.Module.Win.PrisaTra_FileBox_Simple_Module_WinModule())
         Modules.Add(New PrisaTra.PropertyEditor.Win.PrisaTra_PropertyEditor_WinModule())
+        Security = New SecurityStrategyComplex(GetType(PermissionPolicyUser), GetType(PermissionPolicyRole),
+                                               New AuthenticationStandard(GetType(PermissionPolicyUser), GetType(AuthenticationStandardLogonParameters)))
         AddHandler WindowCreated, AddressOf OnWindowCreated
     End Sub
 

@@ -19,7 +19,8 @@ Public Class MainWindowTests
     Public Sub TheMainWindowNavigatesTheFileBoxAndHidesModelEditorAndSkins()
         Dim app = StartApp()
         Dim navigation = Template(app.MainWindow).Navigation
-        Assert.Equal({"文件管理"}, navigation.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+        Assert.Equal({"文件管理", "Default"}, navigation.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
+        Assert.Equal({"My Details", "Roles", "Users"}, navigation.Nodes(1).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
         Assert.Equal({"Excel 文件", "PPT 文件", "Pdf 文件", "Word 文件", "图片文件", "文件分类", "通用文件"},
                      navigation.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray())
         Assert.IsType(Of ListView)(app.MainWindow.View)

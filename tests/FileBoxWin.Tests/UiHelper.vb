@@ -5,13 +5,21 @@ Imports DevExpress.Xpo.DB
 Imports 慧丰文件箱2017单机版64位
 
 Public Module UiHelper
-    ''' <summary>The file box application on a fresh database, with its main window open.</summary>
-    Public Function StartApp() As SimpleWindowsFormsApplication
+    ''' <summary>The file box application set up on a fresh database.</summary>
+    Public Function NewApp() As SimpleWindowsFormsApplication
         Dim app As New SimpleWindowsFormsApplication()
         app.ConnectionString = SQLiteConnectionProvider.GetConnectionString(Path.Combine(Path.GetTempPath(), "filebox-win-" & Guid.NewGuid().ToString("N") & ".db"))
         app.DatabaseUpdateMode = DatabaseUpdateMode.UpdateDatabaseAlways
         app.Setup()
         app.CheckCompatibility()
+        Return app
+    End Function
+
+    ''' <summary>The application with the user logged on (empty password) and the main window open.</summary>
+    Public Function StartApp(Optional userName As String = "Admin") As SimpleWindowsFormsApplication
+        Dim app = NewApp()
+        CType(app.Security.LogonParameters, DevExpress.ExpressApp.Security.AuthenticationStandardLogonParameters).UserName = userName
+        app.Logon()
         app.ShowViewStrategy = app.CreateDefaultShowViewStrategy()
         app.ShowViewStrategy.ShowStartupWindow()
         Return app

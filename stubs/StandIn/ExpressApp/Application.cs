@@ -32,6 +32,8 @@ namespace DevExpress.ExpressApp {
 				XafTypesInfo.Instance.FindTypeInfo(type);
 		}
 		public virtual void CustomizeTypesInfo(ITypesInfo typesInfo) { }
+		/// <summary>Changes the navigation (the groups under items) once the user is logged on.</summary>
+		public virtual void UpdateNavigation(Model.Core.ModelNode items) { }
 		public virtual IEnumerable<ModuleUpdater> GetModuleUpdaters(IObjectSpace objectSpace, Version versionFromDB) { return new ModuleUpdater[0]; }
 		/// <summary>The public controllers of the module's assembly, and those it adds.</summary>
 		public virtual IEnumerable<Type> GetControllerTypes() {

@@ -22,6 +22,8 @@ namespace DevExpress.ExpressApp {
 			foreach(var item in Items) item.View = this;
 		}
 		public new IModelDetailView Model { get { return (IModelDetailView)base.Model; } }
+		/// <summary>The application that shows this view; it answers permission questions.</summary>
+		public XafApplication Application { get; internal set; }
 		public IList<ViewItem> Items { get; }
 		public IEnumerable<T> GetItems<T>() where T : ViewItem { return Items.OfType<T>(); }
 		public PropertyEditor FindItem(string id) { return Items.OfType<PropertyEditor>().FirstOrDefault(i => i.Id == id); }
@@ -35,8 +37,12 @@ namespace DevExpress.ExpressApp {
 			table.ColumnStyles.Add(new ColumnStyle(SizeType.AutoSize));
 			table.ColumnStyles.Add(new ColumnStyle(SizeType.Percent, 100));
 			foreach(var editor in GetItems<PropertyEditor>()) {
+				var type = ObjectTypeInfo.Type;
+				if(Application != null && !Application.IsGranted(type, currentObject, editor.PropertyName, Security.SecurityOperations.Read)) continue;
 				editor.CreateControl();
 				editor.AllowEdit.SetItemValue("ViewEditMode", ViewEditMode == ViewEditMode.Edit);
+				editor.AllowEdit.SetItemValue("Security", Application == null || Application.IsGranted(type, currentObject, editor.PropertyName, Security.SecurityOperations.Write));
+				if(!editor.AllowEdit && editor.Control is Control c) c.Enabled = false;
 				var control = editor.Control as Control;
 				if(control == null) continue;
 				control.Dock = DockStyle.Fill;

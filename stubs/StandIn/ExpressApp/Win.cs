@@ -73,13 +73,35 @@ namespace DevExpress.ExpressApp {
 		}
 		public DetailView CreateDetailView(IObjectSpace objectSpace, object obj) {
 			var info = GetObjectTypeInfo(obj);
-			return new DetailView(objectSpace, Model.GetDetailView(info.Type), info, obj);
+			return new DetailView(objectSpace, Model.GetDetailView(info.Type), info, obj) { Application = this };
 		}
 
-		/// <summary>Whether the logged-on user may do the operation on the type, object or member; all is granted without security.</summary>
-		public virtual bool IsGranted(Type type, object obj, string memberName, string operation) { return true; }
+		/// <summary>The security the user logs on through; none grants everything.</summary>
+		public Security.ISecurityStrategyBase Security { get; set; }
+		/// <summary>Whether the logged-on user may do the operation on the type (a domain component for its generated
+		/// class), object or member; "EditModel" asks for the model. All is granted without security.</summary>
+		public virtual bool IsGranted(Type type, object obj, string memberName, string operation) {
+			if(Security == null) return true;
+			if(type != null) type = ((TypeInfo)TypesInfo.FindTypeInfo(type)).DomainComponent?.Type ?? type;
+			return Security.IsGranted(operation == "EditModel" ? (Security.IPermissionRequest)new Security.ModelOperationPermissionRequest()
+				: new Security.PermissionRequest(null, type, operation, obj, memberName));
+		}
 		/// <summary>Whether the logged-on user may see the navigation item.</summary>
-		public virtual bool IsNavigationGranted(string itemPath) { return true; }
+		public virtual bool IsNavigationGranted(string itemPath) { return Security == null || Security.IsGranted(new Security.NavigationPermissionRequest(itemPath)); }
+		/// <summary>Logs the logon parameters' user on (throws with a message when refused), then adds the navigation
+		/// that security brings: the user's own details (Default/MyDetails) and what the modules add.</summary>
+		public void Logon() {
+			if(Security == null) return;
+			Security.Logon(CreateObjectSpace());
+			var items = new Model.Core.ModelNode("Items");
+			var groups = Model.NavigationItems;
+			var defaultGroup = groups.FirstOrDefault(g => g.Id == "Default");
+			if(defaultGroup == null) groups.Add(defaultGroup = new ModelNavigationItem("Default", "Default", "Application/NavigationItems/Items/Default", null));
+			if(defaultGroup.Items["MyDetails"] == null)
+				defaultGroup.Items.Insert(0, new ModelNavigationItem("MyDetails", "My Details", defaultGroup.Path + "/Items/MyDetails", Security.User.GetType()));
+			foreach(var group in groups) items.Add(group);
+			foreach(var module in Modules) module.UpdateNavigation(items);
+		}
 	}
 }
 
@@ -103,7 +125,12 @@ namespace DevExpress.ExpressApp {
 			var window = Application.CreateWindow(isMain);
 			var template = new WindowTemplate(window);
 			window.Template = template;
-			window.ViewChanged += (s, e) => { if(window.View is ListView list) list.ProcessSelectedItem += (o, a) => ShowObject(a.Object, list.ObjectSpace); };
+			window.ViewChanged += (s, e) => {
+				if(window.View is ListView list) list.ProcessSelectedItem += (o, a) => {
+					var opener = window.GetController<SystemModule.ListViewProcessCurrentObjectController>();
+					if(opener != null && opener.Active) opener.ProcessSelectedItem(a.Object); else ShowObject(a.Object, list.ObjectSpace);
+				};
+			};
 			template.FormClosed += (s, e) => {
 				windows.Remove(window);
 				window.Dispose();
@@ -233,7 +260,8 @@ namespace DevExpress.ExpressApp.Win.Templates {
 			var node = Navigation?.Nodes.Find(item.Id, true).FirstOrDefault();
 			if(node != null && Navigation.SelectedNode != node) { Navigation.SelectedNode = node; return; }
 			var objectSpace = window.Application.CreateObjectSpace();
-			window.SetView(window.Application.CreateListView(objectSpace, item.ObjectType));
+			if(item.Id == "MyDetails") window.SetView(window.Application.CreateDetailView(objectSpace, objectSpace.GetObject(window.Application.Security.User)));
+			else window.SetView(window.Application.CreateListView(objectSpace, item.ObjectType));
 		}
 		void ShowView() {
 			content.Controls.Clear();
@@ -309,14 +337,12 @@ namespace DevExpress.ExpressApp.Win {
 				Setup();
 				CheckCompatibility();
 			} finally { SplashScreen?.Stop(); }
-			if(!Logon()) return;
+			if(Security != null && !new LogonForm(this).Logon()) return;
 			if(ShowViewStrategy == null) ShowViewStrategy = CreateDefaultShowViewStrategy();
 			context = new System.Windows.Forms.ApplicationContext();
 			ShowViewStrategy.ShowStartupWindow();
 			System.Windows.Forms.Application.Run(context);
 		}
-		/// <summary>Asks the security to log the user on; true without security.</summary>
-		protected virtual bool Logon() { return true; }
 		internal void ExitMessageLoop() { context?.ExitThread(); }
 		public ShowViewStrategyBase CreateDefaultShowViewStrategy() {
 			switch((Model?.Options as IModelOptionsWin)?.UIType) {
@@ -332,6 +358,37 @@ namespace DevExpress.ExpressApp.Win {
 		}
 	}
 
+	/// <summary>Asks for the logon parameters (each string property; Password hidden) until the user is logged on or
+	/// gives up; a refused logon shows its message and the window stays.</summary>
+	public class LogonForm : Form {
+		readonly XafApplication application;
+		public LogonForm(XafApplication application) {
+			this.application = application;
+			Text = (application.Title ?? application.ApplicationName) + " - Logon";
+			FormBorderStyle = FormBorderStyle.FixedDialog; StartPosition = FormStartPosition.CenterScreen; MaximizeBox = MinimizeBox = false;
+			var table = new TableLayoutPanel { Dock = DockStyle.Fill, ColumnCount = 2, Padding = new Padding(10) };
+			foreach(var property in application.Security.LogonParameters.GetType().GetProperties().Where(p => p.PropertyType == typeof(string))) {
+				table.Controls.Add(new Label { Text = property.Name + ":", AutoSize = true, Padding = new Padding(0, 6, 0, 0) });
+				table.Controls.Add(new TextBox { Name = property.Name, Width = 200, UseSystemPasswordChar = property.Name == "Password", Text = (string)property.GetValue(application.Security.LogonParameters, null) });
+			}
+			var ok = new Button { Text = "Log On" };
+			var cancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel };
+			ok.Click += (s, e) => TryLogon();
+			table.Controls.Add(ok); table.Controls.Add(cancel);
+			Controls.Add(table);
+			AcceptButton = ok; CancelButton = cancel;
+			ClientSize = new Size(340, 130);
+		}
+		void TryLogon() {
+			var parameters = application.Security.LogonParameters;
+			foreach(var box in Controls[0].Controls.OfType<TextBox>()) parameters.GetType().GetProperty(box.Name).SetValue(parameters, box.Text, null);
+			try {
+				application.Logon();
+				DialogResult = DialogResult.OK;
+			} catch(Exception e) { MessageBox.Show(e.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning); }
+		}
+		public bool Logon() { return ShowDialog() == DialogResult.OK; }
+	}
 	public class ShowInMultipleWindowsStrategy : ShowViewStrategyBase { public ShowInMultipleWindowsStrategy(XafApplication application) : base(application) { } }
 	public class ShowInSingleWindowStrategy : ShowViewStrategyBase { public ShowInSingleWindowStrategy(XafApplication application) : base(application) { } }
 	public class MdiShowViewStrategy : ShowViewStrategyBase {
