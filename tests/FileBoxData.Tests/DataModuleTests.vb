@@ -151,6 +151,26 @@ Public Class DataModuleTests
     End Sub
 
     <Fact>
+    Public Sub DeletingRecordsWithAnImageOrFileDataTakesTheFileDataAlong()
+        Dim host As New TestHost()
+        Using os = host.CreateObjectSpace()
+            Dim category = NewCategory(os, "C", Nothing)
+            Dim image = os.CreateObject(Of iImageMaster)() : image.Category = category : image.Subject = "I" : image.ImageContent = New System.Drawing.Bitmap(2, 2)
+            Dim ppt = os.CreateObject(Of iPPTMaster)() : ppt.Category = category : ppt.Subject = "P"
+            ppt.Content = os.CreateObject(Of IPersistentFileData)()
+            ppt.Content.LoadFromStream("a.ppt", New MemoryStream({1, 2}))
+            os.CommitChanges()
+            os.Delete(image)
+            os.Delete(ppt)
+            os.CommitChanges()
+        End Using
+        Using os = host.CreateObjectSpace()
+            Assert.Empty(os.GetObjects(Of iImageMaster)())
+            Assert.Empty(os.GetObjects(Of IPersistentFileData)())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CommittedDataSurvivesARestart()
         Dim first As New TestHost()
         Using os = first.CreateObjectSpace()

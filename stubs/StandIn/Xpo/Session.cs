@@ -198,10 +198,10 @@ namespace DevExpress.Xpo {
 			var p = (PersistentBase)obj;
 			p.OnDeleting();
 			var info = XafTypesInfo.Instance.FindTypeInfo(p.GetType());
-			foreach(var member in info.Members.Where(m => m.IsList && m.IsAggregated || m.IsAggregated && m.MemberTypeInfo != null && !m.IsList).ToList()) {
+			// Aggregated persistent objects go with their owner; an aggregated value (an image) is only a column.
+			foreach(var member in info.Members.Where(m => m.IsAggregated).ToList()) {
 				var value = member.GetValue(p);
-				if(value is IEnumerable list) foreach(var item in list.Cast<object>().ToList()) Delete(item);
-				else if(value != null) Delete(value);
+				foreach(var item in (value as IEnumerable ?? new[] { value }).OfType<PersistentBase>().ToList()) Delete(item);
 			}
 			foreach(var member in info.Members.Where(m => m.IsManyToMany).ToList())
 				foreach(var item in ((IEnumerable)member.GetValue(p)).Cast<object>().ToList()) Link(p, member, item, false);
