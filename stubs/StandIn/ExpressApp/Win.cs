@@ -83,8 +83,7 @@ namespace DevExpress.ExpressApp {
 		public virtual bool IsGranted(Type type, object obj, string memberName, string operation) {
 			if(Security == null) return true;
 			if(type != null) type = ((TypeInfo)TypesInfo.FindTypeInfo(type)).DomainComponent?.Type ?? type;
-			return Security.IsGranted(operation == "EditModel" ? (Security.IPermissionRequest)new Security.ModelOperationPermissionRequest()
-				: new Security.PermissionRequest(null, type, operation, obj, memberName));
+			return Security.IsGranted(type, obj, memberName, operation);
 		}
 		/// <summary>Whether the logged-on user may see the navigation item.</summary>
 		public virtual bool IsNavigationGranted(string itemPath) { return Security == null || Security.IsGranted(new Security.NavigationPermissionRequest(itemPath)); }

@@ -22,6 +22,8 @@ namespace DevExpress.ExpressApp.Security {
 		void Logon(IObjectSpace objectSpace);
 		void Logoff();
 		bool IsGranted(IPermissionRequest permissionRequest);
+		/// <summary>The type, object or member operation; "EditModel" asks for the model.</summary>
+		bool IsGranted(Type type, object obj, string memberName, string operation);
 	}
 	/// <summary>May the user do the operation on the type, the object or its member?</summary>
 	public class PermissionRequest : IPermissionRequest {
