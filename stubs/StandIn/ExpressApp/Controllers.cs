@@ -100,9 +100,8 @@ namespace DevExpress.ExpressApp {
 			IsMainFrame = isMain;
 			this.controllers.AddRange(controllers);
 			foreach(var controller in this.controllers) controller.SetFrame(this);
-			foreach(var controller in this.controllers) controller.Active.Changed += (s, e) => ((Controller)Find(s)).UpdateActivity();
+			foreach(var controller in this.controllers) controller.Active.Changed += (s, e) => controller.UpdateActivity();
 		}
-		object Find(object activeList) { return controllers.First(c => c.Active == activeList); }
 		internal bool IsMainFrame { get; }
 		public XafApplication Application { get; }
 		public View View { get; private set; }
