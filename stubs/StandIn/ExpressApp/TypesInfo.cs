@@ -133,6 +133,7 @@ namespace DevExpress.ExpressApp.DC {
 		readonly Dictionary<Type, TypeInfo> types = new Dictionary<Type, TypeInfo>();
 		readonly Dictionary<string, Type> entities = new Dictionary<string, Type>();
 		readonly Dictionary<Type, List<Type>> logics = new Dictionary<Type, List<Type>>();
+		readonly Dictionary<Tuple<Type, string, int>, MethodInfo> logicMethods = new Dictionary<Tuple<Type, string, int>, MethodInfo>();
 		ModuleBuilder moduleBuilder;
 
 		public ITypeInfo FindTypeInfo(Type type) {
@@ -169,20 +170,22 @@ namespace DevExpress.ExpressApp.DC {
 		public void RegisterDomainLogic(Type interfaceType, Type logicType) {
 			lock(logics) {
 				if(!logics.TryGetValue(interfaceType, out var list)) logics[interfaceType] = list = new List<Type>();
-				if(!list.Contains(logicType)) list.Add(logicType);
+				if(!list.Contains(logicType)) { list.Add(logicType); logicMethods.Clear(); }
 			}
 		}
 		/// <summary>The logic method of a domain component or of one of the interfaces it inherits.</summary>
+		/// <summary>Looked up once per name: the generated classes ask on every member read.</summary>
 		internal MethodInfo FindLogicMethod(Type interfaceType, string name, int argumentCount) {
 			lock(logics) {
+				var key = Tuple.Create(interfaceType, name, argumentCount);
+				if(logicMethods.TryGetValue(key, out var found)) return found;
+				MethodInfo result = null;
 				foreach(var i in new[] { interfaceType }.Concat(interfaceType.GetInterfaces()))
-					if(logics.TryGetValue(i, out var list))
-						foreach(var logic in list) {
-							var method = logic.GetMethods(BindingFlags.Public | BindingFlags.Static).FirstOrDefault(m => m.Name == name && m.GetParameters().Length == argumentCount + 1);
-							if(method != null) return method;
-						}
+					if(result == null && logics.TryGetValue(i, out var list))
+						result = list.SelectMany(logic => logic.GetMethods(BindingFlags.Public | BindingFlags.Static))
+							.FirstOrDefault(m => m.Name == name && m.GetParameters().Length == argumentCount + 1);
+				return logicMethods[key] = result;
 			}
-			return null;
 		}
 		public void GenerateEntities() {
 			lock(types) {
