@@ -49,7 +49,6 @@ namespace DevExpress.Data.Filtering {
 		public static CriteriaOperator And(params CriteriaOperator[] operands) { return GroupOperator.Combine(GroupOperatorType.And, operands); }
 		public static CriteriaOperator Or(params CriteriaOperator[] operands) { return GroupOperator.Combine(GroupOperatorType.Or, operands); }
 		public static string ToString(CriteriaOperator criteria) { return ReferenceEquals(criteria, null) ? string.Empty : criteria.ToString(); }
-		public static bool CriterionEquals(CriteriaOperator a, CriteriaOperator b) { return ToString(a) == ToString(b); }
 		public static CriteriaOperator operator &(CriteriaOperator left, CriteriaOperator right) { return And(left, right); }
 		public static CriteriaOperator operator |(CriteriaOperator left, CriteriaOperator right) { return Or(left, right); }
 		public static CriteriaOperator operator !(CriteriaOperator operand) { return ReferenceEquals(operand, null) ? null : new UnaryOperator(UnaryOperatorType.Not, operand); }

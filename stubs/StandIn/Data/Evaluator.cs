@@ -18,7 +18,6 @@ namespace DevExpress.Data.Filtering.Helpers {
 		public ExpressionEvaluator(CriteriaOperator criteria) { this.criteria = criteria; }
 		public object Evaluate(object target) { return new Context(this, target, null).Eval(criteria); }
 		public bool Fit(object target) { return ReferenceEquals(criteria, null) || ToBool(Evaluate(target)); }
-		public IEnumerable<T> Filter<T>(IEnumerable<T> objects) { return objects.Where(o => Fit(o)).ToList(); }
 
 		class Context {
 			readonly ExpressionEvaluator owner;

@@ -57,7 +57,6 @@ namespace DevExpress.ExpressApp {
 		string ConnectionString { get; }
 		IObjectSpace CreateObjectSpace();
 		Xpo.EntityStore EntityStore { get; }
-		IObjectSpace CreateUpdatingObjectSpace(bool allowUpdateSchema);
 		void UpdateSchema();
 	}
 }
@@ -145,10 +144,6 @@ namespace DevExpress.ExpressApp.Xpo {
 		public string ConnectionString { get; }
 		public EntityStore EntityStore { get; } = new EntityStore();
 		public IObjectSpace CreateObjectSpace() { return new XPObjectSpace(new UnitOfWork(ConnectionString)); }
-		public IObjectSpace CreateUpdatingObjectSpace(bool allowUpdateSchema) {
-			if(allowUpdateSchema) UpdateSchema();
-			return CreateObjectSpace();
-		}
 		/// <summary>Creates the tables of the registered entities and persistent classes.</summary>
 		public void UpdateSchema() {
 			var infos = XafTypesInfo.Instance.PersistentTypes.Where(t => !t.IsInterface || t.EntityType != null).Select(t => t.IsInterface ? XafTypesInfo.Instance.FindTypeInfo(t.EntityType) : t).Where(t => !t.Type.IsAbstract).ToArray();

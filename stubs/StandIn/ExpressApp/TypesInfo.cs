@@ -76,7 +76,6 @@ namespace DevExpress.ExpressApp.DC {
 		IEnumerable<ITypeInfo> ImplementedInterfaces { get; }
 		/// <summary>The registered persistent types that derive from or implement this one.</summary>
 		IEnumerable<ITypeInfo> Descendants { get; }
-		IEnumerable<ITypeInfo> Implementors { get; }
 		/// <summary>For a domain component: its registered entity name; otherwise the class name.</summary>
 		string TableName { get; }
 		/// <summary>The class that stores objects of this type: a generated class for a domain component.</summary>
@@ -107,7 +106,6 @@ namespace DevExpress.ExpressApp.DC {
 		bool IsDelayed { get; }
 		bool IsAssociation { get; }
 		bool IsManyToMany { get; }
-		bool IsReferenceToOwner { get; }
 		Type ListElementType { get; }
 		ITypeInfo ListElementTypeInfo { get; }
 		IMemberInfo AssociatedMemberInfo { get; }
@@ -315,7 +313,6 @@ namespace DevExpress.ExpressApp.DC {
 		}
 		public IEnumerable<ITypeInfo> ImplementedInterfaces { get { return Type.GetInterfaces().Select(owner.FindTypeInfo); } }
 		public IEnumerable<ITypeInfo> Descendants { get { return owner.Known.Where(t => t != this && Type.IsAssignableFrom(t.Type) && !t.Type.IsInterface); } }
-		public IEnumerable<ITypeInfo> Implementors { get { return Descendants; } }
 		public bool IsAssignableFrom(ITypeInfo other) { return other != null && Type.IsAssignableFrom(other.Type); }
 		public IMemberInfo FindMember(string name) {
 			if(string.IsNullOrEmpty(name)) return null;
@@ -399,7 +396,6 @@ namespace DevExpress.ExpressApp.DC {
 		}
 		public bool IsAssociation { get { return IsList ? AssociatedMemberInfo != null : FindAttribute<AssociationAttribute>() != null || AssociatedMemberInfo != null; } }
 		public bool IsManyToMany { get { return IsList && AssociatedMemberInfo?.IsList == true; } }
-		public bool IsReferenceToOwner { get { return !IsList && AssociatedMemberInfo != null; } }
 		public IList<IMemberInfo> GetPath() { return new List<IMemberInfo> { this }; }
 		public int Size {
 			get { return FindAttribute<SizeAttribute>()?.Size ?? FindAttribute<FieldSizeAttribute>()?.Size ?? SizeAttribute.DefaultStringMappingFieldSize; }
@@ -437,7 +433,6 @@ namespace DevExpress.ExpressApp.DC {
 		public bool IsDelayed { get { return last.IsDelayed; } }
 		public bool IsAssociation { get { return last.IsAssociation; } }
 		public bool IsManyToMany { get { return last.IsManyToMany; } }
-		public bool IsReferenceToOwner { get { return last.IsReferenceToOwner; } }
 		public Type ListElementType { get { return last.ListElementType; } }
 		public ITypeInfo ListElementTypeInfo { get { return last.ListElementTypeInfo; } }
 		public IMemberInfo AssociatedMemberInfo { get { return last.AssociatedMemberInfo; } }

@@ -86,13 +86,8 @@ namespace DevExpress.Xpo {
 		readonly PersistentBase owner;
 		readonly IMemberInfo member;
 		public XPCollection(PersistentBase owner, IMemberInfo member) { this.owner = owner; this.member = member; }
-		public XPCollection(Session session) { Session = session; }
-		public XPCollection(Session session, CriteriaOperator criteria) { Session = session; Criteria = criteria; }
-		Session Session { get; }
-		public CriteriaOperator Criteria { get; set; }
 		List<T> Items {
 			get {
-				if(owner == null) return Session.GetObjects(typeof(T), Criteria).Cast<T>().ToList();
 				if(owner.Session == null) return new List<T>();
 				var other = member.AssociatedMemberInfo;
 				if(other == null) return new List<T>();
