@@ -574,7 +574,7 @@ namespace DevExpress.ExpressApp.Security {
 			// a subtype. Otherwise the mismatch throws.
 			if(!memberInfo.Owner.Type.IsAssignableFrom(targetType)) {
         if (MemberIsUpCasted(memberInfo, targetType)) {
-          if (memberInfo != null && targetObject != null && memberInfo.Owner.Type != targetType.GetType()) {
+          if (memberInfo != null && targetObject != null && memberInfo.Owner.Type != targetObject.GetType()) {
             return SecurityPermissionStateResult.Allow;
           }
           else {

@@ -43,7 +43,10 @@ public class Box : BaseObject {
 	[Association("Box-Items")]
 	public XPCollection<Item> Items { get { return GetCollection<Item>("Items"); } }
 }
-public class SpecialBox : Box { public SpecialBox(Session session) : base(session) { } }
+public class SpecialBox : Box {
+	public SpecialBox(Session session) : base(session) { }
+	public string Secret { get { return GetPropertyValue<string>("Secret"); } set { SetPropertyValue("Secret", value); } }
+}
 public class Item : BaseObject {
 	public Item(Session session) : base(session) { }
 	[Association("Box-Items")]

@@ -3,6 +3,7 @@ using System.Linq;
 using DevExpress.Data.Filtering;
 using DevExpress.Data.Filtering.Helpers;
 using DevExpress.ExpressApp;
+using DevExpress.ExpressApp.DC;
 using DevExpress.ExpressApp.Security;
 using DevExpress.Persistent.Base;
 using DevExpress.Persistent.BaseImpl.PermissionPolicy;
@@ -70,6 +71,23 @@ public class ProcessorTests {
 		Assert.True(T.Granted(Processor(os, deny, allow), os, typeof(Box), Write));
 	}
 
+	// A subclass asks for a subtype's member with the base type as target, as a list of the base type does.
+	class SubtypeMembers : ServerPermissionPolicyRequestProcessor {
+		public SubtypeMembers(IPermissionDictionary permissions) : base(permissions) { }
+		public SecurityPermissionStateResult Read(IObjectSpace os, object obj) {
+			return IsMemberGrantedSimplePath(T.Request(os, typeof(Box), SecurityOperations.Read, obj), XafTypesInfo.Instance.FindTypeInfo(typeof(SpecialBox)).FindMember("Secret"), typeof(Box), false);
+		}
+	}
+
+	[Fact]
+	public void ASubtypesMemberAskedThroughTheBaseTypeFollowsItsOwnPermissions() {
+		var os = T.Os();
+		var role = T.Role(os);
+		role.AddTypePermission<Box>(Read, SecurityPermissionState.Allow);
+		role.AddMemberPermission<SpecialBox>(Read, "Secret", null, SecurityPermissionState.Deny);
+		Assert.Equal(SecurityPermissionStateResult.Deny, new SubtypeMembers(T.Permissions(os, role)).Read(os, os.CreateObject<SpecialBox>()));
+	}
+
 	[Fact]
 	public void ErrorPaths() {
 		var os = T.Os();
@@ -126,7 +144,8 @@ public class NavigationTests {
 	}
 	PermissionPolicyRole Role(string name, params string[] rules) {
 		var role = T.Role(os, name);
-		foreach(var rule in rules) role.AddNavigationPermission(rule.Substring(1), rule[0] == '+' ? SecurityPermissionState.Allow : SecurityPermissionState.Deny);
+		// One entry a rule (AddNavigationPermission would reuse the entry of the same path), so a role can hold a conflict.
+		foreach(var rule in rules) role.CreateNavigationPermissionObject(rule.Substring(1)).NavigateState = rule[0] == '+' ? SecurityPermissionState.Allow : SecurityPermissionState.Deny;
 		return role;
 	}
 
