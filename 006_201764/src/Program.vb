@@ -81,7 +81,7 @@ Partial Public Class Program
         ' Only the presence of this entry is checked. The connection string used is always the
         ' SQLite file.
         If ConfigurationManager.ConnectionStrings("ConnectionString") IsNot Nothing Then
-            _application.ConnectionString = SQLiteConnectionProvider.GetConnectionString("GarmeTorFileBox.db")
+            _application.ConnectionString = SQLiteConnectionProvider.GetConnectionString(Path.Combine(Application.StartupPath, "PrisaTra.FlieBox.FBD"))
         End If
 
         _application.DatabaseUpdateMode = DatabaseUpdateMode.UpdateDatabaseAlways

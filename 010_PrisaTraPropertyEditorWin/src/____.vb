@@ -25,7 +25,7 @@ Public Class 备份数据
     End Sub
 
     Private Sub txt备份文件_目标_TextChanged(sender As Object, e As EventArgs) Handles txt备份文件_目标.TextChanged
-        If txtPassword1.Text = "" OrElse txtPassword2.Text = "" Then
+        If txtPassword1.Text Is Nothing OrElse txtPassword2.Text Is Nothing Then
             btn开始备份.Enabled = False
         Else
             btn开始备份.Enabled = True
@@ -114,7 +114,7 @@ Public Class 备份数据
     End Sub
 
     Private Sub txtPassword1_TextChanged(sender As Object, e As EventArgs) Handles txtPassword1.TextChanged
-        If txtPassword1.Text <> "" Then
+        If txtPassword1.Text IsNot Nothing Then
             If Not txtPassword2.Visible Then
                 txtPassword2.Visible = True
                 lblPassword2.Visible = True

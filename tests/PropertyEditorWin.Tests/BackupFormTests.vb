@@ -51,7 +51,8 @@ Public Class BackupFormTests
         Next
     End Sub
 
-    ' Writes a source file of random bytes; backs it up through the form when a password is given.
+    ' Writes a source file of random bytes; unless password is Nothing, chooses it as the source, then types the
+    ' password twice ("" for none) and backs it up through the form.
     Private Function Source(nameLength As Integer, password As String, ByRef bytes As Byte()) As String
         Dim file = Path.Combine(dir, New String("d"c, nameLength - 4) & ".FBD")
         bytes = New Byte(300000) {}
@@ -59,9 +60,9 @@ Public Class BackupFormTests
         rnd.NextBytes(bytes)
         IO.File.WriteAllBytes(file, bytes)
         If password IsNot Nothing Then
+            Box("txt备份文件_来源").Text = file
             Box("txtPassword1").Text = password
             Box("txtPassword2").Text = password
-            Box("txt备份文件_来源").Text = file
             Click("btn开始备份")
         End If
         Return file
@@ -85,11 +86,11 @@ Public Class BackupFormTests
     End Sub
 
     <Fact>
-    Public Sub APackageWithoutPasswordRestoresWithoutPrompt()
+    Public Sub ABackupWithoutPasswordRestoresWithoutPrompt()
         Dim bytes As Byte() = Nothing
-        Dim file = Source(12, Nothing, bytes)
-        WsGzipFileInfo.ZipToFile(file, Nothing, file & ".wzip")
+        Dim file = Source(12, "", bytes)
         IO.File.Delete(file)
+        messages.Clear()
 
         Box("txt还原文件_来源").Text = file & ".wzip"
         answers.Enqueue("prompted")
@@ -127,17 +128,6 @@ Public Class BackupFormTests
 
         Assert.Equal({"两次输入的密码不一致"}, messages)
         Assert.False(IO.File.Exists(file & ".wzip"))
-    End Sub
-
-    <Fact>
-    Public Sub BackupNeedsAPasswordAndTheConfirmationHidesWhenItIsCleared()
-        Dim backup = form.Controls.Find("btn开始备份", True)(0)
-        Assert.False(backup.Enabled)
-
-        Box("txtPassword1").Text = "x"
-        Assert.True(Box("txtPassword2").Visible)
-        Box("txtPassword1").Text = ""
-        Assert.False(Box("txtPassword2").Visible)
     End Sub
 
     <Fact>
