@@ -47,7 +47,7 @@ namespace DevExpress.XtraDiagram {
 		public DiagramAnimationController AnimationController { get; private set; }
 		public DiagramHandler DiagramHandler { get; private set; }
 		public DiagramToolsModel RootToolsModel { get; private set; }
-		public DiagramToolsModel SelectionToolsModel { get { return selection.Count == 0 ? null : new DiagramToolsModel(n => null, (n, v) => { }); } }
+		public DiagramToolsModel SelectionToolsModel { get { return selection.Count == 0 ? null : new DiagramToolsModel(GetSelectionValue, SetSelectionValue); } }
 		public Control Toolbox { get; set; }
 		public Control PropertyGrid { get; set; }
 		public bool ContainsSelection() { return selection.Count > 0; }
@@ -126,6 +126,41 @@ namespace DevExpress.XtraDiagram {
 				case "Theme": OptionsView.Theme = (DiagramTheme)value; break;
 				default: throw new ArgumentException(name);
 			}
+		}
+
+		// The selection's values by the names of the bar's edit items: read from the primary selection, written to every
+		// selected item. A colour is an edit unit: a theme colour id or a colour, each clearing the other.
+		object GetSelectionValue(string name) {
+			var item = PrimarySelection;
+			var a = item.GetActualAppearance();
+			switch(name) {
+				case "FontFamily": return new FontFamilyInfo(a.Font.Name);
+				case "FontSize": return (double?)a.Font.SizeInPoints;
+				case "ForegroundColor": return ColorUnit(item.ForegroundId, DiagramItemEditUnit.ForegroundIdProperty, a.ForeColor, DiagramItemEditUnit.ForegroundProperty);
+				case "BackgroundColor": return ColorUnit(item.BackgroundId, DiagramItemEditUnit.BackgroundIdProperty, a.BackColor, DiagramItemEditUnit.BackgroundProperty);
+				case "StrokeColor": return ColorUnit(item.StrokeId, DiagramItemEditUnit.StrokeIdProperty, a.BorderColor, DiagramItemEditUnit.StrokeProperty);
+			}
+			throw new ArgumentException(name);
+		}
+		static Tuple<string, object> ColorUnit(int? id, string idProperty, Color color, string colorProperty) {
+			return id != null ? Tuple.Create(idProperty, (object)id) : Tuple.Create(colorProperty, (object)color);
+		}
+		void SetSelectionValue(string name, object value) {
+			foreach(var item in selection) {
+				var unit = value as Tuple<string, object>;
+				switch(unit == null ? name : unit.Item1) {
+					case "FontFamily": item.SetFont(f => new Font(((FontFamilyInfo)value).Name, f.SizeInPoints, f.Style)); break;
+					case "FontSize": if(value != null) item.SetFont(f => new Font(f.FontFamily, (float)(double)value, f.Style)); break;
+					case DiagramItemEditUnit.ForegroundIdProperty: item.ForegroundId = (int?)unit.Item2; item.Appearance.ForeColor = Color.Empty; break;
+					case DiagramItemEditUnit.ForegroundProperty: item.Appearance.ForeColor = (Color)unit.Item2; item.ForegroundId = null; break;
+					case DiagramItemEditUnit.BackgroundIdProperty: item.BackgroundId = (int?)unit.Item2; item.Appearance.BackColor = Color.Empty; break;
+					case DiagramItemEditUnit.BackgroundProperty: item.Appearance.BackColor = (Color)unit.Item2; item.BackgroundId = null; break;
+					case DiagramItemEditUnit.StrokeIdProperty: item.StrokeId = (int?)unit.Item2; item.Appearance.BorderColor = Color.Empty; break;
+					case DiagramItemEditUnit.StrokeProperty: item.Appearance.BorderColor = (Color)unit.Item2; item.StrokeId = null; break;
+					default: throw new ArgumentException(name);
+				}
+			}
+			OnStateChanged();
 		}
 
 		// Drag and drop: a dragged diagram tool is taken over by the control; other data goes to the public events.

@@ -144,6 +144,8 @@ namespace DevExpress.XtraDiagram {
 			if(result.ForeColor.IsEmpty) result.ForeColor = Color.Black;
 			return result;
 		}
+		// Gives the item its own font, made from its actual font.
+		internal void SetFont(Func<Font, Font> change) { Appearance.Font = change(GetActualAppearance().Font); OnPropertiesChanged(); }
 		public DiagramAppearanceObject PaintAppearance { get { var a = GetActualAppearance(); OnPaintAppearanceInitialized(); return a; } }
 		public IDiagramControl GetRootDiagram() { return Owner; }
 		public virtual string GetTextPropertyValue() { return Content; }
