@@ -153,6 +153,11 @@ namespace DevExpress.XtraDiagram {
 		double IDiagramItem.Angle { get { return angle; } set { Angle = (float)value; } }
 		System.Windows.Rect IDiagramItem.Bounds { get { return ConvertHelper.ToCoreRect(bounds); } set { Bounds = ConvertHelper.ToWinRect(value); } }
 		bool IDiagramItem.IsSelected { get { return Owner != null && Owner.SelectedItems.Contains(this); } }
+		FontStyle IDiagramItem.FontStyle { get { return GetActualAppearance().Font.Style; } set { SetFont(f => new Font(f, value)); } }
+		double IDiagramItem.FontSize { get { return GetActualAppearance().Font.SizeInPoints; } set { SetFont(f => new Font(f.FontFamily, (float)value, f.Style)); } }
+		// Justify has no alignment of its own here: it is the default.
+		TextAlignmentKind IDiagramItem.TextAlignment { set { Appearance.TextOptions.HAlignment = new[] { HorzAlignment.Near, HorzAlignment.Center, HorzAlignment.Far, HorzAlignment.Default }[(int)value]; OnPropertiesChanged(); } }
+		VerticalAlignmentKind IDiagramItem.VerticalAlignment { set { Appearance.TextOptions.VAlignment = new[] { VertAlignment.Top, VertAlignment.Center, VertAlignment.Bottom }[(int)value]; OnPropertiesChanged(); } }
 	}
 	public class DiagramShape : DiagramItem, IDiagramShapeBase {
 		public DiagramShape() { Shape = DevExpress.Diagram.Core.BasicShapes.Rectangle; }

@@ -37,4 +37,24 @@ public class SelectionCommandTests {
 		new DiagramStrokeColorCommand(d).ForceExecute(Colour(Color.Blue, null));
 		Assert.Equal(new object[] { Color.Blue, null }, new object[] { b.Appearance.BorderColor, b.StrokeId });
 	}
+	[Fact]
+	public void TogglesFlipTheStyleAndTheSizeAndAlignmentsChangeTheText() {
+		d.SelectItems(a, b);
+		new DiagramToggleFontBoldCommand(d).Execute();
+		new DiagramToggleFontItalicCommand(d).Execute();
+		new DiagramToggleFontUnderlineCommand(d).Execute();
+		new DiagramToggleFontStrikethroughCommand(d).Execute();
+		new DiagramToggleFontItalicCommand(d).Execute();
+		Assert.Equal(FontStyle.Bold | FontStyle.Underline | FontStyle.Strikeout, b.GetActualAppearance().Font.Style);
+		a.Appearance.Font = new Font(a.Appearance.Font.FontFamily, 10);
+		new DiagramIncreaseFontSizeCommand(d).Execute();
+		Assert.Equal(new[] { 11f, 10f }, new[] { a.GetActualAppearance().Font.SizeInPoints, b.GetActualAppearance().Font.SizeInPoints });
+		new DiagramDecreaseFontSizeCommand(d).Execute();
+		new DiagramDecreaseFontSizeCommand(d).Execute();
+		Assert.Equal(9f, a.GetActualAppearance().Font.SizeInPoints);
+		new DiagramSetHorizontalAlignment_RightCommand(d).Execute();
+		new DiagramSetVerticalAlignment_BottomCommand(d).Execute();
+		Assert.Equal(new object[] { DevExpress.Utils.HorzAlignment.Far, DevExpress.Utils.VertAlignment.Bottom }, new object[] { b.Appearance.TextOptions.HAlignment, b.Appearance.TextOptions.VAlignment });
+		Assert.Equal(DevExpress.Utils.HorzAlignment.Default, c.Appearance.TextOptions.HAlignment);
+	}
 }

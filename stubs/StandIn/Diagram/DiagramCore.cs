@@ -104,6 +104,10 @@ namespace DevExpress.Diagram.Core {
 		System.Windows.Rect Bounds { get; set; }
 		bool IsSelected { get; }
 		DiagramItemStyleId ThemeStyleId { get; set; }
+		FontStyle FontStyle { get; set; }
+		double FontSize { get; set; }
+		TextAlignmentKind TextAlignment { set; }
+		VerticalAlignmentKind VerticalAlignment { set; }
 	}
 	public interface IDiagramShapeBase : IDiagramItem {
 		string ContentBase { get; }
@@ -193,6 +197,16 @@ namespace DevExpress.Diagram.Core {
 		static DiagramCommand<T> Each<TItem, T>(string name, Action<TItem, T> set) where TItem : class, IDiagramItem {
 			return new DiagramCommand<T>(name, (d, p) => { foreach(var i in d.SelectedItems.OfType<TItem>().ToList()) set(i, p); }, (d, p) => d.SelectedItems.OfType<TItem>().Any());
 		}
+		// A style goes on (or, where the primary selection has it, off) for every selected item.
+		static DiagramCommand ToggleFont(string name, FontStyle style) {
+			return new DiagramCommand(name, d => { bool on = (d.PrimarySelection.FontStyle & style) == 0; foreach(var i in d.SelectedItems.ToList()) i.FontStyle = on ? i.FontStyle | style : i.FontStyle & ~style; }, Any);
+		}
+		static readonly double[] FontSizes = { 8, 9, 10, 11, 12, 14, 16, 18, 20, 22, 24, 26, 28, 36, 48, 72 };
+		static DiagramCommand StepFontSize(string name, bool up) {
+			return new DiagramCommand(name, d => {
+				foreach(var i in d.SelectedItems.ToList()) i.FontSize = up ? FontSizes.Where(s => s > i.FontSize).DefaultIfEmpty(i.FontSize).First() : FontSizes.Where(s => s < i.FontSize).DefaultIfEmpty(i.FontSize).Last();
+			}, Any);
+		}
 		static DiagramCommand Order(string name, bool toFront) {
 			return new DiagramCommand(name, d => { foreach(var i in d.SelectedItems.ToList()) d.BringToFront(i, toFront); }, Any);
 		}
@@ -201,9 +215,9 @@ namespace DevExpress.Diagram.Core {
 		public static readonly DiagramCommand UndoCommand = Plain("Undo"), RedoCommand = Plain("Redo"), NewFileCommand = Plain("NewFile"), OpenFileCommand = Plain("OpenFile"),
 			SaveFileCommand = Plain("SaveFile"), SaveFileAsCommand = Plain("SaveFileAs"), ShowPrintPreviewCommand = Plain("ShowPrintPreview"), PrintCommand = Plain("Print"),
 			QuickPrintCommand = Plain("QuickPrint"), InsertImageCommand = Plain("InsertImage"), LoadImageCommand = OnSelection("LoadImage"),
-			ResetSelectedImagesCommand = OnSelection("ResetSelectedImages"), IncreaseFontSizeCommand = OnSelection("IncreaseFontSize"), DecreaseFontSizeCommand = OnSelection("DecreaseFontSize"),
-			ToggleFontBoldCommand = OnSelection("ToggleFontBold"), ToggleFontItalicCommand = OnSelection("ToggleFontItalic"), ToggleFontUnderlineCommand = OnSelection("ToggleFontUnderline"),
-			ToggleFontStrikethroughCommand = OnSelection("ToggleFontStrikethrough"), CircularLayoutCommand = Plain("CircularLayout"), FitToDrawingCommand = Plain("FitToDrawing"),
+			ResetSelectedImagesCommand = OnSelection("ResetSelectedImages"), IncreaseFontSizeCommand = StepFontSize("IncreaseFontSize", true), DecreaseFontSizeCommand = StepFontSize("DecreaseFontSize", false),
+			ToggleFontBoldCommand = ToggleFont("ToggleFontBold", FontStyle.Bold), ToggleFontItalicCommand = ToggleFont("ToggleFontItalic", FontStyle.Italic), ToggleFontUnderlineCommand = ToggleFont("ToggleFontUnderline", FontStyle.Underline),
+			ToggleFontStrikethroughCommand = ToggleFont("ToggleFontStrikethrough", FontStyle.Strikeout), CircularLayoutCommand = Plain("CircularLayout"), FitToDrawingCommand = Plain("FitToDrawing"),
 			ShowContainerHeaderCommand = new DiagramCommand("ShowContainerHeader", d => { foreach(var c in d.SelectedItems.OfType<IDiagramContainer>().ToList()) c.ShowHeader = !c.ShowHeader; }, d => d.SelectedItems.OfType<IDiagramContainer>().Any());
 		public static readonly DiagramCommand BringToFrontCommand = Order("BringToFront", true), SendToBackCommand = Order("SendToBack", false),
 			BringForwardCommand = Order("BringForward", true), SendBackwardCommand = Order("SendBackward", false);
@@ -221,8 +235,8 @@ namespace DevExpress.Diagram.Core {
 			(i, s) => i.Bounds = new System.Windows.Rect(i.Bounds.Location, new WSize(i.SourceImageSize.Width * s, i.SourceImageSize.Height * s)));
 		public static readonly DiagramCommand<ContainerShapeDescription> SetSelectedContainersShapeCommand = Each<IDiagramContainer, ContainerShapeDescription>("SetSelectedContainersShape", (c, s) => c.Shape = s);
 		public static readonly DiagramCommand<ConnectorType> ChangeConnectorTypeCommand = Each<IDiagramConnector, ConnectorType>("ChangeConnectorType", (c, t) => c.Type = t);
-		public static readonly DiagramCommand<VerticalAlignmentKind> SetVerticalAlignmentCommand = new DiagramCommand<VerticalAlignmentKind>("SetVerticalAlignment", (d, p) => { }, (d, p) => Any(d));
-		public static readonly DiagramCommand<TextAlignmentKind> SetHorizontalAlignmentCommand = new DiagramCommand<TextAlignmentKind>("SetHorizontalAlignment", (d, p) => { }, (d, p) => Any(d));
+		public static readonly DiagramCommand<VerticalAlignmentKind> SetVerticalAlignmentCommand = Each<IDiagramItem, VerticalAlignmentKind>("SetVerticalAlignment", (i, a) => i.VerticalAlignment = a);
+		public static readonly DiagramCommand<TextAlignmentKind> SetHorizontalAlignmentCommand = Each<IDiagramItem, TextAlignmentKind>("SetHorizontalAlignment", (i, a) => i.TextAlignment = a);
 		public static readonly DiagramCommand<DiagramExportFormat> ExportDiagramCommand = new DiagramCommand<DiagramExportFormat>("ExportDiagram", (d, f) => d.Export(f));
 		public static readonly DiagramCommand<PageSetupTabs> SetPageParametersCommand = new DiagramCommand<PageSetupTabs>("SetPageParameters", (d, p) => { });
 		public static readonly DiagramCommand<DiagramTool> UseToolCommand = new DiagramCommand<DiagramTool>("UseTool", (d, t) => d.ActiveTool = t);
