@@ -205,12 +205,16 @@ namespace DevExpress.XtraDiagram {
 		DiagramTool IDiagramControl.EllipseTool { get { return OptionsBehavior.EllipseTool; } }
 		DiagramTool IDiagramControl.RightTriangleTool { get { return OptionsBehavior.RightTriangleTool; } }
 		DiagramTool IDiagramControl.HexagonTool { get { return OptionsBehavior.HexagonTool; } }
-		void IDiagramControl.BringToFront(IDiagramItem item, bool toFront) {
-			var i = (DiagramItem)item;
-			var list = i.ParentItems;
-			if(list == null) return;
-			list.Remove(i);
-			if(toFront) list.Add(i); else list.Insert(0, i);
+		// Moves each item by step places in its list (towards the end for a positive step), in place. The item furthest
+		// along goes first and none passes one moved before it, so the items keep their order among themselves.
+		void IDiagramControl.MoveItems(IEnumerable<IDiagramItem> items, int step) {
+			var moved = new List<DiagramItem>();
+			foreach(var i in items.Cast<DiagramItem>().Where(x => x.ParentItems != null).OrderByDescending(x => Math.Sign(step) * x.ParentItems.IndexOf(x)).ToList()) {
+				var list = i.ParentItems;
+				int from = list.IndexOf(i), done = moved.Count(x => x.ParentItems == list);
+				list.Move(from, step > 0 ? (int)Math.Min(list.Count - 1 - done, (long)from + step) : (int)Math.Max(done, (long)from + step));
+				moved.Add(i);
+			}
 		}
 		void IDiagramControl.Export(DiagramExportFormat format) { ExportDiagram(format); }
 	}

@@ -88,6 +88,13 @@ namespace DevExpress.XtraDiagram {
 			item.SetParent(this, Diagram);
 			if(Diagram != null) Diagram.OnItemsChanged(item, ItemsChangedAction.Added);
 		}
+		// Changes an item's place without taking it out, so it keeps its selection and no change of the items is raised.
+		internal void Move(int from, int to) {
+			var item = Items[from];
+			Items.RemoveAt(from);
+			Items.Insert(to, item);
+			if(Diagram != null) Diagram.OnStateChanged();
+		}
 		protected override void RemoveItem(int index) {
 			var item = this[index];
 			base.RemoveItem(index);

@@ -57,4 +57,20 @@ public class SelectionCommandTests {
 		Assert.Equal(new object[] { DevExpress.Utils.HorzAlignment.Far, DevExpress.Utils.VertAlignment.Bottom }, new object[] { b.Appearance.TextOptions.HAlignment, b.Appearance.TextOptions.VAlignment });
 		Assert.Equal(DevExpress.Utils.HorzAlignment.Default, c.Appearance.TextOptions.HAlignment);
 	}
+	[Fact]
+	public void OrderCommandsMoveInPlaceOneStepOrToTheEnd() {
+		int changes = 0;
+		d.ItemsChanged += (s, e) => changes++;
+		new DiagramBringForwardCommand(d).Execute();
+		Assert.Equal(new DiagramItem[] { b, a, c, connector }, d.Items);
+		new DiagramBringToFrontCommand(d).Execute();
+		Assert.Equal(new DiagramItem[] { b, c, connector, a }, d.Items);
+		new DiagramSendBackwardCommand(d).Execute();
+		Assert.Equal(new DiagramItem[] { b, c, a, connector }, d.Items);
+		d.SelectItems(c, a);
+		new DiagramSendToBackCommand(d).Execute();
+		Assert.Equal(new DiagramItem[] { c, a, b, connector }, d.Items);
+		Assert.Equal(new DiagramItem[] { c, a }, d.SelectedItems);
+		Assert.Equal(0, changes);
+	}
 }

@@ -153,7 +153,7 @@ namespace DevExpress.Diagram.Core {
 		DiagramTool EllipseTool { get; }
 		DiagramTool RightTriangleTool { get; }
 		DiagramTool HexagonTool { get; }
-		void BringToFront(IDiagramItem item, bool toFront);
+		void MoveItems(IEnumerable<IDiagramItem> items, int step);
 		void Export(DiagramExportFormat format);
 	}
 
@@ -207,9 +207,7 @@ namespace DevExpress.Diagram.Core {
 				foreach(var i in d.SelectedItems.ToList()) i.FontSize = up ? FontSizes.Where(s => s > i.FontSize).DefaultIfEmpty(i.FontSize).First() : FontSizes.Where(s => s < i.FontSize).DefaultIfEmpty(i.FontSize).Last();
 			}, Any);
 		}
-		static DiagramCommand Order(string name, bool toFront) {
-			return new DiagramCommand(name, d => { foreach(var i in d.SelectedItems.ToList()) d.BringToFront(i, toFront); }, Any);
-		}
+		static DiagramCommand Order(string name, int step) { return new DiagramCommand(name, d => d.MoveItems(d.SelectedItems.ToList(), step), Any); }
 		public static readonly DiagramCommand EmptyCommand = Plain("Empty");
 		public static readonly DiagramCommand DeleteCommand = OnSelection("Delete");
 		public static readonly DiagramCommand UndoCommand = Plain("Undo"), RedoCommand = Plain("Redo"), NewFileCommand = Plain("NewFile"), OpenFileCommand = Plain("OpenFile"),
@@ -219,8 +217,8 @@ namespace DevExpress.Diagram.Core {
 			ToggleFontBoldCommand = ToggleFont("ToggleFontBold", FontStyle.Bold), ToggleFontItalicCommand = ToggleFont("ToggleFontItalic", FontStyle.Italic), ToggleFontUnderlineCommand = ToggleFont("ToggleFontUnderline", FontStyle.Underline),
 			ToggleFontStrikethroughCommand = ToggleFont("ToggleFontStrikethrough", FontStyle.Strikeout), CircularLayoutCommand = Plain("CircularLayout"), FitToDrawingCommand = Plain("FitToDrawing"),
 			ShowContainerHeaderCommand = new DiagramCommand("ShowContainerHeader", d => { foreach(var c in d.SelectedItems.OfType<IDiagramContainer>().ToList()) c.ShowHeader = !c.ShowHeader; }, d => d.SelectedItems.OfType<IDiagramContainer>().Any());
-		public static readonly DiagramCommand BringToFrontCommand = Order("BringToFront", true), SendToBackCommand = Order("SendToBack", false),
-			BringForwardCommand = Order("BringForward", true), SendBackwardCommand = Order("SendBackward", false);
+		public static readonly DiagramCommand BringToFrontCommand = Order("BringToFront", int.MaxValue), SendToBackCommand = Order("SendToBack", -int.MaxValue),
+			BringForwardCommand = Order("BringForward", 1), SendBackwardCommand = Order("SendBackward", -1);
 		public static readonly DiagramCommand SelectPointerToolCommand = Tool("SelectPointerTool", d => DiagramController.DefaultTool), SelectConnectorToolCommand = Tool("SelectConnectorTool", d => d.ConnectorTool),
 			SelectPanToolCommand = Tool("SelectPanTool", d => d.PanTool), SelectRectangleToolCommand = Tool("SelectRectangleTool", d => d.RectangleTool),
 			SelectEllipseToolCommand = Tool("SelectEllipseTool", d => d.EllipseTool), SelectRightTriangleToolCommand = Tool("SelectRightTriangleTool", d => d.RightTriangleTool),
