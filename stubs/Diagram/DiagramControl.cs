@@ -13,6 +13,7 @@ using DevExpress.Utils.Drawing;
 using DevExpress.XtraBars.Commands;
 using DevExpress.XtraDiagram.Adorners;
 using DevExpress.XtraDiagram.Bars;
+using DevExpress.XtraDiagram.Extensions;
 using DevExpress.XtraDiagram.Native;
 using DevExpress.XtraDiagram.Options;
 using DevExpress.XtraDiagram.ViewInfo;
@@ -205,6 +206,9 @@ namespace DevExpress.XtraDiagram {
 		DiagramTool IDiagramControl.EllipseTool { get { return OptionsBehavior.EllipseTool; } }
 		DiagramTool IDiagramControl.RightTriangleTool { get { return OptionsBehavior.RightTriangleTool; } }
 		DiagramTool IDiagramControl.HexagonTool { get { return OptionsBehavior.HexagonTool; } }
+		IEnumerable<IDiagramItem> IDiagramControl.Items { get { return Items; } }
+		ThicknessInfo IDiagramControl.FitToDrawingMargin { get { return OptionsView.FitToDrawingMargin.ToThickness(); } }
+		void IDiagramControl.DeleteItems(IEnumerable<IDiagramItem> items) { foreach(DiagramItem i in items) if(i.ParentItems != null) i.ParentItems.Remove(i); }
 		// Moves each item by step places in its list (towards the end for a positive step), in place. The item furthest
 		// along goes first and none passes one moved before it, so the items keep their order among themselves.
 		void IDiagramControl.MoveItems(IEnumerable<IDiagramItem> items, int step) {

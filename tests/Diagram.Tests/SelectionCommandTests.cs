@@ -1,5 +1,6 @@
 using System.Drawing;
 using DevExpress.Diagram.Core;
+using DevExpress.Diagram.Core.Native;
 using DevExpress.Utils.Commands;
 using DevExpress.XtraDiagram;
 using DevExpress.XtraDiagram.Bars;
@@ -72,5 +73,20 @@ public class SelectionCommandTests {
 		Assert.Equal(new DiagramItem[] { c, a, b, connector }, d.Items);
 		Assert.Equal(new DiagramItem[] { c, a }, d.SelectedItems);
 		Assert.Equal(0, changes);
+	}
+	[Fact]
+	public void DeleteRemovesTheSelectionAndNewFileEveryItem() {
+		d.SelectItems(a, connector);
+		d.Commands().Execute(DiagramCommandsBase.DeleteCommand);
+		Assert.Equal(new DiagramItem[] { b, c }, d.Items);
+		Assert.Empty(d.SelectedItems);
+		new DiagramNewFileCommand(d).Execute();
+		Assert.Empty(d.Items);
+	}
+	[Fact]
+	public void FitToDrawingZoomsSoTheItemsAndTheMarginFit() {
+		d.ClientSize = new Size(60 + 162, 60 + 748);
+		new DiagramFitToDrawingCommand(d).Execute();
+		Assert.Equal(0.5f, d.OptionsView.ZoomFactor);
 	}
 }

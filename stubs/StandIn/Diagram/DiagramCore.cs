@@ -153,6 +153,9 @@ namespace DevExpress.Diagram.Core {
 		DiagramTool EllipseTool { get; }
 		DiagramTool RightTriangleTool { get; }
 		DiagramTool HexagonTool { get; }
+		IEnumerable<IDiagramItem> Items { get; }
+		ThicknessInfo FitToDrawingMargin { get; }
+		void DeleteItems(IEnumerable<IDiagramItem> items);
 		void MoveItems(IEnumerable<IDiagramItem> items, int step);
 		void Export(DiagramExportFormat format);
 	}
@@ -209,13 +212,14 @@ namespace DevExpress.Diagram.Core {
 		}
 		static DiagramCommand Order(string name, int step) { return new DiagramCommand(name, d => d.MoveItems(d.SelectedItems.ToList(), step), Any); }
 		public static readonly DiagramCommand EmptyCommand = Plain("Empty");
-		public static readonly DiagramCommand DeleteCommand = OnSelection("Delete");
-		public static readonly DiagramCommand UndoCommand = Plain("Undo"), RedoCommand = Plain("Redo"), NewFileCommand = Plain("NewFile"), OpenFileCommand = Plain("OpenFile"),
+		public static readonly DiagramCommand DeleteCommand = new DiagramCommand("Delete", d => d.DeleteItems(d.SelectedItems.ToList()), Any),
+			NewFileCommand = new DiagramCommand("NewFile", d => d.DeleteItems(d.Items.ToList()));
+		public static readonly DiagramCommand UndoCommand = Plain("Undo"), RedoCommand = Plain("Redo"), OpenFileCommand = Plain("OpenFile"),
 			SaveFileCommand = Plain("SaveFile"), SaveFileAsCommand = Plain("SaveFileAs"), ShowPrintPreviewCommand = Plain("ShowPrintPreview"), PrintCommand = Plain("Print"),
 			QuickPrintCommand = Plain("QuickPrint"), InsertImageCommand = Plain("InsertImage"), LoadImageCommand = OnSelection("LoadImage"),
 			ResetSelectedImagesCommand = OnSelection("ResetSelectedImages"), IncreaseFontSizeCommand = StepFontSize("IncreaseFontSize", true), DecreaseFontSizeCommand = StepFontSize("DecreaseFontSize", false),
 			ToggleFontBoldCommand = ToggleFont("ToggleFontBold", FontStyle.Bold), ToggleFontItalicCommand = ToggleFont("ToggleFontItalic", FontStyle.Italic), ToggleFontUnderlineCommand = ToggleFont("ToggleFontUnderline", FontStyle.Underline),
-			ToggleFontStrikethroughCommand = ToggleFont("ToggleFontStrikethrough", FontStyle.Strikeout), CircularLayoutCommand = Plain("CircularLayout"), FitToDrawingCommand = Plain("FitToDrawing"),
+			ToggleFontStrikethroughCommand = ToggleFont("ToggleFontStrikethrough", FontStyle.Strikeout), CircularLayoutCommand = Plain("CircularLayout"),
 			ShowContainerHeaderCommand = new DiagramCommand("ShowContainerHeader", d => { foreach(var c in d.SelectedItems.OfType<IDiagramContainer>().ToList()) c.ShowHeader = !c.ShowHeader; }, d => d.SelectedItems.OfType<IDiagramContainer>().Any());
 		public static readonly DiagramCommand BringToFrontCommand = Order("BringToFront", int.MaxValue), SendToBackCommand = Order("SendToBack", -int.MaxValue),
 			BringForwardCommand = Order("BringForward", 1), SendBackwardCommand = Order("SendBackward", -1);
@@ -226,6 +230,11 @@ namespace DevExpress.Diagram.Core {
 		// Zooms so that the page (or its width) fits the viewport.
 		public static readonly DiagramCommand FitToPageCommand = new DiagramCommand("FitToPage", d => d.ZoomFactor = Math.Min(d.ViewportSize.Width / d.PageSize.Width, d.ViewportSize.Height / d.PageSize.Height)),
 			FitToWidthCommand = new DiagramCommand("FitToWidth", d => d.ZoomFactor = d.ViewportSize.Width / d.PageSize.Width);
+		// Zooms so that the items and the margin after them fit the viewport (the view shows the page from its origin).
+		public static readonly DiagramCommand FitToDrawingCommand = new DiagramCommand("FitToDrawing", d => {
+			double right = d.Items.Max(i => i.Bounds.Right), bottom = d.Items.Max(i => i.Bounds.Bottom);
+			d.ZoomFactor = Math.Min(d.ViewportSize.Width / (right + d.FitToDrawingMargin.Right), d.ViewportSize.Height / (bottom + d.FitToDrawingMargin.Bottom));
+		}, d => d.Items.Any());
 		public static readonly DiagramCommand<double> RotateCommand = Each<IDiagramItem, double>("Rotate", (i, a) => i.Angle = ((i.Angle + a) % 360 + 360) % 360);
 		public static readonly DiagramCommand<ImageFlipMode> FlipImageCommand = Each<IDiagramImage, ImageFlipMode>("FlipImage", (i, m) => i.FlipMode = (ImageFlipMode)((int)i.FlipMode ^ (int)m));
 		public static readonly DiagramCommand<StretchMode> SetSelectedImagesStretchModeCommand = Each<IDiagramImage, StretchMode>("SetSelectedImagesStretchMode", (i, m) => i.StretchMode = m);
