@@ -64,6 +64,7 @@ namespace DevExpress.XtraDiagram {
 		public event EventHandler AnimationFinished;
 		public event EventHandler UpdateUI;
 		public event EventHandler<DiagramCustomLoadImageEventArgs> CustomLoadImage;
+		public event EventHandler<DiagramShowingOpenImageDialogEventArgs> ShowingOpenImageDialog;
 		public event EventHandler<DiagramDocumentLoadedEventArgs> DocumentLoaded;
 		public event EventHandler<DiagramShowingEditorEventArgs> ShowingEditor;
 		public event EventHandler<DiagramItemsChangedEventArgs> ItemsChanged;
@@ -209,6 +210,15 @@ namespace DevExpress.XtraDiagram {
 		IEnumerable<IDiagramItem> IDiagramControl.Items { get { return Items; } }
 		ThicknessInfo IDiagramControl.FitToDrawingMargin { get { return OptionsView.FitToDrawingMargin.ToThickness(); } }
 		void IDiagramControl.DeleteItems(IEnumerable<IDiagramItem> items) { foreach(DiagramItem i in items) if(i.ParentItems != null) i.ParentItems.Remove(i); }
+		// Asks for an image: a ShowingOpenImageDialog handler may give one (or cancel), otherwise the open-file dialog does.
+		object IDiagramControl.ShowOpenImageDialog() {
+			var e = new DiagramShowingOpenImageDialogEventArgs("Image Files|*.bmp;*.gif;*.jpg;*.jpeg;*.png|All Files (*.*)|*.*", "Open Image", string.Empty, null);
+			if(ShowingOpenImageDialog != null) ShowingOpenImageDialog(this, e);
+			if(e.Cancel || e.ImageSourceToOpen != null) return e.ImageSourceToOpen;
+			using(var dialog = new OpenFileDialog { Filter = e.Filter, Title = e.Title, InitialDirectory = e.InitialDirectory })
+				return dialog.ShowDialog(this) == DialogResult.OK ? dialog.FileName : null;
+		}
+		IDiagramImage IDiagramControl.AddImage() { var image = new DiagramImage(); Items.Add(image); SelectItems(image); return image; }
 		// Moves each item by step places in its list (towards the end for a positive step), in place. The item furthest
 		// along goes first and none passes one moved before it, so the items keep their order among themselves.
 		void IDiagramControl.MoveItems(IEnumerable<IDiagramItem> items, int step) {

@@ -89,4 +89,21 @@ public class SelectionCommandTests {
 		new DiagramFitToDrawingCommand(d).Execute();
 		Assert.Equal(0.5f, d.OptionsView.ZoomFactor);
 	}
+	[Fact]
+	public void ImagesComeFromTheOpenImageDialogAndAreReset() {
+		var path = System.IO.Path.GetTempFileName();
+		using(var bitmap = new Bitmap(40, 20)) { bitmap.SetResolution(96, 96); bitmap.Save(path, System.Drawing.Imaging.ImageFormat.Png); }
+		d.ShowingOpenImageDialog += (s, e) => e.ImageSourceToOpen = path;
+		new DiagramInsertImageCommand(d).Execute();
+		var inserted = (DiagramImage)d.PrimarySelection;
+		Assert.Equal(new object[] { inserted, new SizeF(40, 20) }, new object[] { d.Items[4], inserted.ActualSize });
+		var image = new DiagramImage();
+		d.Items.Add(image);
+		d.SelectItems(image);
+		new DiagramLoadImageCommand(d).Execute();
+		Assert.Equal(new SizeF(40, 20), image.SourceImageSize);
+		new DiagramResetSelectedImagesCommand(d).Execute();
+		Assert.Equal(new object[] { null, SizeF.Empty }, new object[] { image.Image, image.SourceImageSize });
+		System.IO.File.Delete(path);
+	}
 }

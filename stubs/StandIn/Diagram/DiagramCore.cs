@@ -156,6 +156,8 @@ namespace DevExpress.Diagram.Core {
 		IEnumerable<IDiagramItem> Items { get; }
 		ThicknessInfo FitToDrawingMargin { get; }
 		void DeleteItems(IEnumerable<IDiagramItem> items);
+		object ShowOpenImageDialog();
+		IDiagramImage AddImage();
 		void MoveItems(IEnumerable<IDiagramItem> items, int step);
 		void Export(DiagramExportFormat format);
 	}
@@ -194,8 +196,8 @@ namespace DevExpress.Diagram.Core {
 	}
 	public static class DiagramCommandsBase {
 		static bool Any(IDiagramControl d) { return d.SelectedItems.Any(); }
+		static bool AnyImage(IDiagramControl d) { return d.SelectedItems.OfType<IDiagramImage>().Any(); }
 		static DiagramCommand Plain(string name) { return new DiagramCommand(name, d => { }); }
-		static DiagramCommand OnSelection(string name) { return new DiagramCommand(name, d => { }, Any); }
 		static DiagramCommand Tool(string name, Func<IDiagramControl, DiagramTool> tool) { return new DiagramCommand(name, d => d.ActiveTool = tool(d)); }
 		static DiagramCommand<T> Each<TItem, T>(string name, Action<TItem, T> set) where TItem : class, IDiagramItem {
 			return new DiagramCommand<T>(name, (d, p) => { foreach(var i in d.SelectedItems.OfType<TItem>().ToList()) set(i, p); }, (d, p) => d.SelectedItems.OfType<TItem>().Any());
@@ -216,11 +218,23 @@ namespace DevExpress.Diagram.Core {
 			NewFileCommand = new DiagramCommand("NewFile", d => d.DeleteItems(d.Items.ToList()));
 		public static readonly DiagramCommand UndoCommand = Plain("Undo"), RedoCommand = Plain("Redo"), OpenFileCommand = Plain("OpenFile"),
 			SaveFileCommand = Plain("SaveFile"), SaveFileAsCommand = Plain("SaveFileAs"), ShowPrintPreviewCommand = Plain("ShowPrintPreview"), PrintCommand = Plain("Print"),
-			QuickPrintCommand = Plain("QuickPrint"), InsertImageCommand = Plain("InsertImage"), LoadImageCommand = OnSelection("LoadImage"),
-			ResetSelectedImagesCommand = OnSelection("ResetSelectedImages"), IncreaseFontSizeCommand = StepFontSize("IncreaseFontSize", true), DecreaseFontSizeCommand = StepFontSize("DecreaseFontSize", false),
+			QuickPrintCommand = Plain("QuickPrint"), IncreaseFontSizeCommand = StepFontSize("IncreaseFontSize", true), DecreaseFontSizeCommand = StepFontSize("DecreaseFontSize", false),
 			ToggleFontBoldCommand = ToggleFont("ToggleFontBold", FontStyle.Bold), ToggleFontItalicCommand = ToggleFont("ToggleFontItalic", FontStyle.Italic), ToggleFontUnderlineCommand = ToggleFont("ToggleFontUnderline", FontStyle.Underline),
 			ToggleFontStrikethroughCommand = ToggleFont("ToggleFontStrikethrough", FontStyle.Strikeout), CircularLayoutCommand = Plain("CircularLayout"),
 			ShowContainerHeaderCommand = new DiagramCommand("ShowContainerHeader", d => { foreach(var c in d.SelectedItems.OfType<IDiagramContainer>().ToList()) c.ShowHeader = !c.ShowHeader; }, d => d.SelectedItems.OfType<IDiagramContainer>().Any());
+		// An image from the open-file dialog goes into the selected image items, or into a new image item of its size.
+		public static readonly DiagramCommand LoadImageCommand = new DiagramCommand("LoadImage", d => {
+			var image = d.ShowOpenImageDialog();
+			if(image != null) foreach(var i in d.SelectedItems.OfType<IDiagramImage>().ToList()) i.Image = image;
+		}, AnyImage);
+		public static readonly DiagramCommand InsertImageCommand = new DiagramCommand("InsertImage", d => {
+			var image = d.ShowOpenImageDialog();
+			if(image == null) return;
+			var item = d.AddImage();
+			item.Image = image;
+			DiagramImageExtensions.FitToImage(item);
+		});
+		public static readonly DiagramCommand ResetSelectedImagesCommand = new DiagramCommand("ResetSelectedImages", d => { foreach(var i in d.SelectedItems.OfType<IDiagramImage>().ToList()) i.Image = null; }, AnyImage);
 		public static readonly DiagramCommand BringToFrontCommand = Order("BringToFront", int.MaxValue), SendToBackCommand = Order("SendToBack", -int.MaxValue),
 			BringForwardCommand = Order("BringForward", 1), SendBackwardCommand = Order("SendBackward", -1);
 		public static readonly DiagramCommand SelectPointerToolCommand = Tool("SelectPointerTool", d => DiagramController.DefaultTool), SelectConnectorToolCommand = Tool("SelectConnectorTool", d => d.ConnectorTool),

@@ -28,10 +28,12 @@ namespace DevExpress.Diagram.Core {
 		IDiagramImage Image { get { return (IDiagramImage)Item; } }
 		public string Content { get { return null; } }
 		public MemoryStream GetImageStream(object image) {
-			var stream = image as Stream;
 			var path = image as string;
-			if(stream == null && path != null && File.Exists(path)) stream = File.OpenRead(path);
-			if(stream == null) return null;
+			if(path != null && File.Exists(path)) using(var file = File.OpenRead(path)) return Copy(file);
+			var stream = image as Stream;
+			return stream == null ? null : Copy(stream);
+		}
+		static MemoryStream Copy(Stream stream) {
 			var result = new MemoryStream();
 			stream.CopyTo(result);
 			result.Position = 0;
