@@ -1,6 +1,7 @@
 // Stand-in for the diagram control (DevExpress.XtraDiagram.DiagramControl): the hub that options, commands, bar items
 // and adorners go through. It keeps items and the selection, raises the events the part subscribes to, and draws
-// the page, the grid, the rulers and its items as plain outlines.
+// the page, the grid, the rulers and its items (shapes with their colours and text, images through their views).
+// The print dialog stays plain.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -254,7 +255,7 @@ namespace DevExpress.XtraDiagram {
 			return true;
 		}
 	}
-	// Paints the page, the grid, page breaks and the items as outlines.
+	// Paints the page, the grid, page breaks and the items: shapes with their colours and text, images through their views.
 	static class DiagramPainter {
 		public static void Draw(DiagramControl diagram, GraphicsCache cache) {
 			var g = cache.Graphics;
@@ -270,9 +271,10 @@ namespace DevExpress.XtraDiagram {
 					for(float y = page.Top; y <= page.Bottom && step > 2; y += step) g.DrawLine(pen, page.Left, y, page.Right, y);
 			}
 			g.DrawRectangle(Pens.Gray, page.X, page.Y, page.Width, page.Height);
-			foreach(var item in diagram.Items) DrawItem(diagram, g, item);
+			foreach(var item in diagram.Items) DrawItem(diagram, cache, item);
 		}
-		static void DrawItem(DiagramControl diagram, Graphics g, DiagramItem item) {
+		static void DrawItem(DiagramControl diagram, GraphicsCache cache, DiagramItem item) {
+			var g = cache.Graphics;
 			var vi = diagram.DiagramViewInfo;
 			var appearance = item.GetActualAppearance();
 			var pen = diagram.SelectedItems.Contains(item) ? new Pen(Color.DodgerBlue, 2) : new Pen(appearance.BorderColor.IsEmpty ? Color.Black : appearance.BorderColor);
@@ -285,14 +287,28 @@ namespace DevExpress.XtraDiagram {
 				}
 				var r = vi.LogicalRectToControlRect(item.Bounds);
 				var shape = item as DiagramShape;
-				if(shape != null && shape.Shape == DevExpress.Diagram.Core.BasicShapes.Ellipse) g.DrawEllipse(pen, r); else g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height);
+				bool ellipse = shape != null && shape.Shape == DevExpress.Diagram.Core.BasicShapes.Ellipse;
+				// An image item draws itself (its view through its decorator) in its own coordinates.
+				if(item is DiagramImage) {
+					var state = g.Save();
+					g.TranslateTransform(r.X, r.Y);
+					g.ScaleTransform(vi.ZoomFactor, vi.ZoomFactor);
+					using(var view = item.GetView(vi)) item.GetDecorator().Draw(cache, appearance, c => c, view, item.ActualSize, vi.ZoomFactor, CustomDrawItemMode.All);
+					g.Restore(state);
+				}
+				else if(ellipse) g.FillEllipse(cache.GetSolidBrush(appearance.BackColor), r);
+				else g.FillRectangle(cache.GetSolidBrush(appearance.BackColor), r);
+				if(ellipse) g.DrawEllipse(pen, r); else g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height);
 				var text = item.GetTextPropertyValue();
+				var h = appearance.TextOptions.HAlignment;
+				var v = appearance.TextOptions.VAlignment;
 				if(!string.IsNullOrEmpty(text))
-					using(var font = new Font(appearance.Font.FontFamily, appearance.Font.SizeInPoints * vi.ZoomFactor))
-					using(var format = new StringFormat { Alignment = StringAlignment.Center, LineAlignment = StringAlignment.Center })
-						g.DrawString(text, font, Brushes.Black, r, format);
+					using(var font = Utils.FontUtils.CreateFont(appearance, vi.ZoomFactor))
+					using(var format = new StringFormat { Alignment = Align(h == DevExpress.Utils.HorzAlignment.Near, h == DevExpress.Utils.HorzAlignment.Far), LineAlignment = Align(v == DevExpress.Utils.VertAlignment.Top, v == DevExpress.Utils.VertAlignment.Bottom) })
+						g.DrawString(text, font, cache.GetSolidBrush(appearance.ForeColor), r, format);
 			}
-			foreach(var child in item.ChildItems) DrawItem(diagram, g, child);
+			foreach(var child in item.ChildItems) DrawItem(diagram, cache, child);
 		}
+		static StringAlignment Align(bool near, bool far) { return near ? StringAlignment.Near : far ? StringAlignment.Far : StringAlignment.Center; }
 	}
 }
