@@ -1,5 +1,7 @@
 // Stand-in for the diagram core library (DevExpress.Diagram.Core*) that the diagram part (003) calls:
 // items and tools as interfaces, the command set and its manager, layout enums, themes, page sizes.
+// These commands stay plain, as they would rebuild the diagram engine: the automatic layouts (tree, Sugiyama,
+// tip-over, circular), undo / redo, file open / save, print and page setup.
 using System;
 using System.Collections.Generic;
 using System.Drawing;

@@ -1,5 +1,6 @@
 // Stand-in for DevExpress.Utils (points, alignments, appearance defaults, options with change events, drawing cache,
 // commands with UI states) and DevExpress.Internal helpers, as the diagram part (003) calls them.
+// BaseOptions.Assign copies nothing; the layout options take it as it is.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
