@@ -1,6 +1,7 @@
 // Stand-in for the diagram control (DevExpress.XtraDiagram.DiagramControl): the hub that options, commands, bar items
 // and adorners go through. It keeps items and the selection, raises the events the part subscribes to, and draws
-// the page, the grid, the rulers and its items as plain outlines.
+// the page, the grid, the rulers and its items (shapes with their colours and text, images through their views).
+// The print dialog stays plain.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -13,6 +14,7 @@ using DevExpress.Utils.Drawing;
 using DevExpress.XtraBars.Commands;
 using DevExpress.XtraDiagram.Adorners;
 using DevExpress.XtraDiagram.Bars;
+using DevExpress.XtraDiagram.Extensions;
 using DevExpress.XtraDiagram.Native;
 using DevExpress.XtraDiagram.Options;
 using DevExpress.XtraDiagram.ViewInfo;
@@ -47,7 +49,7 @@ namespace DevExpress.XtraDiagram {
 		public DiagramAnimationController AnimationController { get; private set; }
 		public DiagramHandler DiagramHandler { get; private set; }
 		public DiagramToolsModel RootToolsModel { get; private set; }
-		public DiagramToolsModel SelectionToolsModel { get { return selection.Count == 0 ? null : new DiagramToolsModel(n => null, (n, v) => { }); } }
+		public DiagramToolsModel SelectionToolsModel { get { return selection.Count == 0 ? null : new DiagramToolsModel(GetSelectionValue, SetSelectionValue); } }
 		public Control Toolbox { get; set; }
 		public Control PropertyGrid { get; set; }
 		public bool ContainsSelection() { return selection.Count > 0; }
@@ -63,6 +65,7 @@ namespace DevExpress.XtraDiagram {
 		public event EventHandler AnimationFinished;
 		public event EventHandler UpdateUI;
 		public event EventHandler<DiagramCustomLoadImageEventArgs> CustomLoadImage;
+		public event EventHandler<DiagramShowingOpenImageDialogEventArgs> ShowingOpenImageDialog;
 		public event EventHandler<DiagramDocumentLoadedEventArgs> DocumentLoaded;
 		public event EventHandler<DiagramShowingEditorEventArgs> ShowingEditor;
 		public event EventHandler<DiagramItemsChangedEventArgs> ItemsChanged;
@@ -128,6 +131,41 @@ namespace DevExpress.XtraDiagram {
 			}
 		}
 
+		// The selection's values by the names of the bar's edit items: read from the primary selection, written to every
+		// selected item. A colour is an edit unit: a theme colour id or a colour, each clearing the other.
+		object GetSelectionValue(string name) {
+			var item = PrimarySelection;
+			var a = item.GetActualAppearance();
+			switch(name) {
+				case "FontFamily": return new FontFamilyInfo(a.Font.Name);
+				case "FontSize": return (double?)a.Font.SizeInPoints;
+				case "ForegroundColor": return ColorUnit(item.ForegroundId, DiagramItemEditUnit.ForegroundIdProperty, a.ForeColor, DiagramItemEditUnit.ForegroundProperty);
+				case "BackgroundColor": return ColorUnit(item.BackgroundId, DiagramItemEditUnit.BackgroundIdProperty, a.BackColor, DiagramItemEditUnit.BackgroundProperty);
+				case "StrokeColor": return ColorUnit(item.StrokeId, DiagramItemEditUnit.StrokeIdProperty, a.BorderColor, DiagramItemEditUnit.StrokeProperty);
+			}
+			throw new ArgumentException(name);
+		}
+		static Tuple<string, object> ColorUnit(int? id, string idProperty, Color color, string colorProperty) {
+			return id != null ? Tuple.Create(idProperty, (object)id) : Tuple.Create(colorProperty, (object)color);
+		}
+		void SetSelectionValue(string name, object value) {
+			foreach(var item in selection) {
+				var unit = value as Tuple<string, object>;
+				switch(unit == null ? name : unit.Item1) {
+					case "FontFamily": item.SetFont(f => new Font(((FontFamilyInfo)value).Name, f.SizeInPoints, f.Style)); break;
+					case "FontSize": if(value != null) item.SetFont(f => new Font(f.FontFamily, (float)(double)value, f.Style)); break;
+					case DiagramItemEditUnit.ForegroundIdProperty: item.ForegroundId = (int?)unit.Item2; item.Appearance.ForeColor = Color.Empty; break;
+					case DiagramItemEditUnit.ForegroundProperty: item.Appearance.ForeColor = (Color)unit.Item2; item.ForegroundId = null; break;
+					case DiagramItemEditUnit.BackgroundIdProperty: item.BackgroundId = (int?)unit.Item2; item.Appearance.BackColor = Color.Empty; break;
+					case DiagramItemEditUnit.BackgroundProperty: item.Appearance.BackColor = (Color)unit.Item2; item.BackgroundId = null; break;
+					case DiagramItemEditUnit.StrokeIdProperty: item.StrokeId = (int?)unit.Item2; item.Appearance.BorderColor = Color.Empty; break;
+					case DiagramItemEditUnit.StrokeProperty: item.Appearance.BorderColor = (Color)unit.Item2; item.StrokeId = null; break;
+					default: throw new ArgumentException(name);
+				}
+			}
+			OnStateChanged();
+		}
+
 		// Drag and drop: a dragged diagram tool is taken over by the control; other data goes to the public events.
 		static DiagramTool GetTool(DragEventArgs e) { return e.Data == null ? null : e.Data.GetFormats().Select(f => e.Data.GetData(f) as DiagramTool).FirstOrDefault(x => x != null); }
 		internal override bool OnDragEnterInternal(DragEventArgs e) { if(GetTool(e) == null) return false; e.Effect = DragDropEffects.Copy; return true; }
@@ -170,12 +208,28 @@ namespace DevExpress.XtraDiagram {
 		DiagramTool IDiagramControl.EllipseTool { get { return OptionsBehavior.EllipseTool; } }
 		DiagramTool IDiagramControl.RightTriangleTool { get { return OptionsBehavior.RightTriangleTool; } }
 		DiagramTool IDiagramControl.HexagonTool { get { return OptionsBehavior.HexagonTool; } }
-		void IDiagramControl.BringToFront(IDiagramItem item, bool toFront) {
-			var i = (DiagramItem)item;
-			var list = i.ParentItems;
-			if(list == null) return;
-			list.Remove(i);
-			if(toFront) list.Add(i); else list.Insert(0, i);
+		IEnumerable<IDiagramItem> IDiagramControl.Items { get { return Items; } }
+		ThicknessInfo IDiagramControl.FitToDrawingMargin { get { return OptionsView.FitToDrawingMargin.ToThickness(); } }
+		void IDiagramControl.DeleteItems(IEnumerable<IDiagramItem> items) { foreach(DiagramItem i in items) if(i.ParentItems != null) i.ParentItems.Remove(i); }
+		// Asks for an image: a ShowingOpenImageDialog handler may give one (or cancel), otherwise the open-file dialog does.
+		object IDiagramControl.ShowOpenImageDialog() {
+			var e = new DiagramShowingOpenImageDialogEventArgs("Image Files|*.bmp;*.gif;*.jpg;*.jpeg;*.png|All Files (*.*)|*.*", "Open Image", string.Empty, null);
+			if(ShowingOpenImageDialog != null) ShowingOpenImageDialog(this, e);
+			if(e.Cancel || e.ImageSourceToOpen != null) return e.ImageSourceToOpen;
+			using(var dialog = new OpenFileDialog { Filter = e.Filter, Title = e.Title, InitialDirectory = e.InitialDirectory })
+				return dialog.ShowDialog(this) == DialogResult.OK ? dialog.FileName : null;
+		}
+		IDiagramImage IDiagramControl.AddImage() { var image = new DiagramImage(); Items.Add(image); SelectItems(image); return image; }
+		// Moves each item by step places in its list (towards the end for a positive step), in place. The item furthest
+		// along goes first and none passes one moved before it, so the items keep their order among themselves.
+		void IDiagramControl.MoveItems(IEnumerable<IDiagramItem> items, int step) {
+			var moved = new List<DiagramItem>();
+			foreach(var i in items.Cast<DiagramItem>().Where(x => x.ParentItems != null).OrderByDescending(x => Math.Sign(step) * x.ParentItems.IndexOf(x)).ToList()) {
+				var list = i.ParentItems;
+				int from = list.IndexOf(i), done = moved.Count(x => x.ParentItems == list);
+				list.Move(from, step > 0 ? (int)Math.Min(list.Count - 1 - done, (long)from + step) : (int)Math.Max(done, (long)from + step));
+				moved.Add(i);
+			}
 		}
 		void IDiagramControl.Export(DiagramExportFormat format) { ExportDiagram(format); }
 	}
@@ -201,7 +255,7 @@ namespace DevExpress.XtraDiagram {
 			return true;
 		}
 	}
-	// Paints the page, the grid, page breaks and the items as outlines.
+	// Paints the page, the grid, page breaks and the items: shapes with their colours and text, images through their views.
 	static class DiagramPainter {
 		public static void Draw(DiagramControl diagram, GraphicsCache cache) {
 			var g = cache.Graphics;
@@ -217,9 +271,10 @@ namespace DevExpress.XtraDiagram {
 					for(float y = page.Top; y <= page.Bottom && step > 2; y += step) g.DrawLine(pen, page.Left, y, page.Right, y);
 			}
 			g.DrawRectangle(Pens.Gray, page.X, page.Y, page.Width, page.Height);
-			foreach(var item in diagram.Items) DrawItem(diagram, g, item);
+			foreach(var item in diagram.Items) DrawItem(diagram, cache, item);
 		}
-		static void DrawItem(DiagramControl diagram, Graphics g, DiagramItem item) {
+		static void DrawItem(DiagramControl diagram, GraphicsCache cache, DiagramItem item) {
+			var g = cache.Graphics;
 			var vi = diagram.DiagramViewInfo;
 			var appearance = item.GetActualAppearance();
 			var pen = diagram.SelectedItems.Contains(item) ? new Pen(Color.DodgerBlue, 2) : new Pen(appearance.BorderColor.IsEmpty ? Color.Black : appearance.BorderColor);
@@ -232,14 +287,28 @@ namespace DevExpress.XtraDiagram {
 				}
 				var r = vi.LogicalRectToControlRect(item.Bounds);
 				var shape = item as DiagramShape;
-				if(shape != null && shape.Shape == DevExpress.Diagram.Core.BasicShapes.Ellipse) g.DrawEllipse(pen, r); else g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height);
+				bool ellipse = shape != null && shape.Shape == DevExpress.Diagram.Core.BasicShapes.Ellipse;
+				// An image item draws itself (its view through its decorator) in its own coordinates.
+				if(item is DiagramImage) {
+					var state = g.Save();
+					g.TranslateTransform(r.X, r.Y);
+					g.ScaleTransform(vi.ZoomFactor, vi.ZoomFactor);
+					using(var view = item.GetView(vi)) item.GetDecorator().Draw(cache, appearance, c => c, view, item.ActualSize, vi.ZoomFactor, CustomDrawItemMode.All);
+					g.Restore(state);
+				}
+				else if(ellipse) g.FillEllipse(cache.GetSolidBrush(appearance.BackColor), r);
+				else g.FillRectangle(cache.GetSolidBrush(appearance.BackColor), r);
+				if(ellipse) g.DrawEllipse(pen, r); else g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height);
 				var text = item.GetTextPropertyValue();
+				var h = appearance.TextOptions.HAlignment;
+				var v = appearance.TextOptions.VAlignment;
 				if(!string.IsNullOrEmpty(text))
-					using(var font = new Font(appearance.Font.FontFamily, appearance.Font.SizeInPoints * vi.ZoomFactor))
-					using(var format = new StringFormat { Alignment = StringAlignment.Center, LineAlignment = StringAlignment.Center })
-						g.DrawString(text, font, Brushes.Black, r, format);
+					using(var font = Utils.FontUtils.CreateFont(appearance, vi.ZoomFactor))
+					using(var format = new StringFormat { Alignment = Align(h == DevExpress.Utils.HorzAlignment.Near, h == DevExpress.Utils.HorzAlignment.Far), LineAlignment = Align(v == DevExpress.Utils.VertAlignment.Top, v == DevExpress.Utils.VertAlignment.Bottom) })
+						g.DrawString(text, font, cache.GetSolidBrush(appearance.ForeColor), r, format);
 			}
-			foreach(var child in item.ChildItems) DrawItem(diagram, g, child);
+			foreach(var child in item.ChildItems) DrawItem(diagram, cache, child);
 		}
+		static StringAlignment Align(bool near, bool far) { return near ? StringAlignment.Near : far ? StringAlignment.Far : StringAlignment.Center; }
 	}
 }

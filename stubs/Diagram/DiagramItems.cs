@@ -88,6 +88,13 @@ namespace DevExpress.XtraDiagram {
 			item.SetParent(this, Diagram);
 			if(Diagram != null) Diagram.OnItemsChanged(item, ItemsChangedAction.Added);
 		}
+		// Changes an item's place without taking it out, so it keeps its selection and no change of the items is raised.
+		internal void Move(int from, int to) {
+			var item = Items[from];
+			Items.RemoveAt(from);
+			Items.Insert(to, item);
+			if(Diagram != null) Diagram.OnStateChanged();
+		}
 		protected override void RemoveItem(int index) {
 			var item = this[index];
 			base.RemoveItem(index);
@@ -144,6 +151,8 @@ namespace DevExpress.XtraDiagram {
 			if(result.ForeColor.IsEmpty) result.ForeColor = Color.Black;
 			return result;
 		}
+		// Gives the item its own font, made from its actual font.
+		internal void SetFont(Func<Font, Font> change) { Appearance.Font = change(GetActualAppearance().Font); OnPropertiesChanged(); }
 		public DiagramAppearanceObject PaintAppearance { get { var a = GetActualAppearance(); OnPaintAppearanceInitialized(); return a; } }
 		public IDiagramControl GetRootDiagram() { return Owner; }
 		public virtual string GetTextPropertyValue() { return Content; }
@@ -151,6 +160,11 @@ namespace DevExpress.XtraDiagram {
 		double IDiagramItem.Angle { get { return angle; } set { Angle = (float)value; } }
 		System.Windows.Rect IDiagramItem.Bounds { get { return ConvertHelper.ToCoreRect(bounds); } set { Bounds = ConvertHelper.ToWinRect(value); } }
 		bool IDiagramItem.IsSelected { get { return Owner != null && Owner.SelectedItems.Contains(this); } }
+		FontStyle IDiagramItem.FontStyle { get { return GetActualAppearance().Font.Style; } set { SetFont(f => new Font(f, value)); } }
+		double IDiagramItem.FontSize { get { return GetActualAppearance().Font.SizeInPoints; } set { SetFont(f => new Font(f.FontFamily, (float)value, f.Style)); } }
+		// Justify has no alignment of its own here: it is the default.
+		TextAlignmentKind IDiagramItem.TextAlignment { set { Appearance.TextOptions.HAlignment = new[] { HorzAlignment.Near, HorzAlignment.Center, HorzAlignment.Far, HorzAlignment.Default }[(int)value]; OnPropertiesChanged(); } }
+		VerticalAlignmentKind IDiagramItem.VerticalAlignment { set { Appearance.TextOptions.VAlignment = new[] { VertAlignment.Top, VertAlignment.Center, VertAlignment.Bottom }[(int)value]; OnPropertiesChanged(); } }
 	}
 	public class DiagramShape : DiagramItem, IDiagramShapeBase {
 		public DiagramShape() { Shape = DevExpress.Diagram.Core.BasicShapes.Rectangle; }

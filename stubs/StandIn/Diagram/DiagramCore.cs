@@ -1,5 +1,7 @@
 // Stand-in for the diagram core library (DevExpress.Diagram.Core*) that the diagram part (003) calls:
 // items and tools as interfaces, the command set and its manager, layout enums, themes, page sizes.
+// These commands stay plain, as they would rebuild the diagram engine: the automatic layouts (tree, Sugiyama,
+// tip-over, circular), undo / redo, file open / save, print and page setup.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -104,6 +106,10 @@ namespace DevExpress.Diagram.Core {
 		System.Windows.Rect Bounds { get; set; }
 		bool IsSelected { get; }
 		DiagramItemStyleId ThemeStyleId { get; set; }
+		FontStyle FontStyle { get; set; }
+		double FontSize { get; set; }
+		TextAlignmentKind TextAlignment { set; }
+		VerticalAlignmentKind VerticalAlignment { set; }
 	}
 	public interface IDiagramShapeBase : IDiagramItem {
 		string ContentBase { get; }
@@ -149,7 +155,12 @@ namespace DevExpress.Diagram.Core {
 		DiagramTool EllipseTool { get; }
 		DiagramTool RightTriangleTool { get; }
 		DiagramTool HexagonTool { get; }
-		void BringToFront(IDiagramItem item, bool toFront);
+		IEnumerable<IDiagramItem> Items { get; }
+		ThicknessInfo FitToDrawingMargin { get; }
+		void DeleteItems(IEnumerable<IDiagramItem> items);
+		object ShowOpenImageDialog();
+		IDiagramImage AddImage();
+		void MoveItems(IEnumerable<IDiagramItem> items, int step);
 		void Export(DiagramExportFormat format);
 	}
 
@@ -187,26 +198,47 @@ namespace DevExpress.Diagram.Core {
 	}
 	public static class DiagramCommandsBase {
 		static bool Any(IDiagramControl d) { return d.SelectedItems.Any(); }
+		static bool AnyImage(IDiagramControl d) { return d.SelectedItems.OfType<IDiagramImage>().Any(); }
 		static DiagramCommand Plain(string name) { return new DiagramCommand(name, d => { }); }
-		static DiagramCommand OnSelection(string name) { return new DiagramCommand(name, d => { }, Any); }
 		static DiagramCommand Tool(string name, Func<IDiagramControl, DiagramTool> tool) { return new DiagramCommand(name, d => d.ActiveTool = tool(d)); }
 		static DiagramCommand<T> Each<TItem, T>(string name, Action<TItem, T> set) where TItem : class, IDiagramItem {
 			return new DiagramCommand<T>(name, (d, p) => { foreach(var i in d.SelectedItems.OfType<TItem>().ToList()) set(i, p); }, (d, p) => d.SelectedItems.OfType<TItem>().Any());
 		}
-		static DiagramCommand Order(string name, bool toFront) {
-			return new DiagramCommand(name, d => { foreach(var i in d.SelectedItems.ToList()) d.BringToFront(i, toFront); }, Any);
+		// A style goes on (or, where the primary selection has it, off) for every selected item.
+		static DiagramCommand ToggleFont(string name, FontStyle style) {
+			return new DiagramCommand(name, d => { bool on = (d.PrimarySelection.FontStyle & style) == 0; foreach(var i in d.SelectedItems.ToList()) i.FontStyle = on ? i.FontStyle | style : i.FontStyle & ~style; }, Any);
 		}
+		static readonly double[] FontSizes = { 8, 9, 10, 11, 12, 14, 16, 18, 20, 22, 24, 26, 28, 36, 48, 72 };
+		static DiagramCommand StepFontSize(string name, bool up) {
+			return new DiagramCommand(name, d => {
+				foreach(var i in d.SelectedItems.ToList()) i.FontSize = up ? FontSizes.Where(s => s > i.FontSize).DefaultIfEmpty(i.FontSize).First() : FontSizes.Where(s => s < i.FontSize).DefaultIfEmpty(i.FontSize).Last();
+			}, Any);
+		}
+		static DiagramCommand Order(string name, int step) { return new DiagramCommand(name, d => d.MoveItems(d.SelectedItems.ToList(), step), Any); }
 		public static readonly DiagramCommand EmptyCommand = Plain("Empty");
-		public static readonly DiagramCommand DeleteCommand = OnSelection("Delete");
-		public static readonly DiagramCommand UndoCommand = Plain("Undo"), RedoCommand = Plain("Redo"), NewFileCommand = Plain("NewFile"), OpenFileCommand = Plain("OpenFile"),
+		public static readonly DiagramCommand DeleteCommand = new DiagramCommand("Delete", d => d.DeleteItems(d.SelectedItems.ToList()), Any),
+			NewFileCommand = new DiagramCommand("NewFile", d => d.DeleteItems(d.Items.ToList()));
+		public static readonly DiagramCommand UndoCommand = Plain("Undo"), RedoCommand = Plain("Redo"), OpenFileCommand = Plain("OpenFile"),
 			SaveFileCommand = Plain("SaveFile"), SaveFileAsCommand = Plain("SaveFileAs"), ShowPrintPreviewCommand = Plain("ShowPrintPreview"), PrintCommand = Plain("Print"),
-			QuickPrintCommand = Plain("QuickPrint"), InsertImageCommand = Plain("InsertImage"), LoadImageCommand = OnSelection("LoadImage"),
-			ResetSelectedImagesCommand = OnSelection("ResetSelectedImages"), IncreaseFontSizeCommand = OnSelection("IncreaseFontSize"), DecreaseFontSizeCommand = OnSelection("DecreaseFontSize"),
-			ToggleFontBoldCommand = OnSelection("ToggleFontBold"), ToggleFontItalicCommand = OnSelection("ToggleFontItalic"), ToggleFontUnderlineCommand = OnSelection("ToggleFontUnderline"),
-			ToggleFontStrikethroughCommand = OnSelection("ToggleFontStrikethrough"), CircularLayoutCommand = Plain("CircularLayout"), FitToDrawingCommand = Plain("FitToDrawing"),
+			QuickPrintCommand = Plain("QuickPrint"), IncreaseFontSizeCommand = StepFontSize("IncreaseFontSize", true), DecreaseFontSizeCommand = StepFontSize("DecreaseFontSize", false),
+			ToggleFontBoldCommand = ToggleFont("ToggleFontBold", FontStyle.Bold), ToggleFontItalicCommand = ToggleFont("ToggleFontItalic", FontStyle.Italic), ToggleFontUnderlineCommand = ToggleFont("ToggleFontUnderline", FontStyle.Underline),
+			ToggleFontStrikethroughCommand = ToggleFont("ToggleFontStrikethrough", FontStyle.Strikeout), CircularLayoutCommand = Plain("CircularLayout"),
 			ShowContainerHeaderCommand = new DiagramCommand("ShowContainerHeader", d => { foreach(var c in d.SelectedItems.OfType<IDiagramContainer>().ToList()) c.ShowHeader = !c.ShowHeader; }, d => d.SelectedItems.OfType<IDiagramContainer>().Any());
-		public static readonly DiagramCommand BringToFrontCommand = Order("BringToFront", true), SendToBackCommand = Order("SendToBack", false),
-			BringForwardCommand = Order("BringForward", true), SendBackwardCommand = Order("SendBackward", false);
+		// An image from the open-file dialog goes into the selected image items, or into a new image item of its size.
+		public static readonly DiagramCommand LoadImageCommand = new DiagramCommand("LoadImage", d => {
+			var image = d.ShowOpenImageDialog();
+			if(image != null) foreach(var i in d.SelectedItems.OfType<IDiagramImage>().ToList()) i.Image = image;
+		}, AnyImage);
+		public static readonly DiagramCommand InsertImageCommand = new DiagramCommand("InsertImage", d => {
+			var image = d.ShowOpenImageDialog();
+			if(image == null) return;
+			var item = d.AddImage();
+			item.Image = image;
+			DiagramImageExtensions.FitToImage(item);
+		});
+		public static readonly DiagramCommand ResetSelectedImagesCommand = new DiagramCommand("ResetSelectedImages", d => { foreach(var i in d.SelectedItems.OfType<IDiagramImage>().ToList()) i.Image = null; }, AnyImage);
+		public static readonly DiagramCommand BringToFrontCommand = Order("BringToFront", int.MaxValue), SendToBackCommand = Order("SendToBack", -int.MaxValue),
+			BringForwardCommand = Order("BringForward", 1), SendBackwardCommand = Order("SendBackward", -1);
 		public static readonly DiagramCommand SelectPointerToolCommand = Tool("SelectPointerTool", d => DiagramController.DefaultTool), SelectConnectorToolCommand = Tool("SelectConnectorTool", d => d.ConnectorTool),
 			SelectPanToolCommand = Tool("SelectPanTool", d => d.PanTool), SelectRectangleToolCommand = Tool("SelectRectangleTool", d => d.RectangleTool),
 			SelectEllipseToolCommand = Tool("SelectEllipseTool", d => d.EllipseTool), SelectRightTriangleToolCommand = Tool("SelectRightTriangleTool", d => d.RightTriangleTool),
@@ -214,6 +246,11 @@ namespace DevExpress.Diagram.Core {
 		// Zooms so that the page (or its width) fits the viewport.
 		public static readonly DiagramCommand FitToPageCommand = new DiagramCommand("FitToPage", d => d.ZoomFactor = Math.Min(d.ViewportSize.Width / d.PageSize.Width, d.ViewportSize.Height / d.PageSize.Height)),
 			FitToWidthCommand = new DiagramCommand("FitToWidth", d => d.ZoomFactor = d.ViewportSize.Width / d.PageSize.Width);
+		// Zooms so that the items and the margin after them fit the viewport (the view shows the page from its origin).
+		public static readonly DiagramCommand FitToDrawingCommand = new DiagramCommand("FitToDrawing", d => {
+			double right = d.Items.Max(i => i.Bounds.Right), bottom = d.Items.Max(i => i.Bounds.Bottom);
+			d.ZoomFactor = Math.Min(d.ViewportSize.Width / (right + d.FitToDrawingMargin.Right), d.ViewportSize.Height / (bottom + d.FitToDrawingMargin.Bottom));
+		}, d => d.Items.Any());
 		public static readonly DiagramCommand<double> RotateCommand = Each<IDiagramItem, double>("Rotate", (i, a) => i.Angle = ((i.Angle + a) % 360 + 360) % 360);
 		public static readonly DiagramCommand<ImageFlipMode> FlipImageCommand = Each<IDiagramImage, ImageFlipMode>("FlipImage", (i, m) => i.FlipMode = (ImageFlipMode)((int)i.FlipMode ^ (int)m));
 		public static readonly DiagramCommand<StretchMode> SetSelectedImagesStretchModeCommand = Each<IDiagramImage, StretchMode>("SetSelectedImagesStretchMode", (i, m) => i.StretchMode = m);
@@ -221,8 +258,8 @@ namespace DevExpress.Diagram.Core {
 			(i, s) => i.Bounds = new System.Windows.Rect(i.Bounds.Location, new WSize(i.SourceImageSize.Width * s, i.SourceImageSize.Height * s)));
 		public static readonly DiagramCommand<ContainerShapeDescription> SetSelectedContainersShapeCommand = Each<IDiagramContainer, ContainerShapeDescription>("SetSelectedContainersShape", (c, s) => c.Shape = s);
 		public static readonly DiagramCommand<ConnectorType> ChangeConnectorTypeCommand = Each<IDiagramConnector, ConnectorType>("ChangeConnectorType", (c, t) => c.Type = t);
-		public static readonly DiagramCommand<VerticalAlignmentKind> SetVerticalAlignmentCommand = new DiagramCommand<VerticalAlignmentKind>("SetVerticalAlignment", (d, p) => { }, (d, p) => Any(d));
-		public static readonly DiagramCommand<TextAlignmentKind> SetHorizontalAlignmentCommand = new DiagramCommand<TextAlignmentKind>("SetHorizontalAlignment", (d, p) => { }, (d, p) => Any(d));
+		public static readonly DiagramCommand<VerticalAlignmentKind> SetVerticalAlignmentCommand = Each<IDiagramItem, VerticalAlignmentKind>("SetVerticalAlignment", (i, a) => i.VerticalAlignment = a);
+		public static readonly DiagramCommand<TextAlignmentKind> SetHorizontalAlignmentCommand = Each<IDiagramItem, TextAlignmentKind>("SetHorizontalAlignment", (i, a) => i.TextAlignment = a);
 		public static readonly DiagramCommand<DiagramExportFormat> ExportDiagramCommand = new DiagramCommand<DiagramExportFormat>("ExportDiagram", (d, f) => d.Export(f));
 		public static readonly DiagramCommand<PageSetupTabs> SetPageParametersCommand = new DiagramCommand<PageSetupTabs>("SetPageParameters", (d, p) => { });
 		public static readonly DiagramCommand<DiagramTool> UseToolCommand = new DiagramCommand<DiagramTool>("UseTool", (d, t) => d.ActiveTool = t);
