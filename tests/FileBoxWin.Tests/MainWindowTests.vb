@@ -33,20 +33,26 @@ Public Class MainWindowTests
         app.ShowViewStrategy.CloseAllWindows()
     End Sub
 
+    ''' <summary>Runs Tools, 切换语言 choosing the language; gives back the reopened main window's menu captions.</summary>
+    Private Shared Function ChangeLanguage(app As XafApplication, name As String) As String()
+        RunAnswering(Sub() CType(FindAction(app.MainWindow, "ChangeLanguage"), SimpleAction).DoExecute(),
+                     Sub(form)
+                         Dim box = form.Controls.OfType(Of ComboBox)().Single()
+                         box.SelectedItem = box.Items.Cast(Of KeyValuePair(Of String, String)).Single(Function(i) i.Key = name)
+                         CType(form.AcceptButton, Button).PerformClick()
+                     End Sub)
+        Return Template(app.MainWindow).ActionsMenu.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text).ToArray()
+    End Function
+
     <Fact>
     Public Sub ChangeLanguageReopensTheStartupWindowInTheChosenLanguage()
         Dim app = StartApp()
         Dim oldMain = app.MainWindow
-        RunAnswering(Sub() CType(FindAction(oldMain, "ChangeLanguage"), SimpleAction).DoExecute(),
-                     Sub(form)
-                         Dim box = form.Controls.OfType(Of ComboBox)().Single()
-                         box.SelectedItem = box.Items.Cast(Of KeyValuePair(Of String, String)).Single(Function(i) i.Key = "cnt")
-                         CType(form.AcceptButton, Button).PerformClick()
-                     End Sub)
-        Assert.Equal("cnt", app.CurrentLanguage)
+        Dim english = ChangeLanguage(app, "en")
         Assert.True(oldMain.Template.IsDisposed)
         Assert.NotSame(oldMain, app.ShowViewStrategy.MainWindow)
         Assert.Equal(MdiMode.Tabbed, CType(app.ShowViewStrategy, MdiShowViewStrategy).MdiMode)
+        Assert.NotEqual(english, ChangeLanguage(app, "cn"))
         app.ShowViewStrategy.CloseAllWindows()
     End Sub
 

@@ -10,7 +10,7 @@ using DevExpress.ExpressApp.Win;
 namespace DevExpress.ExpressApp.SystemModule {
 	public class NewObjectViewController : ViewController<ListView> {
 		public NewObjectViewController() {
-			NewObjectAction = new SimpleAction(this, "New", "ObjectsCreation") { Caption = "New" };
+			NewObjectAction = new SimpleAction(this, "New", "ObjectsCreation") { Caption = HostTexts.Get("New") };
 			NewObjectAction.Execute += (s, e) => {
 				var objectSpace = Application.CreateObjectSpace();
 				var obj = objectSpace.CreateObject(View.ObjectTypeInfo.Type);
@@ -27,7 +27,7 @@ namespace DevExpress.ExpressApp.SystemModule {
 	/// <summary>Saves the detail view's object; broken rules are shown and nothing is saved.</summary>
 	public class ModificationsController : ViewController<DetailView> {
 		public ModificationsController() {
-			SaveAction = new SimpleAction(this, "Save", "Save") { Caption = "Save" };
+			SaveAction = new SimpleAction(this, "Save", "Save") { Caption = HostTexts.Get("Save") };
 			SaveAction.Execute += (s, e) => Save();
 		}
 		public SimpleAction SaveAction { get; }
@@ -51,7 +51,7 @@ namespace DevExpress.ExpressApp.SystemModule {
 	/// <summary>Deletes the selected objects of a list, or the object of a detail view (closing its window).</summary>
 	public class DeleteObjectsViewController : ViewController<ObjectView> {
 		public DeleteObjectsViewController() {
-			DeleteAction = new SimpleAction(this, "Delete", "Edit") { Caption = "Delete", ConfirmationMessage = "You are about to delete the selected record(s). Do you want to proceed?" };
+			DeleteAction = new SimpleAction(this, "Delete", "Edit") { Caption = HostTexts.Get("Delete"), ConfirmationMessage = HostTexts.Get("You are about to delete the selected record(s). Do you want to proceed?") };
 			DeleteAction.Execute += (s, e) => {
 				var objects = View is ListView list ? list.SelectedObjects.ToList() : new[] { ((DetailView)View).CurrentObject }.ToList();
 				foreach(var obj in objects) View.ObjectSpace.Delete(obj);
@@ -68,7 +68,7 @@ namespace DevExpress.ExpressApp.SystemModule {
 
 	public class RefreshController : ViewController<ListView> {
 		public RefreshController() {
-			RefreshAction = new SimpleAction(this, "Refresh", "View") { Caption = "Refresh" };
+			RefreshAction = new SimpleAction(this, "Refresh", "View") { Caption = HostTexts.Get("Refresh") };
 			RefreshAction.Execute += (s, e) => View.Refresh();
 		}
 		public SimpleAction RefreshAction { get; }

@@ -1,7 +1,7 @@
 // Stand-in for the Windows host of DevExpress.ExpressApp.Win: WinApplication (setup, database update, logon, main
 // window, message loop), the show-view strategies, the window templates (navigation, actions by category, the
-// current view), the Win system module and its controllers, the splash screen, and the small helpers the program
-// calls (Tracing, ModelCacheManager, EditModelPermission, DisposeContainer).
+// current view), the Win system module and its controllers, the splash screen, the host's own texts in the program's
+// languages, and the small helpers the program calls (Tracing, ModelCacheManager, EditModelPermission, DisposeContainer).
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -58,7 +58,11 @@ namespace DevExpress.ExpressApp {
 			Model = new ModelApplication(CreateModelOptions(), TypesInfo.PersistentTypes) { Title = Title ?? ApplicationName };
 		}
 		protected virtual IModelOptions CreateModelOptions() { return new ModelOptionsWin(); }
-		public void SetLanguage(string languageName) { CurrentLanguage = languageName; }
+		/// <summary>Sets the language of the host's own texts (windows opened from now on) and the UI thread's culture.</summary>
+		public void SetLanguage(string languageName) {
+			CurrentLanguage = languageName;
+			System.Threading.Thread.CurrentThread.CurrentUICulture = new System.Globalization.CultureInfo(HostTexts.SetLanguage(languageName));
+		}
 		public IList<Controller> CreateControllers() { return controllerTypes.Select(t => (Controller)Activator.CreateInstance(t)).ToList(); }
 		public Window CreateWindow(bool isMain) { return new Window(this, isMain, CreateControllers()); }
 		internal void OnWindowCreated(Window window) { WindowCreated?.Invoke(this, new WindowCreatedEventArgs(window)); }
@@ -105,6 +109,29 @@ namespace DevExpress.ExpressApp {
 }
 
 namespace DevExpress.ExpressApp {
+	/// <summary>The texts the host shows itself (menu categories, standard actions, logon window) by the program's
+	/// language names en, cn and cnt; the English text is the key. An unknown name keeps English.</summary>
+	static class HostTexts {
+		static readonly string[] languages = { "cn", "cnt" }, cultures = { "zh-Hans", "zh-Hant" };
+		static readonly Dictionary<string, string[]> texts = new Dictionary<string, string[]> {
+			{ "ObjectsCreation", new[] { "新建", "新增" } }, { "Save", new[] { "保存", "儲存" } }, { "Edit", new[] { "编辑", "編輯" } },
+			{ "RecordEdit", new[] { "记录编辑", "記錄編輯" } }, { "View", new[] { "视图", "檢視" } }, { "Tools", new[] { "工具", "工具" } },
+			{ "New", new[] { "新建", "新增" } }, { "Delete", new[] { "删除", "刪除" } }, { "Refresh", new[] { "刷新", "重新整理" } },
+			{ "You are about to delete the selected record(s). Do you want to proceed?", new[] { "将删除所选记录，是否继续？", "將刪除所選記錄，是否繼續？" } },
+			{ "Edit Model", new[] { "编辑模型", "編輯模型" } }, { "The model editor is not part of this build.", new[] { "此版本不含模型编辑器。", "此版本不含模型編輯器。" } },
+			{ "Choose Skin", new[] { "选择皮肤", "選擇外觀" } }, { "Logon", new[] { "登录", "登入" } }, { "UserName", new[] { "用户名", "使用者名稱" } },
+			{ "Password", new[] { "密码", "密碼" } }, { "Log On", new[] { "登录", "登入" } }, { "Cancel", new[] { "取消", "取消" } },
+			{ "Login failed for '{0}'. Make sure your user name and password are correct.", new[] { "用户“{0}”登录失败，请检查用户名和密码。", "使用者「{0}」登入失敗，請檢查使用者名稱和密碼。" } },
+		};
+		static int column = -1;
+		/// <summary>Chooses the language; gives back its culture's name.</summary>
+		public static string SetLanguage(string languageName) {
+			column = Array.IndexOf(languages, languageName);
+			return column < 0 ? "en" : cultures[column];
+		}
+		public static string Get(string english) { return column >= 0 && texts.TryGetValue(english, out var text) ? text[column] : english; }
+	}
+
 	/// <summary>Opens windows: the main window with the navigation, and a window per detail view.</summary>
 	public abstract class ShowViewStrategyBase {
 		readonly List<Window> windows = new List<Window>();
@@ -274,7 +301,7 @@ namespace DevExpress.ExpressApp.Win.Templates {
 			if(IsDisposed) return;
 			menu.Items.Clear();
 			foreach(var category in AvailableActions.GroupBy(a => a.Category ?? "Default").OrderBy(g => Array.IndexOf(categoryOrder, g.Key) < 0 ? 99 : Array.IndexOf(categoryOrder, g.Key))) {
-				var top = new ToolStripMenuItem(category.Key);
+				var top = new ToolStripMenuItem(HostTexts.Get(category.Key));
 				foreach(var action in category) {
 					var item = new ToolStripMenuItem(action.Caption ?? action.Id) { Enabled = action.Enabled, Tag = action };
 					item.Click += (s, e) => Execute((ActionBase)((ToolStripItem)s).Tag);
@@ -305,8 +332,8 @@ namespace DevExpress.ExpressApp.Win.SystemModule {
 	/// <summary>Offers the model editor, while model editing is granted.</summary>
 	public class EditModelController : WindowController {
 		public EditModelController() {
-			EditModelAction = new SimpleAction(this, "EditModel", "Tools") { Caption = "Edit Model" };
-			EditModelAction.Execute += (s, e) => MessageBox.Show("The model editor is not part of this build.", EditModelAction.Caption);
+			EditModelAction = new SimpleAction(this, "EditModel", "Tools") { Caption = HostTexts.Get("Edit Model") };
+			EditModelAction.Execute += (s, e) => MessageBox.Show(HostTexts.Get("The model editor is not part of this build."), EditModelAction.Caption);
 		}
 		public SimpleAction EditModelAction { get; }
 		protected override void OnActivated() {
@@ -318,7 +345,7 @@ namespace DevExpress.ExpressApp.Win.SystemModule {
 	public class ChooseSkinController : WindowController {
 		public ChooseSkinController() {
 			TargetWindowType = WindowType.Main;
-			ChooseSkinAction = new SimpleAction(this, "ChooseSkin", "Tools") { Caption = "Choose Skin" };
+			ChooseSkinAction = new SimpleAction(this, "ChooseSkin", "Tools") { Caption = HostTexts.Get("Choose Skin") };
 		}
 		public SimpleAction ChooseSkinAction { get; }
 	}
@@ -363,15 +390,15 @@ namespace DevExpress.ExpressApp.Win {
 		readonly XafApplication application;
 		public LogonForm(XafApplication application) {
 			this.application = application;
-			Text = (application.Title ?? application.ApplicationName) + " - Logon";
+			Text = (application.Title ?? application.ApplicationName) + " - " + HostTexts.Get("Logon");
 			FormBorderStyle = FormBorderStyle.FixedDialog; StartPosition = FormStartPosition.CenterScreen; MaximizeBox = MinimizeBox = false;
 			var table = new TableLayoutPanel { Dock = DockStyle.Fill, ColumnCount = 2, Padding = new Padding(10) };
 			foreach(var property in application.Security.LogonParameters.GetType().GetProperties().Where(p => p.PropertyType == typeof(string))) {
-				table.Controls.Add(new Label { Text = property.Name + ":", AutoSize = true, Padding = new Padding(0, 6, 0, 0) });
+				table.Controls.Add(new Label { Text = HostTexts.Get(property.Name) + ":", AutoSize = true, Padding = new Padding(0, 6, 0, 0) });
 				table.Controls.Add(new TextBox { Name = property.Name, Width = 200, UseSystemPasswordChar = property.Name == "Password", Text = (string)property.GetValue(application.Security.LogonParameters, null) });
 			}
-			var ok = new Button { Text = "Log On" };
-			var cancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel };
+			var ok = new Button { Text = HostTexts.Get("Log On") };
+			var cancel = new Button { Text = HostTexts.Get("Cancel"), DialogResult = DialogResult.Cancel };
 			ok.Click += (s, e) => TryLogon();
 			table.Controls.Add(ok); table.Controls.Add(cancel);
 			Controls.Add(table);
@@ -384,7 +411,11 @@ namespace DevExpress.ExpressApp.Win {
 			try {
 				application.Logon();
 				DialogResult = DialogResult.OK;
-			} catch(Exception e) { MessageBox.Show(e.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning); }
+			} catch(Exception e) {
+				// The security library's refusal (its AuthenticationException names the user) is told in the window's language.
+				var user = e.GetType().Name == "AuthenticationException" ? e.GetType().GetProperty("UserName")?.GetValue(e, null) : null;
+				MessageBox.Show(user == null ? e.Message : string.Format(HostTexts.Get("Login failed for '{0}'. Make sure your user name and password are correct."), user), Text, MessageBoxButtons.OK, MessageBoxIcon.Warning);
+			}
 		}
 		public bool Logon() { return ShowDialog() == DialogResult.OK; }
 	}
