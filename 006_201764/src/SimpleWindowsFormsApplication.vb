@@ -8,12 +8,12 @@ Imports System.Collections.Generic
 ''' <summary>
 ''' The file box application: the system and security modules, the file box data module (which requires the rest),
 ''' its Windows module and the document editors. Users log on with user name and password. A file handed to
-''' LoadFile opens once the main window is up.
+''' LoadFile opens once the main window is up, each in turn.
 ''' </summary>
 Public Class SimpleWindowsFormsApplication
     Inherits WinApplication
 
-    Private _pendingFile As String
+    Private ReadOnly _pendingFiles As New Collections.Concurrent.ConcurrentQueue(Of String)
 
     Public Sub New()
         ApplicationName = "慧丰文件箱2017单机版"
@@ -29,23 +29,28 @@ Public Class SimpleWindowsFormsApplication
     End Sub
 
     ''' <summary>
-    ''' Keeps the path and opens it when the main window is up (at once when it already is).
+    ''' Keeps the path, after those kept before, and opens them when the main window is up (at once when it already is).
     ''' </summary>
     Public Sub LoadFile(ByVal path As String)
-        _pendingFile = path
-        If MainWindow IsNot Nothing Then OpenPendingFile()
+        _pendingFiles.Enqueue(path)
+        If MainWindow IsNot Nothing Then OpenPendingFiles()
     End Sub
 
     Private Sub OnWindowCreated(ByVal sender As Object, ByVal e As WindowCreatedEventArgs)
-        If e.Window.IsMain AndAlso _pendingFile IsNot Nothing Then OpenPendingFile()
+        If e.Window.IsMain Then OpenPendingFiles()
+    End Sub
+
+    Private Sub OpenPendingFiles()
+        Dim path As String = Nothing
+        Do While _pendingFiles.TryDequeue(path)
+            OpenFile(path)
+        Loop
     End Sub
 
     ''' <summary>
-    ''' Shows the kept file in a window of the built-in viewer that LoadFileMode chooses.
+    ''' Shows the file in a window of the built-in viewer that LoadFileMode chooses.
     ''' </summary>
-    Private Sub OpenPendingFile()
-        Dim path As String = _pendingFile
-        _pendingFile = Nothing
+    Private Sub OpenFile(ByVal path As String)
         Dim viewer As Control
         Select Case LoadFileMode(path)
             Case Global.慧丰文件箱2017单机版64位.LoadFileMode.Excel

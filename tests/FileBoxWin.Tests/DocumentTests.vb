@@ -101,6 +101,15 @@ Public Class DocumentTests
     End Sub
 
     <Fact>
+    Public Sub EveryFileHandedOverBeforeTheMainWindowIsUpOpensInOrder()
+        Dim paths = {TempFile(".pdf", {1}), TempFile(".rtf", {2})}
+        Dim app = StartApp(beforeLogon:=Sub(a) Array.ForEach(paths, AddressOf a.LoadFile))
+        Assert.Equal(paths.Select(AddressOf Path.GetFileName), app.Viewers.Select(Function(v) v.Text))
+        app.Viewers.ToList().ForEach(Sub(v) v.Close())
+        app.ShowViewStrategy.CloseAllWindows()
+    End Sub
+
+    <Fact>
     Public Sub TheWelcomeEditorShowsTheWelcomeControl()
         Dim editor As New WelcomeEditor(GetType(iFileCategory), New ModelMemberViewItem(DevExpress.ExpressApp.DC.XafTypesInfo.Instance.FindTypeInfo(GetType(iFileCategory)).FindMember("CategoryName")))
         editor.CreateControl()

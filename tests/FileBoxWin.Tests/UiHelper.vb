@@ -15,9 +15,11 @@ Public Module UiHelper
         Return app
     End Function
 
-    ''' <summary>The application with the user logged on (empty password) and the main window open.</summary>
-    Public Function StartApp(Optional userName As String = "Admin") As SimpleWindowsFormsApplication
+    ''' <summary>The application with the user logged on (empty password) and the main window open; beforeLogon gets
+    ''' it first.</summary>
+    Public Function StartApp(Optional userName As String = "Admin", Optional beforeLogon As Action(Of SimpleWindowsFormsApplication) = Nothing) As SimpleWindowsFormsApplication
         Dim app = NewApp()
+        If beforeLogon IsNot Nothing Then beforeLogon(app)
         CType(app.Security.LogonParameters, DevExpress.ExpressApp.Security.AuthenticationStandardLogonParameters).UserName = userName
         app.Logon()
         app.ShowViewStrategy = app.CreateDefaultShowViewStrategy()
