@@ -153,7 +153,7 @@ namespace DevExpress.XtraDiagram {
 				var unit = value as Tuple<string, object>;
 				switch(unit == null ? name : unit.Item1) {
 					case "FontFamily": item.SetFont(f => new Font(((FontFamilyInfo)value).Name, f.SizeInPoints, f.Style)); break;
-					case "FontSize": if(value != null) item.SetFont(f => new Font(f.FontFamily, (float)(double)value, f.Style)); break;
+					case "FontSize": if(value != null) ((IDiagramItem)item).FontSize = (double)value; break;
 					case DiagramItemEditUnit.ForegroundIdProperty: item.ForegroundId = (int?)unit.Item2; item.Appearance.ForeColor = Color.Empty; break;
 					case DiagramItemEditUnit.ForegroundProperty: item.Appearance.ForeColor = (Color)unit.Item2; item.ForegroundId = null; break;
 					case DiagramItemEditUnit.BackgroundIdProperty: item.BackgroundId = (int?)unit.Item2; item.Appearance.BackColor = Color.Empty; break;

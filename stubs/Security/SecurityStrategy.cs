@@ -31,7 +31,7 @@ namespace DevExpress.ExpressApp.Security {
 			var user = objectSpace.FindObject(UserType, new BinaryOperator("UserName", parameters.UserName ?? ""));
 			bool active = user == null || !(UserType.GetProperty("IsActive")?.GetValue(user, null) is bool b) || b;
 			if(user == null || !active || !(bool)UserType.GetMethod("ComparePassword").Invoke(user, new object[] { parameters.Password ?? "" }))
-				throw new AuthenticationException(parameters.UserName, "Login failed for '" + parameters.UserName + "'. Make sure your user name and password are correct.");
+				throw new AuthenticationException(parameters.UserName, string.Format(HostTexts.Get("Login failed for '{0}'. Make sure your user name and password are correct."), parameters.UserName));
 			return user;
 		}
 	}

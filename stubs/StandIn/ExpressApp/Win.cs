@@ -109,8 +109,9 @@ namespace DevExpress.ExpressApp {
 }
 
 namespace DevExpress.ExpressApp {
-	/// <summary>The texts the host shows itself (menu categories, standard actions, logon window) by the program's
-	/// language names en, cn and cnt; the English text is the key. An unknown name keeps English.</summary>
+	/// <summary>The texts the host shows itself (menu categories, standard actions, logon window and the security's
+	/// logon refusal) by the program's language names en, cn and cnt; the English text is the key. An unknown name keeps
+	/// English.</summary>
 	static class HostTexts {
 		static readonly string[] languages = { "cn", "cnt" }, cultures = { "zh-Hans", "zh-Hant" };
 		static readonly Dictionary<string, string[]> texts = new Dictionary<string, string[]> {
@@ -411,11 +412,7 @@ namespace DevExpress.ExpressApp.Win {
 			try {
 				application.Logon();
 				DialogResult = DialogResult.OK;
-			} catch(Exception e) {
-				// The security library's refusal (its AuthenticationException names the user) is told in the window's language.
-				var user = e.GetType().Name == "AuthenticationException" ? e.GetType().GetProperty("UserName")?.GetValue(e, null) : null;
-				MessageBox.Show(user == null ? e.Message : string.Format(HostTexts.Get("Login failed for '{0}'. Make sure your user name and password are correct."), user), Text, MessageBoxButtons.OK, MessageBoxIcon.Warning);
-			}
+			} catch(Exception e) { MessageBox.Show(e.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning); }
 		}
 		public bool Logon() { return ShowDialog() == DialogResult.OK; }
 	}
