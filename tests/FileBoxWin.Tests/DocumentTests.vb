@@ -15,6 +15,12 @@ Imports PrisaTra.FileBox.Simple.Module
 Imports PrisaTra.PropertyEditor.Win
 
 Public Class DocumentTests
+    ' Mono's file dialog keeps its last folder in HOME, which test.runsettings shares between runs; a folder deleted
+    ' since (another checkout's) makes it open with an error box first, which ChooseFile does not answer.
+    Shared Sub New()
+        File.Delete(Path.Combine(Environment.GetEnvironmentVariable("HOME"), ".mono", "mwf_config"))
+    End Sub
+
     Private Shared Function Descendants(control As Control) As IEnumerable(Of Control)
         Return control.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
     End Function
