@@ -186,6 +186,8 @@ namespace DevExpress.XtraDiagram {
 		public RectangleF PointsBounds {
 			get { var p = GetPoints(); float l = p.Min(x => x.X), t = p.Min(x => x.Y); return new RectangleF(l, t, p.Max(x => x.X) - l, p.Max(x => x.Y) - t); }
 		}
+		/// <summary>The core sees the space its points span (Fit to Drawing counts them).</summary>
+		System.Windows.Rect IDiagramItem.Bounds { get { return ConvertHelper.ToCoreRect(PointsBounds); } set { Bounds = ConvertHelper.ToWinRect(value); } }
 		protected override IDiagramItemView CreateView(DiagramControlViewInfo viewInfo, DiagramAppearanceObject appearance) { return new OutlineView(PointsBounds, GetPoints()); }
 	}
 	public abstract class DiagramContainerBase : DiagramItem, IDiagramContainer {

@@ -84,10 +84,21 @@ public class SelectionCommandTests {
 		Assert.Empty(d.Items);
 	}
 	[Fact]
-	public void FitToDrawingZoomsSoTheItemsAndTheMarginFit() {
+	public void FitToDrawingZoomsSoTheItemsTheConnectorsAndTheMarginFit() {
 		d.ClientSize = new Size(60 + 162, 60 + 748);
 		new DiagramFitToDrawingCommand(d).Execute();
 		Assert.Equal(0.5f, d.OptionsView.ZoomFactor);
+		connector.EndPoint = new DevExpress.Utils.PointFloat(624, 25);
+		new DiagramFitToDrawingCommand(d).Execute();
+		Assert.Equal(0.25f, d.OptionsView.ZoomFactor);
+	}
+	[Fact]
+	public void WithNothingSelectedTheFontFamilyBoxShowsTheThemesFontAlsoForNoTheme() {
+		d.ClearSelection();
+		d.OptionsView.Theme = DiagramThemes.NoTheme;
+		var state = new DefaultValueBasedCommandUIState<string>();
+		new DiagramFontFamilyCommand(d).UpdateUIState(state);
+		Assert.Equal(DiagramThemes.NoTheme.FontSettings.FontFamily.Name, state.Value);
 	}
 	[Fact]
 	public void ImagesComeFromTheOpenImageDialogAndAreReset() {

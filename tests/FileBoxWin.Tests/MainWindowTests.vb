@@ -33,10 +33,12 @@ Public Class MainWindowTests
         app.ShowViewStrategy.CloseAllWindows()
     End Sub
 
-    ''' <summary>Runs Tools, 切换语言 choosing the language; gives back the reopened main window's menu captions.</summary>
-    Private Shared Function ChangeLanguage(app As XafApplication, name As String) As String()
+    ''' <summary>Runs Tools, 切换语言 choosing the language (after whileAsked, when given); gives back the reopened main
+    ''' window's menu captions.</summary>
+    Private Shared Function ChangeLanguage(app As XafApplication, name As String, Optional whileAsked As Action = Nothing) As String()
         RunAnswering(Sub() CType(FindAction(app.MainWindow, "ChangeLanguage"), SimpleAction).DoExecute(),
                      Sub(form)
+                         whileAsked?.Invoke()
                          Dim box = form.Controls.OfType(Of ComboBox)().Single()
                          box.SelectedItem = box.Items.Cast(Of KeyValuePair(Of String, String)).Single(Function(i) i.Key = name)
                          CType(form.AcceptButton, Button).PerformClick()
@@ -53,6 +55,21 @@ Public Class MainWindowTests
         Assert.NotSame(oldMain, app.ShowViewStrategy.MainWindow)
         Assert.Equal(MdiMode.Tabbed, CType(app.ShowViewStrategy, MdiShowViewStrategy).MdiMode)
         Assert.NotEqual(english, ChangeLanguage(app, "cn"))
+        app.ShowViewStrategy.CloseAllWindows()
+    End Sub
+
+    <Fact>
+    Public Sub AFileHandedOverWhileTheLanguageIsAskedOpensOnceTheMainWindowIsBack()
+        Dim app = StartApp()
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".rtf")
+        File.WriteAllText(path, "{\rtf1 a}")
+        Dim openWhileAsked = -1
+        ChangeLanguage(app, "en", Sub()
+                                      app.LoadFile(path)
+                                      openWhileAsked = app.Viewers.Count
+                                  End Sub)
+        Assert.Equal({0, 1}, {openWhileAsked, app.Viewers.Count})
+        app.Viewers.Single().Close()
         app.ShowViewStrategy.CloseAllWindows()
     End Sub
 

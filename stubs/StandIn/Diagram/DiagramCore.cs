@@ -307,7 +307,7 @@ namespace DevExpress.Diagram.Core {
 			var styles = c.Select(x => new DiagramItemStyle(new DiagramItemBrush(x, Color.White, ControlPaint.Dark(x)))).ToList();
 			return new DiagramTheme(name, new DiagramFontSettings(font, 12), styles, new[] { new DiagramItemStyle(new DiagramItemBrush(Color.White, Color.Black, Color.Black)) });
 		}
-		public static readonly DiagramTheme NoTheme = new DiagramTheme("NoTheme", null, new DiagramItemStyle[0], new DiagramItemStyle[0]);
+		public static readonly DiagramTheme NoTheme = new DiagramTheme("NoTheme", new DiagramFontSettings("Segoe UI", 12), new DiagramItemStyle[0], new DiagramItemStyle[0]);
 		public static readonly DiagramTheme Office = Make("Office", "Segoe UI", Color.FromArgb(91, 155, 213), Color.FromArgb(237, 125, 49), Color.FromArgb(165, 165, 165), Color.FromArgb(255, 192, 0));
 		public static readonly DiagramTheme Linear = Make("Linear", "Tahoma", Color.FromArgb(68, 84, 106), Color.FromArgb(112, 173, 71), Color.FromArgb(38, 68, 120), Color.FromArgb(158, 72, 14));
 	}

@@ -109,19 +109,20 @@ namespace DevExpress.ExpressApp {
 }
 
 namespace DevExpress.ExpressApp {
-	/// <summary>The texts the host shows itself (menu categories, standard actions, logon window and the security's
-	/// logon refusal) by the program's language names en, cn and cnt; the English text is the key. An unknown name keeps
+	/// <summary>The texts the host shows itself (menu categories, standard actions, its navigation entries, logon window
+	/// and the security's logon refusal) by the program's language names en, cn and cnt; the English text is the key. An unknown name keeps
 	/// English.</summary>
 	static class HostTexts {
 		static readonly string[] languages = { "cn", "cnt" }, cultures = { "zh-Hans", "zh-Hant" };
 		static readonly Dictionary<string, string[]> texts = new Dictionary<string, string[]> {
-			{ "ObjectsCreation", new[] { "新建", "新增" } }, { "Save", new[] { "保存", "儲存" } }, { "Edit", new[] { "编辑", "編輯" } },
-			{ "RecordEdit", new[] { "记录编辑", "記錄編輯" } }, { "View", new[] { "视图", "檢視" } }, { "Tools", new[] { "工具", "工具" } },
+			{ "Save", new[] { "保存", "儲存" } }, { "Edit", new[] { "编辑", "編輯" } }, { "Record Edit", new[] { "记录编辑", "記錄編輯" } },
+			{ "View", new[] { "视图", "檢視" } }, { "Tools", new[] { "工具", "工具" } },
 			{ "New", new[] { "新建", "新增" } }, { "Delete", new[] { "删除", "刪除" } }, { "Refresh", new[] { "刷新", "重新整理" } },
 			{ "You are about to delete the selected record(s). Do you want to proceed?", new[] { "将删除所选记录，是否继续？", "將刪除所選記錄，是否繼續？" } },
 			{ "Edit Model", new[] { "编辑模型", "編輯模型" } }, { "The model editor is not part of this build.", new[] { "此版本不含模型编辑器。", "此版本不含模型編輯器。" } },
 			{ "Choose Skin", new[] { "选择皮肤", "選擇外觀" } }, { "Logon", new[] { "登录", "登入" } }, { "UserName", new[] { "用户名", "使用者名稱" } },
 			{ "Password", new[] { "密码", "密碼" } }, { "Log On", new[] { "登录", "登入" } }, { "Cancel", new[] { "取消", "取消" } },
+			{ "Default", new[] { "默认", "預設" } }, { "My Details", new[] { "我的资料", "我的資料" } }, { "Roles", new[] { "角色", "角色" } }, { "Users", new[] { "用户", "使用者" } },
 			{ "Login failed for '{0}'. Make sure your user name and password are correct.", new[] { "用户“{0}”登录失败，请检查用户名和密码。", "使用者「{0}」登入失敗，請檢查使用者名稱和密碼。" } },
 		};
 		static int column = -1;
@@ -160,6 +161,7 @@ namespace DevExpress.ExpressApp {
 			};
 			template.FormClosed += (s, e) => {
 				windows.Remove(window);
+				if(Application.MainWindow == window) Application.MainWindow = null;
 				window.Dispose();
 				if(isMain && !closingAll) (Application as Win.WinApplication)?.ExitMessageLoop();
 			};
@@ -252,7 +254,8 @@ namespace DevExpress.ExpressApp.Win.Templates {
 		readonly Window window;
 		readonly MenuStrip menu = new MenuStrip();
 		readonly Panel content = new Panel { Dock = DockStyle.Fill };
-		static readonly string[] categoryOrder = { "ObjectsCreation", "Save", "Edit", "RecordEdit", "View", "Tools" };
+		static readonly string[] categoryOrder = { "ObjectsCreation", "Save", "Edit", "RecordEdit", "View", "Tools" },
+			categoryCaptions = { "New", "Save", "Edit", "Record Edit", "View", "Tools" };
 		public WindowTemplate(Window window) {
 			this.window = window;
 			Text = window.Application.Model.Title;
@@ -264,8 +267,8 @@ namespace DevExpress.ExpressApp.Win.Templates {
 				foreach(var group in window.Application.Model.NavigationItems) {
 					var items = group.Items.Where(i => window.Application.IsNavigationGranted(i.Path)).ToList();
 					if(items.Count == 0) continue;
-					var node = Navigation.Nodes.Add(group.Id, group.Caption);
-					foreach(var item in items) node.Nodes.Add(item.Id, item.Caption).Tag = item;
+					var node = Navigation.Nodes.Add(group.Id, HostTexts.Get(group.Caption));
+					foreach(var item in items) node.Nodes.Add(item.Id, HostTexts.Get(item.Caption)).Tag = item;
 				}
 				Navigation.ExpandAll();
 				Navigation.AfterSelect += (s, e) => { if(e.Node.Tag is IModelNavigationItem item) ShowNavigationItem(item); };
@@ -302,7 +305,8 @@ namespace DevExpress.ExpressApp.Win.Templates {
 			if(IsDisposed) return;
 			menu.Items.Clear();
 			foreach(var category in AvailableActions.GroupBy(a => a.Category ?? "Default").OrderBy(g => Array.IndexOf(categoryOrder, g.Key) < 0 ? 99 : Array.IndexOf(categoryOrder, g.Key))) {
-				var top = new ToolStripMenuItem(HostTexts.Get(category.Key));
+				int index = Array.IndexOf(categoryOrder, category.Key);
+				var top = new ToolStripMenuItem(index < 0 ? category.Key : HostTexts.Get(categoryCaptions[index]));
 				foreach(var action in category) {
 					var item = new ToolStripMenuItem(action.Caption ?? action.Id) { Enabled = action.Enabled, Tag = action };
 					item.Click += (s, e) => Execute((ActionBase)((ToolStripItem)s).Tag);
