@@ -110,8 +110,8 @@ namespace DevExpress.ExpressApp {
 
 namespace DevExpress.ExpressApp {
 	/// <summary>The texts the host shows itself (menu categories, standard actions, its navigation entries, logon window
-	/// and the security's logon refusal) by the program's language names en, cn and cnt; the English text is the key. An unknown name keeps
-	/// English.</summary>
+	/// and the security's logon refusal) by the program's language names en, cn and cnt; the English text is the key.
+	/// An unknown name keeps English.</summary>
 	static class HostTexts {
 		static readonly string[] languages = { "cn", "cnt" }, cultures = { "zh-Hans", "zh-Hant" };
 		static readonly Dictionary<string, string[]> texts = new Dictionary<string, string[]> {
@@ -306,7 +306,7 @@ namespace DevExpress.ExpressApp.Win.Templates {
 			menu.Items.Clear();
 			foreach(var category in AvailableActions.GroupBy(a => a.Category ?? "Default").OrderBy(g => Array.IndexOf(categoryOrder, g.Key) < 0 ? 99 : Array.IndexOf(categoryOrder, g.Key))) {
 				int index = Array.IndexOf(categoryOrder, category.Key);
-				var top = new ToolStripMenuItem(index < 0 ? category.Key : HostTexts.Get(categoryCaptions[index]));
+				var top = new ToolStripMenuItem(HostTexts.Get(index < 0 ? category.Key : categoryCaptions[index]));
 				foreach(var action in category) {
 					var item = new ToolStripMenuItem(action.Caption ?? action.Id) { Enabled = action.Enabled, Tag = action };
 					item.Click += (s, e) => Execute((ActionBase)((ToolStripItem)s).Tag);
