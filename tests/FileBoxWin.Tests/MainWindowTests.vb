@@ -169,6 +169,19 @@ Public Class MainWindowTests
         Assert.False(window.GetController(Of AutoCreatableObjectController)().Active)
         window.Close()
         Assert.True(disposed)
+        Dim frame = app.CreateWindow(False)
+        Dim active = Function(record As Object)
+                         frame.SetView(app.CreateDetailView(app.CreateObjectSpace(), record))
+                         Return frame.GetController(Of AutoCreatableObjectController)().Active.ResultValue
+                     End Function
+        Assert.Equal({True, False}, {active(New AutoCreated()), active(New NotAutoCreated())})
         app.ShowViewStrategy.CloseAllWindows()
     End Sub
+
+    <AutoCreatableObject>
+    Public Class AutoCreated
+    End Class
+    <AutoCreatableObject(False)>
+    Public Class NotAutoCreated
+    End Class
 End Class
