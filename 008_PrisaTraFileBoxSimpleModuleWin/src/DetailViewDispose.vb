@@ -47,11 +47,14 @@ Public Class DetailViewDispose
 
     Protected Overrides Sub OnDeactivated()
         MyBase.OnDeactivated()
-        ' Base deactivation runs first, then disposal. After this the controller stays disposed.
-        Dim disposeContainer As New Utils.DisposeContainer()
-        disposeContainer.Add(Me)
-        disposeContainer.Dispose()
-        MyBase.Dispose()
+        ' Base deactivation runs first, then disposal, but only when the frame itself goes: a frame that
+        ' switches views reactivates this controller later.
+        If Frame.IsDisposing Then
+            Dim disposeContainer As New Utils.DisposeContainer()
+            disposeContainer.Add(Me)
+            disposeContainer.Dispose()
+            MyBase.Dispose()
+        End If
         ' Forces a full blocking collection every time a detail view is deactivated.
         GC.Collect()
     End Sub

@@ -55,11 +55,14 @@ Public Class ListviewDipose
 
     Protected Overrides Sub OnDeactivated()
         MyBase.OnDeactivated()
-        ' Base deactivation runs first, then disposal.
-        Dim disposeContainer As New Utils.DisposeContainer()
-        disposeContainer.Add(Me)
-        disposeContainer.Dispose()
-        MyBase.Dispose()
+        ' Base deactivation runs first, then disposal, but only when the frame itself goes: a frame that
+        ' switches views reactivates this controller later.
+        If Frame.IsDisposing Then
+            Dim disposeContainer As New Utils.DisposeContainer()
+            disposeContainer.Add(Me)
+            disposeContainer.Dispose()
+            MyBase.Dispose()
+        End If
         ' Forces a full blocking collection on every list-view deactivation.
         GC.Collect()
     End Sub

@@ -22,8 +22,9 @@ Public Module OnLineManager
 
     #Region "GetNotOnLineCount获取不连接网络次数"
     Public Function GetNotOnLineCount() As Integer
-        Dim myRegKey As RegistryKey = GetRegKey(NoOnLineCountKey)
-        Return GetNotOnLineCount(myRegKey)
+        Using myRegKey As RegistryKey = GetRegKey(NoOnLineCountKey)
+            Return GetNotOnLineCount(myRegKey)
+        End Using
     End Function
 
     ''' <summary>
@@ -56,16 +57,17 @@ Public Module OnLineManager
             myValue = 0
         End If
 
-        Dim myRegKey As RegistryKey = GetRegKey(NoOnLineCountKey)
-        myRegKey.SetValue("", myValue.ToString())
+        Using myRegKey As RegistryKey = GetRegKey(NoOnLineCountKey)
+            myRegKey.SetValue("", myValue.ToString())
+        End Using
     End Sub
     #End Region
 
     #Region "AddNotOnLineCount增加不连接网络次数"
     Public Function AddNotOnLineCount() As Integer
-        Dim myRegKey As RegistryKey = GetRegKey(NoOnLineCountKey)
-
-        Return AddNotOnLineCount(myRegKey)
+        Using myRegKey As RegistryKey = GetRegKey(NoOnLineCountKey)
+            Return AddNotOnLineCount(myRegKey)
+        End Using
     End Function
 
     ''' <summary>
@@ -108,6 +110,7 @@ Public Module OnLineManager
         If myRegKey Is Nothing Then
             myRegKey = myProduct.CreateSubKey(myKeyName, RegistryKeyPermissionCheck.ReadWriteSubTree)
         End If
+        myProduct.Close() : myCompany.Close() : mySoftware.Close()
 
         Return myRegKey
     End Function

@@ -155,27 +155,30 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub ImageListsUseClientModeAndDetailViewControllersDisposeOnClose()
+    Public Sub ImageListsUseClientModeAndDetailViewControllersDisposeOnCloseNotOnAViewSwitch()
         Dim app = StartApp()
+        Dim disposed As New List(Of String)
+        AddHandler app.MainWindow.GetController(Of ListviewDipose)().Disposed, Sub() disposed.Add("list")
         Navigate(app, "图片文件")
         Assert.Equal(CollectionSourceDataAccessMode.Client, CType(app.MainWindow.View, ListView).Model.DataAccessMode)
         Navigate(app, "Word 文件")
         Assert.Equal(CollectionSourceDataAccessMode.Server, CType(app.MainWindow.View, ListView).Model.DataAccessMode)
 
         Dim window = NewRecord(app)
-        Dim controller = window.GetController(Of DetailViewDispose)()
-        Dim disposed = False
-        AddHandler controller.Disposed, Sub() disposed = True
+        AddHandler window.GetController(Of DetailViewDispose)().Disposed, Sub() disposed.Add("detail")
         Assert.False(window.GetController(Of AutoCreatableObjectController)().Active)
         window.Close()
-        Assert.True(disposed)
         Dim frame = app.CreateWindow(False)
+        AddHandler frame.GetController(Of DetailViewDispose)().Disposed, Sub() disposed.Add("switched")
         Dim active = Function(record As Object)
                          frame.SetView(app.CreateDetailView(app.CreateObjectSpace(), record))
                          Return frame.GetController(Of AutoCreatableObjectController)().Active.ResultValue
                      End Function
         Assert.Equal({True, False}, {active(New AutoCreated()), active(New NotAutoCreated())})
+        Assert.Equal({"detail"}, disposed.Distinct())
+        frame.Dispose()
         app.ShowViewStrategy.CloseAllWindows()
+        Assert.Equal({"detail", "switched", "list"}, disposed.Distinct())
     End Sub
 
     <AutoCreatableObject>

@@ -121,7 +121,10 @@ namespace DevExpress.ExpressApp {
 			if(old != null && old != view) old.Dispose();
 			ViewChanged?.Invoke(this, EventArgs.Empty);
 		}
+		/// <summary>True while the frame is being disposed: its controllers deactivate for good, not for a view switch.</summary>
+		public bool IsDisposing { get; private set; }
 		public virtual void Dispose() {
+			IsDisposing = true;
 			SetView(null);
 			foreach(var controller in controllers) { controller.Active.SetItemValue("Frame", false); controller.Dispose(); }
 		}
