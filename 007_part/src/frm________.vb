@@ -40,9 +40,10 @@ Public Class frm注册处理文件类型
         Dim CR As RegistryKey = Registry.ClassesRoot.OpenSubKey("", True)
         ' Drops the whole existing extension key; False means no error if it is absent.
         CR.DeleteSubKeyTree(p_FileTypeName, False)
-        CR.CreateSubKey(p_FileTypeName)
+        CR.CreateSubKey(p_FileTypeName).Close()
         Dim RegFile As RegistryKey = CR.OpenSubKey(p_FileTypeName, True)
         RegFile.SetValue("", p_FileRegName)
+        RegFile.Close() : CR.Close()
     End Sub
 
     Public Shared Sub RegProgram(ByVal p_FilePath As String, ByVal p_FileRegName As String)
@@ -66,6 +67,7 @@ Public Class frm注册处理文件类型
         ' E.g. "C:\A B\x.exe" "%1"; the quotes keep paths with spaces whole.
         Dim cmd As String = String.Format("""{0}"" ""%1""", p_FilePath)
         Regcmd.SetValue("", cmd)
+        Regcmd.Close() : RegOpen.Close() : Regshell.Close() : RegKey.Close() : CR.Close()
     End Sub
 
 
