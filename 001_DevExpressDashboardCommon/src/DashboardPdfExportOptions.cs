@@ -330,9 +330,10 @@ namespace DevExpress.DashboardCommon {
         /// </summary>
         public void Assign(DashboardPdfExportOptions pdfExportOptions) {
             if(pdfExportOptions != null) {
-                // FontInfo is assigned directly rather than member by member, so after this line
-                // both instances refer to the same FontInfo object.
-                FontInfo = pdfExportOptions.FontInfo;
+                // FontInfo is copied member by member, so each instance keeps its own FontInfo object.
+                FontInfo.Name = pdfExportOptions.FontInfo.Name;
+                FontInfo.GdiCharSet = pdfExportOptions.FontInfo.GdiCharSet;
+                FontInfo.UseCustomFontInfo = pdfExportOptions.FontInfo.UseCustomFontInfo;
                 // Each line is an independent property assignment, so the order of these lines has
                 // no effect. A new option added to the class must also get a line here, or Assign
                 // will silently leave it unchanged.

@@ -12,7 +12,7 @@ namespace DevExpress.DashboardCommon {
 	/// </summary>
 	public class DashboardPrintPreviewOptions : IDashboardReportOptions {
 		/// <summary>
-		/// This starts non-null. Only the internal setter and Assign replace it.
+		/// This starts non-null. Only the internal setter replaces it.
 		/// </summary>
 		ExportFontInfo fontInfo = new ExportFontInfo();
 		/// <summary>
@@ -321,9 +321,11 @@ namespace DevExpress.DashboardCommon {
 		/// </summary>
 		public void Assign(DashboardPrintPreviewOptions printPreviewOptions) {
 			if(printPreviewOptions != null) {
-				// This copies the reference, so both option sets then share one ExportFontInfo.
-				// Later edits to its members show in both.
-				FontInfo = printPreviewOptions.FontInfo;
+				// The font settings are copied member by member, so each option set keeps its own
+				// ExportFontInfo and later edits to one do not show in the other.
+				FontInfo.Name = printPreviewOptions.FontInfo.Name;
+				FontInfo.GdiCharSet = printPreviewOptions.FontInfo.GdiCharSet;
+				FontInfo.UseCustomFontInfo = printPreviewOptions.FontInfo.UseCustomFontInfo;
 				ShowTitle = printPreviewOptions.ShowTitle;
 				DashboardStatePosition = printPreviewOptions.DashboardStatePosition;
 				PaperKind = printPreviewOptions.PaperKind;

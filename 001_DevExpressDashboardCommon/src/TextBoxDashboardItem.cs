@@ -183,6 +183,7 @@ namespace DevExpress.DashboardCommon {
 			server.AddService(typeof(DevExpress.XtraRichEdit.Export.Html.NativeServices.IHtmlAutoColorTextService), new CustomHtmlAutoColorTextService(DevExpress.Utils.DXColor.White, DevExpress.Utils.DXColor.Black));
 			server.Document.RtfText = rtf;
 			viewModel.Html = server.HtmlText;
+			server.Dispose();
 			return viewModel;
 		}
 		internal override bool IsCalculationSupported() { return false; }

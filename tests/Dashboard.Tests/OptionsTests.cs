@@ -89,7 +89,12 @@ public class ExportOptionsTests {
 		Assert.All(Settable(type), p => Assert.False(Equals(p.GetValue(source), p.GetValue(target)), p.Name));
 		assign.Invoke(target, new[] { source });
 		Assert.All(Settable(type), p => Assert.True(Equals(p.GetValue(source), p.GetValue(target)), p.Name));
-		Assert.Same(type.GetProperty("FontInfo").GetValue(source), type.GetProperty("FontInfo").GetValue(target));
+		var sourceFont = (ExportFontInfo)type.GetProperty("FontInfo").GetValue(source);
+		var targetFont = (ExportFontInfo)type.GetProperty("FontInfo").GetValue(target);
+		sourceFont.Name = "Arial"; sourceFont.GdiCharSet = 134; sourceFont.UseCustomFontInfo = true;
+		assign.Invoke(target, new[] { source });
+		sourceFont.Name = "SimSun";
+		Assert.Equal("Arial 134 True", string.Join(" ", targetFont.Name, targetFont.GdiCharSet, targetFont.UseCustomFontInfo));
 	}
 
 	[Fact]

@@ -202,8 +202,8 @@ namespace DevExpress.XtraRichEdit.Internal {
 	}
 	// Holds a document given as RTF and gives it back as HTML: a <p> per paragraph, DOCVARIABLE fields through
 	// CalculateDocumentVariable, HYPERLINK fields as links through the URI service, and text of automatic
-	// colour in a span of the auto-colour service's class and colour.
-	public class InternalRichEditDocumentServer {
+	// colour in a span of the auto-colour service's class and colour. Dispose drops its handlers and services.
+	public class InternalRichEditDocumentServer : IDisposable {
 		readonly Dictionary<Type, object> services = new Dictionary<Type, object>();
 		public InternalRichEditDocumentServer(DocumentFormatsDependecies formats) {
 			services[typeof(Services.IHyperlinkUriProviderService)] = new Services.Implementation.HyperlinkUriProviderService();
@@ -211,6 +211,7 @@ namespace DevExpress.XtraRichEdit.Internal {
 		public event EventHandler<CalculateDocumentVariableEventArgs> CalculateDocumentVariable;
 		public API.Native.Document Document { get; } = new API.Native.Document();
 		public void AddService(Type serviceType, object service) { services[serviceType] = service; }
+		public void Dispose() { CalculateDocumentVariable = null; services.Clear(); }
 		public void ReplaceService<T>(T service) where T : class { services[typeof(T)] = service; }
 		T GetService<T>() where T : class { object service; return services.TryGetValue(typeof(T), out service) ? (T)service : null; }
 		public string HtmlText {
