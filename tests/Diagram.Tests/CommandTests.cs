@@ -66,7 +66,8 @@ public class CommandTests {
 		var connector = new DiagramConnector(ConnectorType.RightAngle);
 		var d = WithSelected(shape, connector);
 		new DiagramRotate_Right90Command(d).Execute();
-		Assert.Equal(270f, shape.Angle);
+		// Clockwise on the screen is a positive angle, as with Graphics.RotateTransform.
+		Assert.Equal(90f, shape.Angle);
 		new DiagramChangeConnectorType_CurvedCommand(d).Execute();
 		Assert.Equal(ConnectorType.Curved, connector.Type);
 		new DiagramExportDiagram_BMPCommand(d).Execute();

@@ -67,15 +67,15 @@ namespace DevExpress.XtraDiagram.Commands {
 	public class DiagramRotate_Right90Command : DiagramRotateBaseCommand {
 		public DiagramRotate_Right90Command(DiagramControl control) : base(control, DiagramCommandId.Rotate_Right90) { }
 		protected override double GetCommandParameter() {
-			// A negative angle turns the selection clockwise. The Left90 command uses the positive
+			// A positive angle turns the selection clockwise. The Left90 command uses the negative
 			// value for the other direction.
-			return -90d;
+			return 90d;
 		}
 	}
 	public class DiagramRotate_Left90Command : DiagramRotateBaseCommand {
 		public DiagramRotate_Left90Command(DiagramControl control) : base(control, DiagramCommandId.Rotate_Left90) { }
 		protected override double GetCommandParameter() {
-			return 90d;
+			return -90d;
 		}
 	}
 	/// <summary>
