@@ -135,6 +135,7 @@ namespace DevExpress.XtraDiagram.Bars {
 			arrowPen.EndCap = Drawing2D.LineCap.ArrowAnchor;
 			graphics.DrawPath(arrowPen, path);
 			arrowPen.Dispose();
+			path.Dispose();
 		}
 		void DrawSquares(DiagramTheme currentTheme, Rectangle drawingRectangle, Graphics graphics) {
 			DrawBigSquare(currentTheme.VariantShapeStyles[0], currentTheme.FontSettings, drawingRectangle.Location, graphics);
