@@ -55,9 +55,9 @@ namespace DevExpress.XtraDiagram {
             imageTransform.Dispose();
         }
         Region GetImageClip(GraphicsCache cache, RectangleF clipRect) {
-            // The clip is the intersection of the current clip and the item bounds, built on a
-            // clone so the Graphics clip itself is unchanged.
-            return cache.Graphics.Clip.Clone().Do<Region>(x => x.Intersect(clipRect));
+            // The clip is the intersection of the current clip and the item bounds, built on the
+            // copy that Graphics.Clip returns, so the Graphics clip itself is unchanged.
+            return cache.Graphics.Clip.Do<Region>(x => x.Intersect(clipRect));
         }
         void DrawImage(GraphicsCache cache, DiagramItemDrawArgs args) {
             // Drawing is skipped when there is no image or when the image lies outside the visible
