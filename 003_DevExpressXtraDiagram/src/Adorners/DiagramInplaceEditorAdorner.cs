@@ -90,6 +90,7 @@ namespace DevExpress.XtraDiagram.Adorners {
 			readonly DiagramControl diagram;
 			readonly DiagramInplaceEditorAdorner adorner;
 			SizeF bestTextSize;
+			Font editorFont;
 			float? bestTextSizeZoomFactor;
 			bool IsEditorVisible { get { return edit != null && edit.Visible; } }
 			private DiagramItem EditItem {
@@ -144,6 +145,8 @@ namespace DevExpress.XtraDiagram.Adorners {
 				this.diagram.Focus();
 				this.edit.Dispose();
 				this.edit = null;
+				this.editorFont.Do(x => x.Dispose());
+				this.editorFont = null;
 			}
 			protected virtual void UpdateEditor(bool allowReset) {
 				DiagramAppearanceObject appearance = EditItem.PaintAppearance; 
@@ -200,7 +203,10 @@ namespace DevExpress.XtraDiagram.Adorners {
 				// The region clips the editor to the visible content rectangle so it does not
 				// paint over rulers or scroll bars when the item is partly scrolled out of view.
 				edit.SetRegion(CalcDiagramEditorClipRect(actualEditorBounds));
-				edit.Font = GetDiagramEditorFont();
+				// A new font is created for each update, so the one it replaces is disposed.
+				Font prevFont = editorFont;
+				edit.Font = editorFont = GetDiagramEditorFont();
+				prevFont.Do(x => x.Dispose());
 				edit.TextAlign = this.EditItem.Appearance.HAlignment.ToHorizontalAlignment();
 				edit.SetTextRect(CalcDiagramEditorTextRect(actualEditorBounds.Size).RoundToRectangle());
 			}
