@@ -44,11 +44,12 @@ namespace DevExpress.XtraDiagram.Adorners {
 		}
 		static Pen CreateSnapLinePen(DiagramSizeSnapLineAdornerObjectInfoArgs e) {
 			var pen = new Pen(GetSnapLineColor(e));
-			// A single arrow cap is shared by both ends of the line, so both arrowheads have the
-			// same shape.
-			var lineCap = new System.Drawing.Drawing2D.AdjustableArrowCap(3, 4);
-			pen.CustomStartCap = lineCap;
-			pen.CustomEndCap = lineCap;
+			// Both ends take a copy of one arrow cap, so both arrowheads have the same shape. The
+			// pen keeps its own copies, so the cap itself is disposed here.
+			using(var lineCap = new System.Drawing.Drawing2D.AdjustableArrowCap(3, 4)) {
+				pen.CustomStartCap = lineCap;
+				pen.CustomEndCap = lineCap;
+			}
 			return pen;
 		}
 		static Color GetSnapLineColor(DiagramSizeSnapLineAdornerObjectInfoArgs drawArgs) {
