@@ -69,25 +69,30 @@ Public Class 备份数据
 
         '取原文件名
         If txt还原文件_来源.Text IsNot Nothing Then
-            Dim wzipFilePath As String = txt还原文件_来源.Text
-            Dim targetDir As String = IO.Path.GetDirectoryName(wzipFilePath)
+            Try
+                Dim wzipFilePath As String = txt还原文件_来源.Text
+                Dim targetDir As String = IO.Path.GetDirectoryName(wzipFilePath)
 
-            Dim header As WsGzipFileHeader = WsGzipFileHeader.ReadHeadInfo(wzipFilePath)
+                Dim header As WsGzipFileHeader = WsGzipFileHeader.ReadHeadInfo(wzipFilePath)
 
-            Dim orgFileName As String = Nothing
-            If header.OrgFileName IsNot Nothing Then
-                ' GetFileName keeps only the stored name's last part, so the restore always lands
-                ' beside the package; "." and ".." are rejected below.
-                orgFileName = IO.Path.GetFileName(header.OrgFileName)
-            End If
+                Dim orgFileName As String = Nothing
+                If header.OrgFileName IsNot Nothing Then
+                    ' GetFileName keeps only the stored name's last part, so the restore always lands
+                    ' beside the package; "." and ".." are rejected below.
+                    orgFileName = IO.Path.GetFileName(header.OrgFileName)
+                End If
 
-            If Not String.IsNullOrEmpty(orgFileName) AndAlso orgFileName <> "." AndAlso orgFileName <> ".." Then
-                txt还原文件_目标.Text = IO.Path.Combine(targetDir, orgFileName)
-            ElseIf wzipFilePath.EndsWith(".wzip", StringComparison.OrdinalIgnoreCase) Then
-                ' Fallback strips the 5-character ".wzip" suffix, e.g. "D:\b\data.FBD.wzip"
-                ' becomes "D:\b\data.FBD".
-                txt还原文件_目标.Text = wzipFilePath.Substring(0, wzipFilePath.Length - 5)
-            End If
+                If Not String.IsNullOrEmpty(orgFileName) AndAlso orgFileName <> "." AndAlso orgFileName <> ".." Then
+                    txt还原文件_目标.Text = IO.Path.Combine(targetDir, orgFileName)
+                ElseIf wzipFilePath.EndsWith(".wzip", StringComparison.OrdinalIgnoreCase) Then
+                    ' Fallback strips the 5-character ".wzip" suffix, e.g. "D:\b\data.FBD.wzip"
+                    ' becomes "D:\b\data.FBD".
+                    txt还原文件_目标.Text = wzipFilePath.Substring(0, wzipFilePath.Length - 5)
+                End If
+            Catch ex As Exception
+                ' A path still being typed, a missing file or one that is not a package leaves the
+                ' target as it is; the restore itself reports the error.
+            End Try
         End If
     End Sub
 

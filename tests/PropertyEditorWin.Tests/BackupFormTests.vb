@@ -77,7 +77,10 @@ Public Class BackupFormTests
         Assert.Equal({"压缩完毕!"}, messages)
         IO.File.Delete(file)
 
-        Box("txt还原文件_来源").Text = file & ".wzip"
+        ' Typed a character at a time: on the way the box names a folder, missing files and the source itself.
+        For n = 1 To (file & ".wzip").Length
+            Box("txt还原文件_来源").Text = (file & ".wzip").Substring(0, n)
+        Next
         Assert.Equal(file, Box("txt还原文件_目标").Text)
         Click("btn开始还原", "秘密pw")
 
