@@ -11,15 +11,16 @@ Imports System.Reflection
 Imports System.ComponentModel
 
 ''' <summary>
-''' Command factory that builds each viewer command by reflection, passing the wrapped factory
-''' service as the one constructor argument.
+''' Command factory that builds each viewer command by reflection, passing the viewer as the one
+''' constructor argument; built around the viewer's own service, it gives the custom open command
+''' and leaves every other command to that service.
 ''' </summary>
 Public Class PDFCustomCommandService
     Implements IPdfViewerCommandFactoryService
 
     ''' <summary>
-    ''' Maps a command id to the constructor found for its type. An id with no entry makes
-    ''' CreateCommand return Nothing.
+    ''' Maps a command id to the constructor found for its type. An id with no entry goes to the
+    ''' wrapped service, and gives Nothing when there is none.
     ''' </summary>
     Private ReadOnly commandConstructorTable As New Dictionary(Of PdfViewerCommandId, ConstructorInfo)()
 
@@ -32,7 +33,8 @@ Public Class PDFCustomCommandService
     ''' <summary>
     ''' Keeps the viewer's original factory service, the user control and the editor. This
     ''' constructor adds no table entries, so on an instance built this way CreateCommand
-    ''' returns Nothing for every id.
+    ''' gives PDFCustomOpenDocumentCommand for OpenFile and the wrapped service's command for
+    ''' every other id.
     ''' </summary>
     Public Sub New(ByVal control As IPdfViewerCommandFactoryService, ByVal usercontrol As PDFUserControl, ByVal editor As PDFViewPropertyEditor)
         sevice = control
@@ -41,7 +43,7 @@ Public Class PDFCustomCommandService
     End Sub
     ''' <summary>
     ''' Registers each built-in command type under its id. Every type needs a constructor that
-    ''' takes the service type, and each id may appear only once.
+    ''' takes the viewer, and each id may appear only once.
     ''' </summary>
     Friend Sub New(ByVal control As PdfViewer)
         Me.control = control
@@ -98,10 +100,8 @@ Public Class PDFCustomCommandService
         AddCommandConstructor(PdfViewerCommandId.ThumbnailsPrintPages, GetType(PdfThumbnailsPrintPagesCommand))
     End Sub
     Protected Sub AddCommandConstructor(ByVal commandId As PdfViewerCommandId, ByVal commandType As Type)
-        ' The match is on the runtime type of the wrapped service, the same object
-        ' CreateCommand later passes in, so a constructor that takes only a base type or
-        ' interface is not found.
-        Dim constructorInfo As ConstructorInfo = commandType.GetConstructor(New Type() {Me.sevice.GetType()})
+        ' The match is on the viewer type, as CreateCommand later passes in the viewer.
+        Dim constructorInfo As ConstructorInfo = commandType.GetConstructor(New Type() {GetType(PdfViewer)})
         If constructorInfo Is Nothing Then
             ' A command type without that constructor stops registration with the viewer's
             ' localized error text, formatted with the type.
@@ -118,12 +118,16 @@ Public Class PDFCustomCommandService
     ''' <returns>Returns a command.</returns>
     Public Function CreateCommand(ByVal id As PdfViewerCommandId) As PdfViewerCommand Implements IPdfViewerCommandFactoryService.CreateCommand
         Dim constructor As ConstructorInfo = Nothing
-        ' An unregistered id and a registered Nothing constructor both give Nothing instead of
-        ' throwing.
+        ' A registered Nothing constructor, and an unregistered id with no wrapped service, give
+        ' Nothing instead of throwing.
         If commandConstructorTable.TryGetValue(id, constructor) AndAlso constructor IsNot Nothing Then
             ' TryCast yields Nothing instead of throwing if the created object is not a
             ' PdfViewerCommand.
-            Return TryCast(constructor.Invoke(New Object() {sevice}), PdfViewerCommand)
+            Return TryCast(constructor.Invoke(New Object() {control}), PdfViewerCommand)
+        End If
+        If sevice IsNot Nothing Then
+            If id = PdfViewerCommandId.OpenFile Then Return New PDFCustomOpenDocumentCommand(Container.PdfViewer1, Container, WinPropertyEditor)
+            Return sevice.CreateCommand(id)
         End If
         Return Nothing
     End Function

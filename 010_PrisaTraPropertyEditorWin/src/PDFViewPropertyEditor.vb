@@ -54,8 +54,7 @@ Public Class PDFViewPropertyEditor
         ' Lets the viewer release the source stream after loading, so ReadValueCore can
         ' dispose its MemoryStream right after LoadDocument.
         _pdfViewer.PdfViewer1.DetachStreamAfterLoadComplete = True
-        Dim service = _pdfViewer.PdfViewer1.GetService(Of IPdfViewerCommandFactoryService)()
-        Dim cc = New PDFCustomCommandService(service, _pdfViewer, Me)
+        ReplacePdfViewerCommandFactoryService(_pdfViewer.PdfViewer1, _pdfViewer, Me)
         AddHandler _pdfViewer.PdfViewer1.DocumentChanged, AddressOf PdfViewer_DocumentChanged
         Return _pdfViewer
     End Function

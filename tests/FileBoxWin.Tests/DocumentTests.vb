@@ -63,6 +63,11 @@ Public Class DocumentTests
         RunAnswering(Sub() viewer.GetService(Of IPdfViewerCommandFactoryService)().CreateCommand(PdfViewerCommandId.OpenFile).Execute(), Sub(f) ChooseFile(f, path))
         Dim record = CType(CType(window.View, DetailView).CurrentObject, iPdfMaster)
         Assert.Equal(bytes, record.PdfContent)
+        ' The editor's own open command ran, and a factory built from a viewer alone (a Friend constructor) makes
+        ' the viewer's commands.
+        Assert.Equal(bytes, CType(viewer.Parent, PDFUserControl).PDFValue)
+        Dim factory = CType(Activator.CreateInstance(GetType(PDFCustomCommandService), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {viewer}, Nothing), PDFCustomCommandService)
+        Assert.Same(viewer, factory.CreateCommand(PdfViewerCommandId.ZoomIn).Control)
         window.View.ObjectSpace.CommitChanges()
         window.Close()
         Dim reopened = app.ShowViewStrategy.ShowObject(record, Nothing)
