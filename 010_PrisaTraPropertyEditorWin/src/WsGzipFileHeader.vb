@@ -147,7 +147,7 @@ Public Class WsGzipFileHeader
             Dim xmlRoot As XmlElement = TryCast(xmlDoc.SelectSingleNode("WsFileDOCInfo"), XmlElement)
             FileInfo.CheckText = xmlRoot.GetAttribute("CheckText")
             FileInfo.Desc = xmlRoot.GetAttribute("Desc")
-            FileInfo.Ver = Double.Parse(xmlRoot.GetAttribute("Ver"))
+            FileInfo.Ver = Double.Parse(xmlRoot.GetAttribute("Ver"), Globalization.CultureInfo.InvariantCulture)
             FileInfo.OrgFileName = xmlRoot.GetAttribute("OrgName")
             If True Then
                 Dim IVStr As String = xmlRoot.GetAttribute("IV")
