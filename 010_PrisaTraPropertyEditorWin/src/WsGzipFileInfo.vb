@@ -241,7 +241,7 @@ Public NotInheritable Class WsGzipFileInfo
 
                Dim sDes As New TripleDESCryptoServiceProvider()
                Dim dcryptos As New CryptoStream(MemStream, sDes.CreateEncryptor(myRgbKey, myRgbIV), CryptoStreamMode.Write)
-               dcryptos.Write(Buffer, 0, Buffer.Length)
+               dcryptos.Write(Buffer, 0, ReadLen)
                dcryptos.FlushFinalBlock()
                Result = MemStream.ToArray()
 
