@@ -18,12 +18,13 @@ Public Class FrmPassword
     End Sub
 
     Public Shared Function GetPassword() As String
-        Dim dlg = New FrmPassword()
-        If dlg.ShowDialog() <> Windows.Forms.DialogResult.OK Then
-            ' 点击取消 
-            Return Nothing
-        End If
+        Using dlg = New FrmPassword()
+            If dlg.ShowDialog() <> Windows.Forms.DialogResult.OK Then
+                ' 点击取消 
+                Return Nothing
+            End If
 
-        Return dlg.txtPassword.Text
+            Return dlg.txtPassword.Text
+        End Using
     End Function
 End Class
