@@ -25,9 +25,9 @@ namespace DevExpress.ExpressApp.Security {
 				ITypeInfo typeInfo = XafTypesInfo.Instance.FindTypeInfo(objectType);
 				// First throws when the type has no member of that name.
 				IMemberInfo memberInfo = typeInfo.Members.First(p => p.Name == memberName);
-				// Only a non-association member whose type is secured gets checked against its own
-				// type, so the assignment of memberOwnerName always yields null here.
-				if (SecurityStrategy.IsSecuredType(memberInfo.MemberType) && !memberInfo.IsAssociation) {
+				// A member whose type is secured is checked against its own type: an association
+				// member on its back-reference member there, any other member as a whole object.
+				if (SecurityStrategy.IsSecuredType(memberInfo.MemberType)) {
 					string memberOwnerName = memberInfo.IsAssociation ? memberInfo.AssociatedMemberInfo.Name : null;
 					Type memberOwnerType = memberInfo.MemberType;
 					// Without a target object the referenced value is unknown, so the referenced

@@ -205,16 +205,21 @@ public class LegacyProcessorTests {
 	[Theory]
 	[InlineData(false, false)]
 	[InlineData(true, true)]
-	public void BackReferenceAlsoNeedsReadOnTheReferencedObject(bool readUsers, bool expected) {
+	public void BackReferenceAlsoNeedsReadOnTheReferencedObject(bool readReferenced, bool expected) {
 		var os = T.Os();
 		var role = T.Role(os);
 		role.AddTypePermission<Item>(Read, SecurityPermissionState.Allow);
-		if(readUsers) role.AddTypePermission<PermissionPolicyUser>(Read, SecurityPermissionState.Allow);
+		if(readReferenced) role.AddTypePermission<PermissionPolicyUser>(Read, SecurityPermissionState.Allow);
+		// Through an association the back-reference member (Box.Items) decides.
+		role.AddTypePermission<Box>(Read, SecurityPermissionState.Allow);
+		if(!readReferenced) role.AddMemberPermission<Box>(Read, "Items", null, SecurityPermissionState.Deny);
 		var user = T.UserWith(os, role);
 		var item = os.CreateObject<Item>();
 		item.Author = user;
+		item.Box = os.CreateObject<Box>();
 		Assert.True(T.Granted(new PermissionRequestProcessor(user), os, typeof(Item), Read, item, "Author"));
 		Assert.Equal(expected, T.Granted(new BackReferencePermissionRequestProcessor(user), os, typeof(Item), Read, item, "Author"));
+		Assert.Equal(expected, T.Granted(new BackReferencePermissionRequestProcessor(user), os, typeof(Item), Read, item, "Box"));
 	}
 
 	[Fact]
