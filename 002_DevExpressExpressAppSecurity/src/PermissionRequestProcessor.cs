@@ -370,11 +370,10 @@ namespace DevExpress.ExpressApp.Security {
                 if (MemberIsUpCasted(memberInfo, targetType)) {
                     result = IsGrantedCoreUpCasted(request.ExpressionEvaluatorProvider, currentOperation, currentTargetObject, memberInfo);
                 } else {
-                    // Non-upcast steps are checked against the original request's operation, type,
-                    // object and member, not the current step's values. Every step without an
-                    // upcast therefore repeats the same role check.
-                    result = permissionsGroupedByRole.Any(p => IsGrantedInSameRole(request.Operation, request.ObjectType, request.ExpressionEvaluatorProvider,
-                    request.TargetObject, request.MemberName, p));
+                    // Non-upcast steps are checked with the current step's operation, type, object
+                    // and member.
+                    result = permissionsGroupedByRole.Any(p => IsGrantedInSameRole(currentOperation, targetType, request.ExpressionEvaluatorProvider,
+                    currentTargetObject, memberInfo.Name, p));
                 }
                 if (!result) {
                     break;

@@ -26,6 +26,7 @@ public class ProcessorTests {
 		var item = os.CreateObject<Item>();
 		item.Box = os.CreateObject<Box>();
 		Assert.Equal(expected, T.Granted(Processor(os, role), os, typeof(Item), operation, item, "Box.Name"));
+		Assert.Equal(expected, T.Granted(new PermissionRequestProcessor(T.UserWith(os, role)), os, typeof(Item), operation, item, "Box.Name"));
 	}
 
 	[Theory]
