@@ -391,6 +391,7 @@ namespace DevExpress.ExpressApp.Security {
                 } else {
                     currentTargetObject = null;
                 }
+                currentType = memberInfo.MemberType;
             }
             return result;
         }
