@@ -17,6 +17,10 @@ namespace DevExpress.ExpressApp.Security {
 			return null;
 		}
 		protected override CriteriaOperator Visit(AggregateOperand theOperand, bool processCollectionProperty) {
+			// Under a list member the aggregate as a whole is rooted at the member, as a property is.
+			if (isList) {
+				return CriteriaOperator.Parse(string.Format("{0}[{1}]", propertyName, theOperand));
+			}
 			theOperand.CollectionProperty = (OperandProperty)Visit(theOperand.CollectionProperty);
 			return theOperand;
 		}

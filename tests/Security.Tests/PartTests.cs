@@ -101,6 +101,7 @@ public class HelperTests {
 	[Theory]
 	[InlineData("Owner", false, "[Name] = 'x' And [Items][[Size] > 1].Count() > 0", "([Owner.Name] = 'x') And ([Owner.Items][[Size] > 1].Count() > 0)")]
 	[InlineData("Items", true, "[Name] = 'x'", "[Items][[Name]].Exists() = 'x'")]
+	[InlineData("Items", true, "[Tags][[Size] > 1].Count() > 0", "[Items][[Tags][[Size] > 1].Count()].Exists() > 0")]
 	public void PermissionVisitorRootsPropertiesAtTheMember(string member, bool isList, string criteria, string expected) {
 		Assert.Equal(expected, new PermissionVisitor(member, isList).Visit(CriteriaOperator.Parse(criteria)).ToString());
 		Assert.Null(new PermissionVisitor(member, isList).Visit(null));
