@@ -47,6 +47,7 @@ namespace DevExpress.ExpressApp.Security {
 						if (!realObjectDictionary.TryGetValue(requestObjectSpace, out realObjectContainerDictionary)) {
 							realObjectContainerDictionary = new Dictionary<object, RealObjectContainer>();
 							realObjectDictionary.Add(requestObjectSpace, realObjectContainerDictionary);
+							IObjectSpace disposedObjectSpace = requestObjectSpace;
 							IObjectSpace objectSpaceToCreateDisposeHandler = requestObjectSpace;
 							// For a nested object space the handler is hooked to the parent, since
 							// the parent's disposal ends the nested space's lifetime.
@@ -55,12 +56,15 @@ namespace DevExpress.ExpressApp.Security {
 							}
 							if (realObjectSpaceDisposed == null) {
 								realObjectSpaceDisposed = delegate(object s, EventArgs e) {
-									// The handler captures realObjectContainer, so it disposes the
-									// real object space of the last container assigned in this
-									// call, and skips it if it is the sender or already disposed.
-									if ((s != realObjectContainer.RealObjectSpace) && !realObjectContainer.RealObjectSpace.IsDisposed) {
-										realObjectContainer.RealObjectSpace.Dispose();
+									// Disposes the real object space of every record of this
+									// request space, skipping the sender and those already disposed,
+									// and drops the space's cache entry.
+									foreach (RealObjectContainer container in realObjectContainerDictionary.Values) {
+										if ((s != container.RealObjectSpace) && !container.RealObjectSpace.IsDisposed) {
+											container.RealObjectSpace.Dispose();
+										}
 									}
+									realObjectDictionary.Remove(disposedObjectSpace);
 								};
 							}
 							objectSpaceToCreateDisposeHandler.Disposed += realObjectSpaceDisposed;

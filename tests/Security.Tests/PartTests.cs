@@ -153,6 +153,13 @@ public class AdapterTests {
 		Assert.False(wrapper.IsGranted(new PermissionRequest(null, typeof(PermissionPolicyUser), Write, new XafDataViewRecord(typeof(PermissionPolicyUser), admin.Oid), "StoredPassword")));
 		Assert.True(new RequestProcessorNavigationWrapper(processor).IsGranted(new NavigationPermissionRequest("Any")));
 		Assert.False(new RequestProcessorNavigationWrapper(processor).IsGranted(new NavigationPermissionRequest("Any", typeof(Box), null, os)));
+		// Disposing the records' object space disposes the real object space of each record and drops its cache entry.
+		var cache = (System.Collections.IDictionary)typeof(PermissionRequestProcessorWrapper).GetField("realObjectDictionary", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(wrapper);
+		var realSpaces = ((System.Collections.IDictionary)cache[os]).Values.Cast<object>().Select(c => (IObjectSpace)c.GetType().GetProperty("RealObjectSpace").GetValue(c, null)).ToList();
+		os.Dispose();
+		Assert.Equal(2, realSpaces.Count);
+		Assert.All(realSpaces, s => Assert.True(s.IsDisposed));
+		Assert.Empty(cache);
 	}
 }
 
