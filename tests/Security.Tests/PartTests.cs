@@ -239,6 +239,12 @@ public class MatrixAndModelTests {
 		Assert.Equal(typeof(Box), ((SecuritySystemTypePermissionObject)shown.CurrentObject).TargetType);
 		Assert.Equal(ViewEditMode.View, shown.ViewEditMode);
 		Assert.IsType<SecuritySystemTypePermissionObject>(app.CreateDetailView(os, new TypePermissionMatrixItem(typeof(Item), null), true).CurrentObject);
+		// An item edited in an object space of its own gets, on commit, the list's copy of the permission object as its source.
+		var edited = new TypePermissionMatrixItem(typeof(Item), null);
+		var editSpace = T.Os();
+		app.CreateDetailView(editSpace, edited, true);
+		editSpace.CommitChanges();
+		Assert.True(os.Contains(edited.Source));
 		matrix.Dispose();
 		Assert.IsType<TypePermissionMatrixItem>(app.CreateDetailView(os, new TypePermissionMatrixItem(typeof(Item), null), true).CurrentObject);
 	}

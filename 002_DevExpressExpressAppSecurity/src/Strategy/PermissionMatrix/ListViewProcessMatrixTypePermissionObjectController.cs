@@ -49,9 +49,9 @@ namespace DevExpress.ExpressApp.Security.Strategy.PermissionMatrix {
 					SecuritySystemTypePermissionObject objectForFullEdit = permissionsObject.CreateSourceInSpecificObjectSpace(e.ObjectSpace);
 					e.View = Application.CreateDetailView(e.ObjectSpace, objectForFullEdit, true);
 					e.ObjectSpace.Committed += new EventHandler(delegate(Object committedOs, EventArgs args) {
-						// e.View.ObjectSpace is e.ObjectSpace, so this re-fetches the committed
-						// object from the same space it was edited in.
-						permissionsObject.Source = e.View.ObjectSpace.GetObject<SecuritySystemTypePermissionObject>(objectForFullEdit);
+						// Source is re-pointed to the copy of the committed object in the list's
+						// space, because objectForFullEdit belongs to e.ObjectSpace.
+						permissionsObject.Source = View.ObjectSpace.GetObject<SecuritySystemTypePermissionObject>(objectForFullEdit);
 					});
 				}
 			}
