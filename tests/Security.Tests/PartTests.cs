@@ -237,7 +237,7 @@ public class MatrixAndModelTests {
 		var shown = (DetailView)strategy.Windows.Last().View;
 		strategy.CloseAllWindows();
 		Assert.Equal(typeof(Box), ((SecuritySystemTypePermissionObject)shown.CurrentObject).TargetType);
-		Assert.Equal(ViewEditMode.View, shown.ViewEditMode);
+		Assert.Equal(ViewEditMode.Edit, shown.ViewEditMode);
 		Assert.IsType<SecuritySystemTypePermissionObject>(app.CreateDetailView(os, new TypePermissionMatrixItem(typeof(Item), null), true).CurrentObject);
 		// An item edited in an object space of its own gets, on commit, the list's copy of the permission object as its source.
 		var edited = new TypePermissionMatrixItem(typeof(Item), null);

@@ -32,8 +32,8 @@ namespace DevExpress.ExpressApp.Security.Strategy.PermissionMatrix {
 				DialogController dc = Application.CreateController<DialogController>();
 				svp.Controllers.Add(dc);
 				Application.ShowViewStrategy.ShowView(svp, new ShowViewSource(Frame, null));
-				// Set after ShowView, so the popup opens in view mode rather than edit mode.
-				dv.ViewEditMode = ViewEditMode.View;
+				// Set after ShowView, so the popup opens in edit mode for full editing.
+				dv.ViewEditMode = ViewEditMode.Edit;
 				// Stops the default processing from also opening the matrix item itself.
 				e.Handled = true;
 			}
