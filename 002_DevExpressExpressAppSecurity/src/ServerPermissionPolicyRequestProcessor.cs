@@ -1301,8 +1301,8 @@ namespace DevExpress.ExpressApp.Security {
             }
             IList<IMemberInfo> memberPath;
             // For an interface with an unknown member, TryExtractMemberPath returns true with a
-            // null path, and the Count check that follows would then fail on null.
-            if(!TryExtractMemberPath(type, memberName, out memberPath)) {
+            // null path; that member is unresolvable as well.
+            if(!TryExtractMemberPath(type, memberName, out memberPath) || memberPath == null) {
                 return false;
             }
             // Only a single-segment member is accepted. A dotted path throws here rather than
