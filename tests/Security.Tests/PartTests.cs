@@ -101,6 +101,7 @@ public class HelperTests {
 	[Theory]
 	[InlineData("Owner", false, "[Name] = 'x' And [Items][[Size] > 1].Count() > 0", "([Owner.Name] = 'x') And ([Owner.Items][[Size] > 1].Count() > 0)")]
 	[InlineData("Items", true, "[Name] = 'x'", "[Items][[Name]].Exists() = 'x'")]
+	[InlineData("Items", true, "[Tags][[Size] > 1].Count() > 0", "[Items][[Tags][[Size] > 1].Count()].Exists() > 0")]
 	public void PermissionVisitorRootsPropertiesAtTheMember(string member, bool isList, string criteria, string expected) {
 		Assert.Equal(expected, new PermissionVisitor(member, isList).Visit(CriteriaOperator.Parse(criteria)).ToString());
 		Assert.Null(new PermissionVisitor(member, isList).Visit(null));
@@ -152,6 +153,13 @@ public class AdapterTests {
 		Assert.False(wrapper.IsGranted(new PermissionRequest(null, typeof(PermissionPolicyUser), Write, new XafDataViewRecord(typeof(PermissionPolicyUser), admin.Oid), "StoredPassword")));
 		Assert.True(new RequestProcessorNavigationWrapper(processor).IsGranted(new NavigationPermissionRequest("Any")));
 		Assert.False(new RequestProcessorNavigationWrapper(processor).IsGranted(new NavigationPermissionRequest("Any", typeof(Box), null, os)));
+		// Disposing the records' object space disposes the real object space of each record and drops its cache entry.
+		var cache = (System.Collections.IDictionary)typeof(PermissionRequestProcessorWrapper).GetField("realObjectDictionary", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(wrapper);
+		var realSpaces = ((System.Collections.IDictionary)cache[os]).Values.Cast<object>().Select(c => (IObjectSpace)c.GetType().GetProperty("RealObjectSpace").GetValue(c, null)).ToList();
+		os.Dispose();
+		Assert.Equal(2, realSpaces.Count);
+		Assert.All(realSpaces, s => Assert.True(s.IsDisposed));
+		Assert.Empty(cache);
 	}
 }
 
@@ -229,8 +237,14 @@ public class MatrixAndModelTests {
 		var shown = (DetailView)strategy.Windows.Last().View;
 		strategy.CloseAllWindows();
 		Assert.Equal(typeof(Box), ((SecuritySystemTypePermissionObject)shown.CurrentObject).TargetType);
-		Assert.Equal(ViewEditMode.View, shown.ViewEditMode);
+		Assert.Equal(ViewEditMode.Edit, shown.ViewEditMode);
 		Assert.IsType<SecuritySystemTypePermissionObject>(app.CreateDetailView(os, new TypePermissionMatrixItem(typeof(Item), null), true).CurrentObject);
+		// An item edited in an object space of its own gets, on commit, the list's copy of the permission object as its source.
+		var edited = new TypePermissionMatrixItem(typeof(Item), null);
+		var editSpace = T.Os();
+		app.CreateDetailView(editSpace, edited, true);
+		editSpace.CommitChanges();
+		Assert.True(os.Contains(edited.Source));
 		matrix.Dispose();
 		Assert.IsType<TypePermissionMatrixItem>(app.CreateDetailView(os, new TypePermissionMatrixItem(typeof(Item), null), true).CurrentObject);
 	}

@@ -32,8 +32,8 @@ namespace DevExpress.ExpressApp.Security.Strategy.PermissionMatrix {
 				DialogController dc = Application.CreateController<DialogController>();
 				svp.Controllers.Add(dc);
 				Application.ShowViewStrategy.ShowView(svp, new ShowViewSource(Frame, null));
-				// Set after ShowView, so the popup opens in view mode rather than edit mode.
-				dv.ViewEditMode = ViewEditMode.View;
+				// Set after ShowView, so the popup opens in edit mode for full editing.
+				dv.ViewEditMode = ViewEditMode.Edit;
 				// Stops the default processing from also opening the matrix item itself.
 				e.Handled = true;
 			}
@@ -49,9 +49,9 @@ namespace DevExpress.ExpressApp.Security.Strategy.PermissionMatrix {
 					SecuritySystemTypePermissionObject objectForFullEdit = permissionsObject.CreateSourceInSpecificObjectSpace(e.ObjectSpace);
 					e.View = Application.CreateDetailView(e.ObjectSpace, objectForFullEdit, true);
 					e.ObjectSpace.Committed += new EventHandler(delegate(Object committedOs, EventArgs args) {
-						// e.View.ObjectSpace is e.ObjectSpace, so this re-fetches the committed
-						// object from the same space it was edited in.
-						permissionsObject.Source = e.View.ObjectSpace.GetObject<SecuritySystemTypePermissionObject>(objectForFullEdit);
+						// Source is re-pointed to the copy of the committed object in the list's
+						// space, because objectForFullEdit belongs to e.ObjectSpace.
+						permissionsObject.Source = View.ObjectSpace.GetObject<SecuritySystemTypePermissionObject>(objectForFullEdit);
 					});
 				}
 			}
