@@ -10,9 +10,10 @@ namespace DevExpress.DashboardCommon {
     /// </summary>
     public class DashboardPdfExportOptions : IDashboardReportOptions, IDashboardExportOptions {
         /// <summary>
-        /// These constants feed only the DefaultValue attributes. The field initializers below
-        /// repeat the same values instead of referencing them, so a change to a default must be
-        /// made in both places or serialization will skip non-default values.
+        /// These constants feed the DefaultValue attributes. Apart from the scale factor and page
+        /// count, the field initializers below repeat the same values instead of referencing them,
+        /// so a change to such a default must be made in both places or serialization will skip
+        /// non-default values.
         /// </summary>
         const PaperKind DefaultPaperKind = PaperKind.Letter;
         const DashboardExportPageLayout DefaultPageLayout = DashboardExportPageLayout.Portrait;
@@ -56,8 +57,8 @@ namespace DevExpress.DashboardCommon {
         /// </summary>
         DashboardExportPageLayout pageLayout;
         DashboardExportScaleMode scaleMode = DashboardExportScaleMode.AutoFitWithinOnePage;
-        float scaleFactor = 1f;
-        int autoFitPageCount = 1;
+        float scaleFactor = DefaultScaleFactor;
+        int autoFitPageCount = DefaultAutoFitPageCount;
         bool cardAutoArrangeContent = true;
         ChartExportSizeMode chartSizeMode = ChartExportSizeMode.Zoom;
         /// <summary>

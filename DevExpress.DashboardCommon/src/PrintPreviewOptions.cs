@@ -16,14 +16,15 @@ namespace DevExpress.DashboardCommon {
 		/// </summary>
 		ExportFontInfo fontInfo = new ExportFontInfo();
 		/// <summary>
-		/// These initializers repeat the Default constants below, so keep each pair in step.
+		/// These initializers repeat the Default constants below, so keep each pair in step; the scale
+		/// factor and page count take theirs by name.
 		/// DefaultValue decides whether the designer writes a property out and what Reset restores.
 		/// </summary>
 		DefaultBoolean showTitle = DefaultBoolean.Default;
 		PaperKind paperKind = PaperKind.Letter;
 		DashboardExportScaleMode scaleMode = DashboardExportScaleMode.AutoFitWithinOnePage;
-		float scaleFactor = 1;
-		int autoFitPageCount = 1;
+		float scaleFactor = DefaultScaleFactor;
+		int autoFitPageCount = DefaultAutoFitPageCount;
 		bool cardAutoArrangeContent = true;
 		ChartExportSizeMode chartSizeMode = ChartExportSizeMode.Zoom;
 		bool gaugeAutoArrangeContent = true;
