@@ -29,8 +29,7 @@ Public Class frm注册处理文件类型
             If con.GetType Is GetType(CheckBox) AndAlso con.Name.StartsWith("cbx") Then
                 Dim cbx As CheckBox = TryCast(con, CheckBox)
                 If cbx.Checked Then
-                    Dim p_FileTypeName As String = cbx.Text
-                    RegOpenFileType(p_FileTypeName, p_Reg_FileName)
+                    RegOpenFileType(cbx.Text, p_Reg_FileName)
                 End If
             End If
         Next
@@ -65,8 +64,7 @@ Public Class frm注册处理文件类型
             Regcmd = RegOpen.CreateSubKey("command")
         End If
         ' E.g. "C:\A B\x.exe" "%1"; the quotes keep paths with spaces whole.
-        Dim cmd As String = String.Format("""{0}"" ""%1""", p_FilePath)
-        Regcmd.SetValue("", cmd)
+        Regcmd.SetValue("", String.Format("""{0}"" ""%1""", p_FilePath))
         Regcmd.Close() : RegOpen.Close() : Regshell.Close() : RegKey.Close() : CR.Close()
     End Sub
 
