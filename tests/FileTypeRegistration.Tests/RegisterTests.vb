@@ -7,7 +7,7 @@ Public Class RegisterTests
     Private Const ProgId As String = "慧丰文件箱2017单机版.01"
 
     Shared Sub New()
-        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Path.GetTempPath(), "part-tests-" & Guid.NewGuid().ToString("N")))
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Path.GetTempPath(), "file-type-registration-tests-" & Guid.NewGuid().ToString("N")))
     End Sub
 
     Private Shared Function DefaultValue(key As String) As Object
