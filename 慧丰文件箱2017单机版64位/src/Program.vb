@@ -75,7 +75,7 @@ Partial Public Class Program
         _application = New SimpleWindowsFormsApplication()
         ' The handler is attached before Setup and Start, so MyLanguage is in place when the
         ' application asks for a language.
-        AddHandler _application.CustomizeLanguage, AddressOf application_CustomizeLanguageEventArgs
+        AddHandler _application.CustomizeLanguage, AddressOf application_CustomizeLanguage
         _application.SplashScreen = New DXSplashScreen(GetType(FileBoxSplashForm))
 
         ' Only the presence of this entry is checked. The connection string used is always the
@@ -110,7 +110,7 @@ Partial Public Class Program
         End Try
     End Sub
 
-    Private Shared Sub application_CustomizeLanguageEventArgs(sender As Object, e As CustomizeLanguageEventArgs)
+    Private Shared Sub application_CustomizeLanguage(sender As Object, e As CustomizeLanguageEventArgs)
         e.LanguageName = MyLanguage
     End Sub
 
