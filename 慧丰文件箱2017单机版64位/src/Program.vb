@@ -141,25 +141,25 @@ Partial Public Class Program
         If xiang Is Nothing Then
             xiang = PrisaTra.CreateSubKey(myPath)
         End If
-        Dim value As RegistryKey = xiang.OpenSubKey("FirstRun", True)
-        If value Is Nothing Then
-            value = xiang.CreateSubKey("FirstRun")
+        Dim FirstRun As RegistryKey = xiang.OpenSubKey("FirstRun", True)
+        If FirstRun Is Nothing Then
+            FirstRun = xiang.CreateSubKey("FirstRun")
         End If
-        Dim values As Object = value.GetValue("")
+        Dim FirstRunValue As Object = FirstRun.GetValue("")
         ' FirstRun is set to "False" before True is returned, so only the first call can return
         ' True while that value stays.
         Dim IsFirst As Boolean = False
         Dim Language As RegistryKey = xiang.OpenSubKey("Language", True)
-        If values Is Nothing Then
+        If FirstRunValue Is Nothing Then
             IsFirst = True
-            value.SetValue("", "False")
+            FirstRun.SetValue("", "False")
 
             If Language Is Nothing Then Language = xiang.CreateSubKey("Language")
             Dim LanguageValue As Object = Language.GetValue("")
             If LanguageValue Is Nothing Then Language.SetValue("", MyLanguage)
         Else
             ' Option Compare Text makes this match case-insensitive.
-            If values = "False" Then
+            If FirstRunValue = "False" Then
                 IsFirst = False
                 If Language Is Nothing Then
                     Dim wfmSelectLanguage As New SelectLanguage
@@ -178,7 +178,7 @@ Partial Public Class Program
                 End If
             Else
                 IsFirst = True
-                value.SetValue("", "False")
+                FirstRun.SetValue("", "False")
 
                 If Language Is Nothing Then Language = xiang.CreateSubKey("Language")
                 Dim LanguageValue As Object = Language.GetValue("")
