@@ -244,15 +244,13 @@ Partial Public Class Program
         Dim buffer As Byte() = System.Text.Encoding.Default.GetBytes(myText)
         '第一个Int32保留正文长度
         Dim lengthBuffer As Byte() = New Byte(3) {}
-        If True Then
-            Dim lengthInfo As Integer = buffer.Length
+        Dim lengthInfo As Integer = buffer.Length
 
-            For i As Integer = 0 To 4 - 1
-                ' The bytes are written low byte first, matching the decoding in ReadMessageText.
-                lengthBuffer(i) = CByte(lengthInfo And 255)         '低8位
-                lengthInfo = lengthInfo >> 8
-            Next
-        End If
+        For i As Integer = 0 To 4 - 1
+            ' The bytes are written low byte first, matching the decoding in ReadMessageText.
+            lengthBuffer(i) = CByte(lengthInfo And 255)         '低8位
+            lengthInfo = lengthInfo >> 8
+        Next
         pipeClient.Write(lengthBuffer, 0, 4)
         pipeClient.Write(buffer, 0, buffer.Length)
     End Sub
