@@ -75,7 +75,7 @@ Partial Public Class Program
         _application = New SimpleWindowsFormsApplication()
         ' The handler is attached before Setup and Start, so MyLanguage is in place when the
         ' application asks for a language.
-        AddHandler _application.CustomizeLanguage, AddressOf application_CustomizeLanguageEventArgs
+        AddHandler _application.CustomizeLanguage, AddressOf application_CustomizeLanguage
         _application.SplashScreen = New DXSplashScreen(GetType(FileBoxSplashForm))
 
         ' Only the presence of this entry is checked. The connection string used is always the
@@ -110,7 +110,7 @@ Partial Public Class Program
         End Try
     End Sub
 
-    Private Shared Sub application_CustomizeLanguageEventArgs(sender As Object, e As CustomizeLanguageEventArgs)
+    Private Shared Sub application_CustomizeLanguage(sender As Object, e As CustomizeLanguageEventArgs)
         e.LanguageName = MyLanguage
     End Sub
 
@@ -141,25 +141,25 @@ Partial Public Class Program
         If xiang Is Nothing Then
             xiang = PrisaTra.CreateSubKey(myPath)
         End If
-        Dim value As RegistryKey = xiang.OpenSubKey("FirstRun", True)
-        If value Is Nothing Then
-            value = xiang.CreateSubKey("FirstRun")
+        Dim FirstRun As RegistryKey = xiang.OpenSubKey("FirstRun", True)
+        If FirstRun Is Nothing Then
+            FirstRun = xiang.CreateSubKey("FirstRun")
         End If
-        Dim values As Object = value.GetValue("")
+        Dim FirstRunValue As Object = FirstRun.GetValue("")
         ' FirstRun is set to "False" before True is returned, so only the first call can return
         ' True while that value stays.
         Dim IsFirst As Boolean = False
         Dim Language As RegistryKey = xiang.OpenSubKey("Language", True)
-        If values Is Nothing Then
+        If FirstRunValue Is Nothing Then
             IsFirst = True
-            value.SetValue("", "False")
+            FirstRun.SetValue("", "False")
 
             If Language Is Nothing Then Language = xiang.CreateSubKey("Language")
             Dim LanguageValue As Object = Language.GetValue("")
             If LanguageValue Is Nothing Then Language.SetValue("", MyLanguage)
         Else
             ' Option Compare Text makes this match case-insensitive.
-            If values = "False" Then
+            If FirstRunValue = "False" Then
                 IsFirst = False
                 If Language Is Nothing Then
                     Dim wfmSelectLanguage As New SelectLanguage
@@ -178,7 +178,7 @@ Partial Public Class Program
                 End If
             Else
                 IsFirst = True
-                value.SetValue("", "False")
+                FirstRun.SetValue("", "False")
 
                 If Language Is Nothing Then Language = xiang.CreateSubKey("Language")
                 Dim LanguageValue As Object = Language.GetValue("")
@@ -244,15 +244,13 @@ Partial Public Class Program
         Dim buffer As Byte() = System.Text.Encoding.Default.GetBytes(myText)
         '第一个Int32保留正文长度
         Dim lengthBuffer As Byte() = New Byte(3) {}
-        If True Then
-            Dim lengthInfo As Integer = buffer.Length
+        Dim lengthInfo As Integer = buffer.Length
 
-            For i As Integer = 0 To 4 - 1
-                ' The bytes are written low byte first, matching the decoding in ReadMessageText.
-                lengthBuffer(i) = CByte(lengthInfo And 255)         '低8位
-                lengthInfo = lengthInfo >> 8
-            Next
-        End If
+        For i As Integer = 0 To 4 - 1
+            ' The bytes are written low byte first, matching the decoding in ReadMessageText.
+            lengthBuffer(i) = CByte(lengthInfo And 255)         '低8位
+            lengthInfo = lengthInfo >> 8
+        Next
         pipeClient.Write(lengthBuffer, 0, 4)
         pipeClient.Write(buffer, 0, buffer.Length)
     End Sub
