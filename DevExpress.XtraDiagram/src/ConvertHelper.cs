@@ -115,7 +115,7 @@ namespace DevExpress.XtraDiagram {
 		/// A null input stays null rather than becoming an empty Size.
 		/// </summary>
 		public static System.Windows.Size? ToCoreNullableSize(System.Drawing.SizeF? size) {
-			return size != null ? new System.Windows.Size((double)size.Value.Width, size.Value.Height) : (System.Windows.Size?)null;
+			return size != null ? new System.Windows.Size(size.Value.Width, size.Value.Height) : (System.Windows.Size?)null;
 		}
 		/// <summary>
 		/// Nullable overload: null passes through unchanged, and any value is mapped by the
