@@ -49,9 +49,9 @@ Public Class DisableEditModel
         ' "IsAllowed" back to True is what restores it.
         myEditModelController.EditModelAction.Active.SetItemValue("IsAllowed", False)
 
-        Dim tmpAction As DevExpress.ExpressApp.Win.SystemModule.ChooseSkinController = Frame.GetController(Of DevExpress.ExpressApp.Win.SystemModule.ChooseSkinController)()
+        Dim myChooseSkinController As DevExpress.ExpressApp.Win.SystemModule.ChooseSkinController = Frame.GetController(Of DevExpress.ExpressApp.Win.SystemModule.ChooseSkinController)()
         ' Same rule for the skin chooser, which must also be present in the frame.
-        tmpAction.ChooseSkinAction.Active.SetItemValue("IsAllowed", False)
+        myChooseSkinController.ChooseSkinAction.Active.SetItemValue("IsAllowed", False)
 
 
     End Sub
