@@ -62,11 +62,11 @@ Public Class ChangeLanguage
         ' built after the new language is set.
         CType(Application, WinApplication).ShowViewStrategy.CloseAllWindows()
 
-        Dim Language As New SelectLanguage
+        Dim mySelectLanguage As New SelectLanguage
 
         ' ShowDialog blocks until SelectLanguage closes, so MyLanguage is read only after the user
         ' has chosen.
-        Language.ShowDialog()
+        mySelectLanguage.ShowDialog()
         If app IsNot Nothing Then
             '重新获取窗体模式
             app.ShowViewStrategy = CreateShowViewStrategy(app)
