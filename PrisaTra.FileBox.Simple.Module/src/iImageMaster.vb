@@ -50,7 +50,7 @@ Public Interface iImageMaster
     <NonCloneable()> _
     <XafDisplayName("图片")> _
     <VisibleInListView(True)> _
-    <SizeAttribute(-1)> _
+    <SizeAttribute(SizeAttribute.Unlimited)> _
     <ImageEditor(ListViewImageEditorMode:=ImageEditorMode.PictureEdit, DetailViewImageEditorMode:=ImageEditorMode.PictureEdit)> _
     <ValueConverter(GetType(DevExpress.Xpo.Metadata.ImageValueConverter))> Property ImageContent As Image
 End Interface
