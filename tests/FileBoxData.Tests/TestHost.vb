@@ -3,7 +3,7 @@ Imports DevExpress.ExpressApp
 Imports DevExpress.Xpo.DB
 Imports PrisaTra.FileBox.Simple.Module
 
-' A host application set up with 005's module (which pulls in the rest) on a fresh SQLite file.
+' A host application set up with the file box's data module (which pulls in the rest) on a fresh SQLite file.
 Public Class TestHost
     Inherits XafApplication
 
