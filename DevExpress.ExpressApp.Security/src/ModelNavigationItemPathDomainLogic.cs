@@ -8,7 +8,7 @@ namespace DevExpress.ExpressApp.Security {
         /// Backs ItemPath; the cast assumes every IModelNavigationItemPath instance is a ModelNode.
         /// </summary>
         public static string Get_ItemPath(IModelNavigationItemPath item) {
-            return ((ModelNode)(object)item).Path;
+            return ((ModelNode)item).Path;
         }
     }    
 }

@@ -28,7 +28,7 @@ namespace DevExpress.ExpressApp.Security.Adapters {
         public static string UpdateHashCodeWithObjectSpace(object hashCode, IObjectSpace objectSpace) {
             string result = hashCode.ToString();
             if(objectSpace.IsModified) {
-                result = result + ((object) objectSpace).GetHashCode();
+                result = result + objectSpace.GetHashCode();
             }
             return result;
         }
