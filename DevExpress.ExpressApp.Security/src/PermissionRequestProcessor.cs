@@ -236,15 +236,15 @@ namespace DevExpress.ExpressApp.Security {
         private ITypeInfo FindTypeInfo(Type type) {
             return XafTypesInfo.Instance.FindTypeInfo(type);
         }
-        private bool IsGrantedCoreUpCasted(ISecurityExpressionEvaluator expressionEvaluatorProvider, string operation, object targetObject, IMemberInfo memberPathList) {
+        private bool IsGrantedCoreUpCasted(ISecurityExpressionEvaluator expressionEvaluatorProvider, string operation, object targetObject, IMemberInfo memberInfo) {
             if (targetObject != null) {
                 // When the object's runtime type is not the member's declaring type, the member
                 // does not apply to this instance, so the step passes.
-                if (targetObject.GetType() != memberPathList.Owner.Type) {
+                if (targetObject.GetType() != memberInfo.Owner.Type) {
                     return true;
                 }
             }
-            ServerPermissionRequest request = new ServerPermissionRequest(memberPathList.Owner.Type, targetObject, memberPathList.Name, operation, expressionEvaluatorProvider);
+            ServerPermissionRequest request = new ServerPermissionRequest(memberInfo.Owner.Type, targetObject, memberInfo.Name, operation, expressionEvaluatorProvider);
             return IsGrantedCore(request);
         }
         private Boolean MemberIsUpCasted(IMemberInfo memberInfo, Type currentType) {
