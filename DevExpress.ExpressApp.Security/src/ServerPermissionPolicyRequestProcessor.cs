@@ -114,11 +114,11 @@ namespace DevExpress.ExpressApp.Security {
 				}
 				string[] memberNames = memberPermission.MemberName.Split(Delimiters, StringSplitOptions.RemoveEmptyEntries);
 				foreach(string memberName in memberNames) {
-					bool isSameMemberPermisionExist;
-					if(!currentMemberDictionary.TryGetValue(memberName.Trim(), out isSameMemberPermisionExist)) {
+					bool existingIsGranted;
+					if(!currentMemberDictionary.TryGetValue(memberName.Trim(), out existingIsGranted)) {
 						currentMemberDictionary[memberName.Trim()] = memberPermission.IsGranted;
 					}
-					else if(isSameMemberPermisionExist != memberPermission.IsGranted) {
+					else if(existingIsGranted != memberPermission.IsGranted) {
 						// A conflict inside one role resolves to
 						// AllowPermissionPriorityInSameRole, which defaults to false. A later
 						// permission that agrees with the stored value leaves it unchanged.
@@ -129,18 +129,18 @@ namespace DevExpress.ExpressApp.Security {
 			Dictionary<string, bool> result = new Dictionary<string, bool>();
 			foreach(KeyValuePair<string, Dictionary<string, bool>> roleMemberPair in roleMemberDictionary) {
 				foreach(KeyValuePair<string, bool> roleMemberDictionaryPair in roleMemberPair.Value) {
-					bool isSameMemberPermisionExist;
-					if(!result.TryGetValue(roleMemberDictionaryPair.Key, out isSameMemberPermisionExist)) {
+					bool existingIsGranted;
+					if(!result.TryGetValue(roleMemberDictionaryPair.Key, out existingIsGranted)) {
 						result.Add(roleMemberDictionaryPair.Key, roleMemberDictionaryPair.Value);
 					}
                     else if (ServerPermissionPolicyRequestProcessor.AllowPermissionPriorityDifferentRole) {
 						// Across roles, the settings default to OR, so one role that allows the
 						// member is enough. Setting AllowPermissionPriorityDifferentRole to false
 						// makes it AND, so any denying role wins.
-						result[roleMemberDictionaryPair.Key] = isSameMemberPermisionExist | roleMemberDictionaryPair.Value;
+						result[roleMemberDictionaryPair.Key] = existingIsGranted | roleMemberDictionaryPair.Value;
 					}
 					else {
-						result[roleMemberDictionaryPair.Key] = isSameMemberPermisionExist & roleMemberDictionaryPair.Value;
+						result[roleMemberDictionaryPair.Key] = existingIsGranted & roleMemberDictionaryPair.Value;
 					}
 				}
 			}
@@ -156,11 +156,11 @@ namespace DevExpress.ExpressApp.Security {
 				}
 				string[] memberNames = memberPermission.MemberName.Split(Delimiters, StringSplitOptions.RemoveEmptyEntries);
 				foreach(string memberName in memberNames) {
-					bool isSameMemberPermisionExist;
-					if(!currentMemberCriteriaDictionary.TryGetValue(memberName.Trim(), out isSameMemberPermisionExist)) {
+					bool existingIsGranted;
+					if(!currentMemberCriteriaDictionary.TryGetValue(memberName.Trim(), out existingIsGranted)) {
 						currentMemberCriteriaDictionary.Add(memberName.Trim(), memberPermission.IsGranted);
 					}
-					else if(isSameMemberPermisionExist != memberPermission.IsGranted) {
+					else if(existingIsGranted != memberPermission.IsGranted) {
 						currentMemberCriteriaDictionary[memberName.Trim()] = ServerPermissionPolicyRequestProcessor.AllowPermissionPriorityInSameRole;
 					}
 				}
@@ -168,15 +168,15 @@ namespace DevExpress.ExpressApp.Security {
 			Dictionary<string, bool> result = new Dictionary<string, bool>();
 			foreach(KeyValuePair<string, Dictionary<string, bool>> roleMemberCriteriaPair in roleMemberCriteriaDictionary) {
 				foreach(KeyValuePair<string, bool> roleMemberCriteriaDictionaryPair in roleMemberCriteriaPair.Value) {
-					bool isSameMemberPermisionExist;
-					if(!result.TryGetValue(roleMemberCriteriaDictionaryPair.Key, out isSameMemberPermisionExist)) {
+					bool existingIsGranted;
+					if(!result.TryGetValue(roleMemberCriteriaDictionaryPair.Key, out existingIsGranted)) {
 						result.Add(roleMemberCriteriaDictionaryPair.Key, roleMemberCriteriaDictionaryPair.Value);
 					}
                     else if (ServerPermissionPolicyRequestProcessor.AllowPermissionPriorityDifferentRole) {
-						result[roleMemberCriteriaDictionaryPair.Key] = isSameMemberPermisionExist | roleMemberCriteriaDictionaryPair.Value;
+						result[roleMemberCriteriaDictionaryPair.Key] = existingIsGranted | roleMemberCriteriaDictionaryPair.Value;
 					}
 					else {
-						result[roleMemberCriteriaDictionaryPair.Key] = isSameMemberPermisionExist & roleMemberCriteriaDictionaryPair.Value;
+						result[roleMemberCriteriaDictionaryPair.Key] = existingIsGranted & roleMemberCriteriaDictionaryPair.Value;
 					}
 				}
 			}
