@@ -1318,17 +1318,17 @@ namespace DevExpress.ExpressApp.Security {
             foreach(MemberCriteriaOperationStatePermission deniedMemberCriteriaPermission in denyMemberCriteriaPermissions) {
                 // A deny is kept only if its member list contains every member named by the allow
                 // permissions. It is also kept when there are no allows at all.
-                bool afterChecking = true;
+                bool containsAllAllowedMembers = true;
                 foreach(MemberOperationStatePermission allowMemberPermission in allowMemberPermissions) {
                     IEnumerable<string> allowMembers = allowMemberPermission.MemberName.Split(Delimiters, StringSplitOptions.RemoveEmptyEntries).Select(p => p.Trim());
                     foreach(string allowMember in allowMembers) {
                         IEnumerable<string> deniedMembers = deniedMemberCriteriaPermission.MemberName.Split(Delimiters, StringSplitOptions.RemoveEmptyEntries).Select(p => p.Trim());
                         if(!deniedMembers.Contains(allowMember)) {
-                            afterChecking = false;
+                            containsAllAllowedMembers = false;
                         }
                     }
                 }
-                if(afterChecking) {
+                if(containsAllAllowedMembers) {
                     result.Add(deniedMemberCriteriaPermission);
                 }
             }
