@@ -1572,9 +1572,9 @@ namespace DevExpress.ExpressApp.Security {
                 if(!deniedMemberCriteriaDictionary.TryGetValue(memberName, out deniedMemberCriteriaDictionaryValue)) {
                     return new List<MemberCriteriaOperationStatePermission>();
                 }
-                foreach(MemberCriteriaOperationStatePermission deniedMemberCriteriaPermissionPair in deniedMemberCriteriaPermissions.Where(p => ContainsMemberName(p.MemberName, memberName))) {
-                    if(!result.Contains(deniedMemberCriteriaPermissionPair)) {
-                        result.Add(deniedMemberCriteriaPermissionPair);
+                foreach(MemberCriteriaOperationStatePermission deniedMemberCriteriaPermission in deniedMemberCriteriaPermissions.Where(p => ContainsMemberName(p.MemberName, memberName))) {
+                    if(!result.Contains(deniedMemberCriteriaPermission)) {
+                        result.Add(deniedMemberCriteriaPermission);
                     }
                 }
             }
