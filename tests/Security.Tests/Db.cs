@@ -13,7 +13,7 @@ using PrisaTra.FileBox.Simple.Module;
 
 [assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
 
-// A host set up with 005's module on a fresh SQLite file: the database updater (Updater.vb) creates the users
+// A host set up with the file box's data module on a fresh SQLite file: the database updater (Updater.vb) creates the users
 // User and Admin and the roles Default and Administrators. One database is shared by all tests.
 public class Host : XafApplication {
 	public static readonly Host Instance = new Host();
