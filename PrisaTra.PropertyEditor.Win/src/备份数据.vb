@@ -5,7 +5,7 @@ Public Class 备份数据
         txt还原文件_目标.Text = Application.StartupPath & "\PrisaTra.FlieBox.FBD"
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btn选择备份_来源文件.Click
+    Private Sub btn选择备份_来源文件_Click(sender As Object, e As EventArgs) Handles btn选择备份_来源文件.Click
         ' The filter is reset here because the restore picker shares this dialog and sets a
         ' ".wzip" filter.
         OpenFileDialog1.Filter = "文件箱数据库.fbd|*.fbd"
@@ -136,14 +136,14 @@ Public Class 备份数据
     Private 已取消 As Boolean
 
     Private Sub 解压需要密码(e As DeZipGetPassArgs)
-        Dim n As String = FrmPassword.GetPassword()
+        Dim password As String = FrmPassword.GetPassword()
 
-        If n Is Nothing Then
+        If password Is Nothing Then
             ' A Nothing result from the prompt is treated as the user cancelling.
             e.Cancel = True
             已取消 = True
         Else
-            e.Password = n
+            e.Password = password
         End If
     End Sub
 End Class
