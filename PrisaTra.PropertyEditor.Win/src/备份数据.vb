@@ -105,9 +105,8 @@ Public Class 备份数据
             If (Not String.IsNullOrWhiteSpace(src) AndAlso Not String.IsNullOrWhiteSpace(targ)) AndAlso Not [String].Equals(src, targ, StringComparison.OrdinalIgnoreCase) Then
                 btn开始还原.Enabled = False
 
-                Dim h As DeZipGetPassHandle = AddressOf 解压需要密码
                 已取消 = False
-                WsGzipFileInfo.DeZipToFile(src, targ, h)
+                WsGzipFileInfo.DeZipToFile(src, targ, AddressOf 解压需要密码)
                 If Not 已取消 Then MessageBox.Show("已解压完成")
             End If
         Catch ex As Exception
