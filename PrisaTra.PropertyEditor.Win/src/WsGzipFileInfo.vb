@@ -103,7 +103,7 @@ Public NotInheritable Class WsGzipFileInfo
                Dim xEl As XmlElement = TryCast(xDoc.SelectSingleNode("WsFileDOCInfo"), XmlElement)
                Dim CheckText As String = xEl.GetAttribute("CheckText")
 
-               Dim CMyps As String = Nothing
+               Dim Password As String = Nothing
 
                If Not String.IsNullOrEmpty(CheckText) Then
 
@@ -114,10 +114,10 @@ Public NotInheritable Class WsGzipFileInfo
                    Dim GpArgs As New DeZipGetPassArgs()
                    myGetPassHandle.Invoke(GpArgs)
                    If GpArgs.Cancel Then Return
-                   CMyps = GpArgs.Password
+                   Password = GpArgs.Password
 
                    Dim Md5 As New System.Security.Cryptography.MD5CryptoServiceProvider()
-                   Dim CheckWdBytes As Byte() = Md5.ComputeHash(System.Text.Encoding.UTF8.GetBytes(CMyps))
+                   Dim CheckWdBytes As Byte() = Md5.ComputeHash(System.Text.Encoding.UTF8.GetBytes(Password))
                    Dim CheckduStr As String = Convert.ToBase64String(CheckWdBytes)
                    If Not (CheckduStr = CheckText) Then
                        Throw New Exception("密码不正确!")
@@ -125,7 +125,7 @@ Public NotInheritable Class WsGzipFileInfo
 
                End If
 
-               SecRgbKey = GetPassWordBytes(CMyps)
+               SecRgbKey = GetPassWordBytes(Password)
 
                Dim HeadRealLen As Integer = 0 '头部加密数据的实际长度
                Dim SecretLen As Integer = 0 '保密字实际长度
