@@ -28,22 +28,22 @@ Public NotInheritable Class WsGzipFileInfo
            Dim GzipTempFilePath As String = Nothing
            Dim FileName As String = Path.GetFileName(mySourceFilePath)
 
-           Dim ReadRgbKey() As Byte = New Byte() {&H1, &H2, &H3, &H4, &H5, &H6, &H7, &H8, &H9, &HA, &HB, &HC, &HD, &HE, &HF, &H10}
+           Dim RgbIV() As Byte = New Byte() {&H1, &H2, &H3, &H4, &H5, &H6, &H7, &H8, &H9, &HA, &HB, &HC, &HD, &HE, &HF, &H10}
 
            Dim SecRgbKey() As Byte = Nothing
            SecRgbKey = GetPassWordBytes(myPass)
-           Dim _IV() As Byte = GetRandBytes(64, 128)
+           Dim RandPrefix() As Byte = GetRandBytes(64, 128)
            Dim Secret() As Byte = GetRandBytes(64, 256)
 
 		Try
 			GzipTempFilePath = Path.GetTempFileName()
 
-			GzipStreamTemp(mySourceFilePath, _IV, GzipTempFilePath)
+			GzipStreamTemp(mySourceFilePath, RandPrefix, GzipTempFilePath)
 
 			Dim CopyLen As Integer = _Rnd.Next(1024 * 100, 1024 * 160)
-			Dim Head() As Byte = ReadAndSecDesFileHead(GzipTempFilePath, CopyLen, SecRgbKey, ReadRgbKey) '读取压缩包的头部内容，进行加密
+			Dim Head() As Byte = ReadAndSecDesFileHead(GzipTempFilePath, CopyLen, SecRgbKey, RgbIV) '读取压缩包的头部内容，进行加密
 
-			Dim NewHead() As Byte = WsGzipFileHeader.GetHeadInfo(FileName, myPass, _IV, Secret, Head)
+			Dim NewHead() As Byte = WsGzipFileHeader.GetHeadInfo(FileName, myPass, RandPrefix, Secret, Head)
 
 			Using WriteStream As New FileStream(myNewFilePath, FileMode.Create, FileAccess.Write, FileShare.Write)
 				If True Then
@@ -79,7 +79,7 @@ Public NotInheritable Class WsGzipFileInfo
            Dim DecompressionTempFilePath As String = Nothing
            Dim SecRgbKey() As Byte = Nothing
 
-           Dim ReadRgbKey() As Byte = New Byte() {&H1, &H2, &H3, &H4, &H5, &H6, &H7, &H8, &H9, &HA, &HB, &HC, &HD, &HE, &HF, &H10}
+           Dim RgbIV() As Byte = New Byte() {&H1, &H2, &H3, &H4, &H5, &H6, &H7, &H8, &H9, &HA, &HB, &HC, &HD, &HE, &HF, &H10}
 
 
            Using ReadStream As New FileStream(mySourceFilePath, FileMode.Open, FileAccess.Read, FileShare.Read)
@@ -128,19 +128,19 @@ Public NotInheritable Class WsGzipFileInfo
                SecRgbKey = GetPassWordBytes(Password)
 
                Dim HeadRealLen As Integer = 0 '头部加密数据的实际长度
+               Dim RandPrefixLen As Integer = 0 '解压后数据开头随机字节的长度
                Dim SecretLen As Integer = 0 '保密字实际长度
-               Dim PfLen As Integer = 0
 
                If True Then
                    Dim IV As String = xEl.GetAttribute("IV")
-                   SecretLen = Convert.ToInt32(IV.Substring(0, 4), 16)
-                   PfLen = Convert.ToInt32(IV.Substring(4, 4), 16)
+                   RandPrefixLen = Convert.ToInt32(IV.Substring(0, 4), 16)
+                   SecretLen = Convert.ToInt32(IV.Substring(4, 4), 16)
                    HeadRealLen = Convert.ToInt32(IV.Substring(8, 8), 16)
                End If
 
-			ReadStream.Position += PfLen
+			ReadStream.Position += SecretLen
 
-               Head = ReadAndDeSecDesFileHead(ReadStream, HeadRealLen, SecRgbKey, ReadRgbKey)
+               Head = ReadAndDeSecDesFileHead(ReadStream, HeadRealLen, SecRgbKey, RgbIV)
 
                DecompressionTempFilePath = Path.GetTempFileName()
 
@@ -151,7 +151,7 @@ Public NotInheritable Class WsGzipFileInfo
                    End Using
 
                    If True Then
-                       Dim CopyFileReadStart As Integer = SecretLen
+                       Dim CopyFileReadStart As Integer = RandPrefixLen
                        Using ReadStream2 As New FileStream(DecompressionTempFilePath, FileMode.Open, FileAccess.Read)
                            Using WriteStream As New FileStream(myNewFilePath, FileMode.Create, FileAccess.Write, FileShare.Write)
                                Using Gs As New GZipStream(ReadStream2, CompressionMode.Decompress, True)
