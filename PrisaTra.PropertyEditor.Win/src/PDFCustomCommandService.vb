@@ -24,7 +24,7 @@ Public Class PDFCustomCommandService
     ''' </summary>
     Private ReadOnly commandConstructorTable As New Dictionary(Of PdfViewerCommandId, ConstructorInfo)()
 
-    Private ReadOnly sevice As IPdfViewerCommandFactoryService
+    Private ReadOnly service As IPdfViewerCommandFactoryService
     Private ReadOnly control As PdfViewer
     Public Property Container As PDFUserControl
 
@@ -36,8 +36,8 @@ Public Class PDFCustomCommandService
     ''' gives PDFCustomOpenDocumentCommand for OpenFile and the wrapped service's command for
     ''' every other id.
     ''' </summary>
-    Public Sub New(ByVal control As IPdfViewerCommandFactoryService, ByVal usercontrol As PDFUserControl, ByVal editor As PDFViewPropertyEditor)
-        sevice = control
+    Public Sub New(ByVal sourceService As IPdfViewerCommandFactoryService, ByVal usercontrol As PDFUserControl, ByVal editor As PDFViewPropertyEditor)
+        service = sourceService
         Me.Container = usercontrol
         Me.WinPropertyEditor = editor
     End Sub
@@ -125,9 +125,9 @@ Public Class PDFCustomCommandService
             ' PdfViewerCommand.
             Return TryCast(constructor.Invoke(New Object() {control}), PdfViewerCommand)
         End If
-        If sevice IsNot Nothing Then
+        If service IsNot Nothing Then
             If id = PdfViewerCommandId.OpenFile Then Return New PDFCustomOpenDocumentCommand(Container.PdfViewer1, Container, WinPropertyEditor)
-            Return sevice.CreateCommand(id)
+            Return service.CreateCommand(id)
         End If
         Return Nothing
     End Function
